@@ -1,0 +1,130 @@
+Public Class frmProgress
+    Sub New()
+
+        ' This call is required by the designer.
+        InitializeComponent()
+
+        ' Add any initialization after the InitializeComponent() call.
+
+    End Sub
+
+    Sub New(ByRef sTitle As String)
+        Me.New
+        SetTitle(sTitle)
+    End Sub
+
+    Public Sub SetTitle(ByRef s As String)
+        ' The form has no border, so this title shows only outside the window, such as in the
+        ' taskbar.
+        Me.Text = s
+        Me.Refresh()
+        ' DoEvents lets the window repaint while the caller's work holds the UI thread; any other
+        ' queued events also run here.
+        Windows.Forms.Application.DoEvents()
+    End Sub
+    Public Sub SetMessageText(ByRef s As String)
+        lblMessage.Text = s
+        lblMessage.Refresh()
+        Me.Refresh()
+        Windows.Forms.Application.DoEvents()
+    End Sub
+    Public Function GetMessageText() As String
+        Dim s As String = lblMessage.Text
+        Return s
+    End Function
+    Public Sub SetMessageVisible(ByRef b As Boolean)
+        lblMessage.Visible = b
+        Windows.Forms.Application.DoEvents()
+    End Sub
+    Public Function GetMessageVisible() As Boolean
+        Dim b As Boolean = lblMessage.Visible
+        Return b
+    End Function
+    Public Sub SetMainProcessMin(ByRef i As Integer)
+        proMainProcess.Minimum = i
+    End Sub
+    ''' <summary>
+    ''' A Maximum below the current Value pulls Value down to it.
+    ''' </summary>
+    Public Sub SetMainProcessMax(ByRef i As Integer)
+        proMainProcess.Maximum = i
+    End Sub
+    ''' <summary>
+    ''' Value must lie between Minimum and Maximum, or the ProgressBar throws
+    ''' ArgumentOutOfRangeException, so set the range first.
+    ''' </summary>
+    Public Sub SetMainProcessValue(ByRef i As Integer)
+        proMainProcess.Value = i
+        Windows.Forms.Application.DoEvents()
+    End Sub
+    ''' <summary>
+    ''' Increment clamps to the range, so Value 95 with Maximum 100 and Increment(10) gives 100, not
+    ''' an error.
+    ''' </summary>
+    Public Sub IncrementMainProcess(Optional ByRef i As Integer = 1)
+
+        proMainProcess.Increment(i)
+        ' Update repaints the bar at once, before other queued messages run.
+        proMainProcess.Update()
+        Windows.Forms.Application.DoEvents()
+    End Sub
+    Public Function GetMainProcessMin() As Integer
+        Dim i As Integer = proMainProcess.Minimum
+        Return i
+    End Function
+    Public Function GetMainProcessMax() As Integer
+        Dim i As Integer = proMainProcess.Maximum
+        Return i
+    End Function
+    Public Function GetMainProcessValue() As Integer
+        Dim i As Integer = proMainProcess.Value
+        Return i
+    End Function
+    Public Sub SetMainProcessVisible(ByRef b As Boolean)
+        proMainProcess.Visible = b
+        Windows.Forms.Application.DoEvents()
+    End Sub
+    Public Function GetMainProcessVisible() As Boolean
+        Dim b As Boolean = proMainProcess.Visible
+        Return b
+    End Function
+    Public Sub SetSubProcessMin(ByRef i As Integer)
+        proSubProcess.Minimum = i
+    End Sub
+    Public Sub SetSubProcessMax(ByRef i As Integer)
+        proSubProcess.Maximum = i
+    End Sub
+    Public Sub SetSubProcessValue(ByRef i As Integer)
+        proSubProcess.Value = i
+        Windows.Forms.Application.DoEvents()
+    End Sub
+    Public Sub IncrementSubProcess(Optional ByRef i As Integer = 1)
+
+        proSubProcess.Increment(i)
+        proSubProcess.Update()
+        Windows.Forms.Application.DoEvents()
+    End Sub
+    Public Function GetSubProcessMin() As Integer
+        Dim i As Integer = proSubProcess.Minimum
+        Return i
+    End Function
+    Public Function GetSubProcessMax() As Integer
+        Dim i As Integer = proSubProcess.Maximum
+        Return i
+    End Function
+    Public Function GetSubProcessValue() As Integer
+        Dim i As Integer = proSubProcess.Value
+        Return i
+    End Function
+    ''' <summary>
+    ''' The sub-step bar starts hidden.
+    ''' </summary>
+    Public Sub SetSubProcessVisible(ByRef b As Boolean)
+        proSubProcess.Visible = b
+        Windows.Forms.Application.DoEvents()
+    End Sub
+    Public Function GetSubProcessVisible() As Boolean
+        Dim b As Boolean = proSubProcess.Visible
+        Return b
+    End Function
+End Class
