@@ -150,6 +150,25 @@ Namespace hit.Shared.General
             Return strRtn
         End Function
 
+        ''' <summary>
+        ''' Sorts the array in place, alphabetically without regard to case; bDescending reverses the
+        ''' order.
+        ''' </summary>
+        Public Sub BubbleSort(ByRef sArray() As String, ByVal bDescending As Boolean)
+            Dim i As Integer
+            Dim j As Integer
+            Dim sTemp As String
+            For i = sArray.GetUpperBound(0) To sArray.GetLowerBound(0) + 1 Step -1
+                For j = sArray.GetLowerBound(0) To i - 1
+                    If (String.Compare(sArray(j), sArray(j + 1), True) > 0) Xor bDescending Then
+                        sTemp = sArray(j)
+                        sArray(j) = sArray(j + 1)
+                        sArray(j + 1) = sTemp
+                    End If
+                Next
+            Next
+        End Sub
+
     End Class
 
 
