@@ -1011,3 +1011,117 @@ Public MustInherit Class LineItem
     End Sub
 
 End Class 'LineItem
+
+' A product or service line. Only product lines carry a quantity group multiplier.
+<ComVisible(False)> _
+Public Class ProductLineItem
+    Inherits LineItem
+
+    Sub New(ByRef ID As Integer, ByRef lineNumber As Integer, ByRef codeSales As String, ByRef shortNameSales As String, ByRef longNameSales As String, _
+            ByRef codePurchase As String, ByRef shortNamePurchase As String, ByRef longNamePurchase As String, ByRef unitCost As Single, ByRef unitPrice As Single, _
+            ByRef quantity As Single, ByRef quantityGroupMultiplier As Single, ByRef netCost As Single, ByRef netPrice As Single, ByRef lineAttribute As hitLineAttribute, _
+            ByRef taxable As Boolean, ByRef taxRate As Single, ByRef vendorID As Integer, ByRef vendorName As String, ByRef shippingCost As Single, _
+            ByRef categoryID As Integer, ByRef departmentID As Integer, ByRef costModifier As String, ByRef priceModifier As String, ByRef isSelected As Boolean, _
+            ByRef spareText01 As String, ByRef spareText02 As String, ByRef spareText03 As String, ByRef spareText04 As String, ByRef spareText05 As String, _
+            ByRef spareText06 As String, ByRef spareText07 As String, ByRef spareText08 As String, ByRef spareText09 As String, ByRef spareText10 As String, _
+            ByRef spareDate01 As Date, ByRef spareDate02 As Date)
+        MyBase.New(ID, lineNumber, codeSales, shortNameSales, longNameSales, codePurchase, shortNamePurchase, longNamePurchase, unitCost, unitPrice, quantity, quantityGroupMultiplier, netCost, netPrice, hitLineType.ProductService, lineAttribute, taxable, taxRate, vendorID, vendorName, shippingCost, categoryID, departmentID, costModifier, priceModifier, isSelected, _
+                   spareText01, spareText02, spareText03, spareText04, spareText05, spareText06, spareText07, spareText08, spareText09, spareText10, spareDate01, spareDate02)
+    End Sub
+
+End Class
+
+' A charge line.
+<ComVisible(False)> _
+Public Class ChargeLineItem
+    Inherits LineItem
+
+    Sub New(ByRef ID As Integer, ByRef lineNumber As Integer, ByRef codeSales As String, ByRef shortNameSales As String, ByRef longNameSales As String, _
+            ByRef codePurchase As String, ByRef shortNamePurchase As String, ByRef longNamePurchase As String, ByRef unitCost As Single, ByRef unitPrice As Single, _
+            ByRef quantity As Single, ByRef netCost As Single, ByRef netPrice As Single, ByRef lineAttribute As hitLineAttribute, _
+            ByRef taxable As Boolean, ByRef taxRate As Single, ByRef vendorID As Integer, ByRef vendorName As String, ByRef shippingCost As Single, _
+            ByRef categoryID As Integer, ByRef departmentID As Integer, ByRef costModifier As String, ByRef priceModifier As String, ByRef isSelected As Boolean, _
+            ByRef spareText01 As String, ByRef spareText02 As String, ByRef spareText03 As String, ByRef spareText04 As String, ByRef spareText05 As String, _
+            ByRef spareText06 As String, ByRef spareText07 As String, ByRef spareText08 As String, ByRef spareText09 As String, ByRef spareText10 As String, _
+            ByRef spareDate01 As Date, ByRef spareDate02 As Date)
+        MyBase.New(ID, lineNumber, codeSales, shortNameSales, longNameSales, codePurchase, shortNamePurchase, longNamePurchase, unitCost, unitPrice, quantity, 0.0, netCost, netPrice, hitLineType.PercentCharge, lineAttribute, taxable, taxRate, vendorID, vendorName, shippingCost, categoryID, departmentID, costModifier, priceModifier, isSelected, _
+                   spareText01, spareText02, spareText03, spareText04, spareText05, spareText06, spareText07, spareText08, spareText09, spareText10, spareDate01, spareDate02)
+    End Sub
+
+End Class
+
+' A comment line.
+<ComVisible(False)> _
+Public Class CommentLineItem
+    Inherits LineItem
+
+    Sub New(ByRef ID As Integer, ByRef lineNumber As Integer, ByRef codeSales As String, ByRef shortNameSales As String, ByRef longNameSales As String, _
+            ByRef codePurchase As String, ByRef shortNamePurchase As String, ByRef longNamePurchase As String, ByRef unitCost As Single, ByRef unitPrice As Single, _
+            ByRef quantity As Single, ByRef netCost As Single, ByRef netPrice As Single, ByRef lineAttribute As hitLineAttribute, _
+            ByRef taxable As Boolean, ByRef taxRate As Single, ByRef vendorID As Integer, ByRef vendorName As String, ByRef shippingCost As Single, _
+            ByRef categoryID As Integer, ByRef departmentID As Integer, ByRef costModifier As String, ByRef priceModifier As String, ByRef isSelected As Boolean, _
+            ByRef spareText01 As String, ByRef spareText02 As String, ByRef spareText03 As String, ByRef spareText04 As String, ByRef spareText05 As String, _
+            ByRef spareText06 As String, ByRef spareText07 As String, ByRef spareText08 As String, ByRef spareText09 As String, ByRef spareText10 As String, _
+            ByRef spareDate01 As Date, ByRef spareDate02 As Date)
+        MyBase.New(ID, lineNumber, codeSales, shortNameSales, longNameSales, codePurchase, shortNamePurchase, longNamePurchase, unitCost, unitPrice, quantity, 0.0, netCost, netPrice, hitLineType.Comment, lineAttribute, taxable, taxRate, vendorID, vendorName, shippingCost, categoryID, departmentID, costModifier, priceModifier, isSelected, _
+                   spareText01, spareText02, spareText03, spareText04, spareText05, spareText06, spareText07, spareText08, spareText09, spareText10, spareDate01, spareDate02)
+    End Sub
+
+End Class
+
+' A discount line.
+<ComVisible(False)> _
+Public Class DiscountLineItem
+    Inherits LineItem
+
+    Sub New(ByRef ID As Integer, ByRef lineNumber As Integer, ByRef codeSales As String, ByRef shortNameSales As String, ByRef longNameSales As String, _
+            ByRef codePurchase As String, ByRef shortNamePurchase As String, ByRef longNamePurchase As String, ByRef unitCost As Single, ByRef unitPrice As Single, _
+            ByRef quantity As Single, ByRef netCost As Single, ByRef netPrice As Single, ByRef lineAttribute As hitLineAttribute, _
+            ByRef taxable As Boolean, ByRef taxRate As Single, ByRef vendorID As Integer, ByRef vendorName As String, ByRef shippingCost As Single, _
+            ByRef categoryID As Integer, ByRef departmentID As Integer, ByRef costModifier As String, ByRef priceModifier As String, ByRef isSelected As Boolean, _
+            ByRef spareText01 As String, ByRef spareText02 As String, ByRef spareText03 As String, ByRef spareText04 As String, ByRef spareText05 As String, _
+            ByRef spareText06 As String, ByRef spareText07 As String, ByRef spareText08 As String, ByRef spareText09 As String, ByRef spareText10 As String, _
+            ByRef spareDate01 As Date, ByRef spareDate02 As Date)
+        MyBase.New(ID, lineNumber, codeSales, shortNameSales, longNameSales, codePurchase, shortNamePurchase, longNamePurchase, unitCost, unitPrice, quantity, 0.0, netCost, netPrice, hitLineType.PercentDiscount, lineAttribute, taxable, taxRate, vendorID, vendorName, shippingCost, categoryID, departmentID, costModifier, priceModifier, isSelected, _
+                   spareText01, spareText02, spareText03, spareText04, spareText05, spareText06, spareText07, spareText08, spareText09, spareText10, spareDate01, spareDate02)
+    End Sub
+
+End Class
+
+' A group header line.
+<ComVisible(False)> _
+Public Class GroupHeaderLineItem
+    Inherits LineItem
+
+    Sub New(ByRef ID As Integer, ByRef lineNumber As Integer, ByRef codeSales As String, ByRef shortNameSales As String, ByRef longNameSales As String, _
+            ByRef codePurchase As String, ByRef shortNamePurchase As String, ByRef longNamePurchase As String, ByRef unitCost As Single, ByRef unitPrice As Single, _
+            ByRef quantity As Single, ByRef netCost As Single, ByRef netPrice As Single, ByRef lineAttribute As hitLineAttribute, _
+            ByRef taxable As Boolean, ByRef taxRate As Single, ByRef vendorID As Integer, ByRef vendorName As String, ByRef shippingCost As Single, _
+            ByRef categoryID As Integer, ByRef departmentID As Integer, ByRef costModifier As String, ByRef priceModifier As String, ByRef isSelected As Boolean, _
+            ByRef spareText01 As String, ByRef spareText02 As String, ByRef spareText03 As String, ByRef spareText04 As String, ByRef spareText05 As String, _
+            ByRef spareText06 As String, ByRef spareText07 As String, ByRef spareText08 As String, ByRef spareText09 As String, ByRef spareText10 As String, _
+            ByRef spareDate01 As Date, ByRef spareDate02 As Date)
+        MyBase.New(ID, lineNumber, codeSales, shortNameSales, longNameSales, codePurchase, shortNamePurchase, longNamePurchase, unitCost, unitPrice, quantity, 0.0, netCost, netPrice, hitLineType.GroupHeader, lineAttribute, taxable, taxRate, vendorID, vendorName, shippingCost, categoryID, departmentID, costModifier, priceModifier, isSelected, _
+                   spareText01, spareText02, spareText03, spareText04, spareText05, spareText06, spareText07, spareText08, spareText09, spareText10, spareDate01, spareDate02)
+    End Sub
+
+End Class
+
+' Any other line; it keeps the line type its caller gives.
+<ComVisible(False)> _
+Public Class OtherLineItem
+    Inherits LineItem
+
+    Sub New(ByRef lineType As hitLineType, ByRef ID As Integer, ByRef lineNumber As Integer, ByRef codeSales As String, ByRef shortNameSales As String, ByRef longNameSales As String, _
+            ByRef codePurchase As String, ByRef shortNamePurchase As String, ByRef longNamePurchase As String, ByRef unitCost As Single, ByRef unitPrice As Single, _
+            ByRef quantity As Single, ByRef netCost As Single, ByRef netPrice As Single, ByRef lineAttribute As hitLineAttribute, _
+            ByRef taxable As Boolean, ByRef taxRate As Single, ByRef vendorID As Integer, ByRef vendorName As String, ByRef shippingCost As Single, _
+            ByRef categoryID As Integer, ByRef departmentID As Integer, ByRef costModifier As String, ByRef priceModifier As String, ByRef isSelected As Boolean, _
+            ByRef spareText01 As String, ByRef spareText02 As String, ByRef spareText03 As String, ByRef spareText04 As String, ByRef spareText05 As String, _
+            ByRef spareText06 As String, ByRef spareText07 As String, ByRef spareText08 As String, ByRef spareText09 As String, ByRef spareText10 As String, _
+            ByRef spareDate01 As Date, ByRef spareDate02 As Date)
+        MyBase.New(ID, lineNumber, codeSales, shortNameSales, longNameSales, codePurchase, shortNamePurchase, longNamePurchase, unitCost, unitPrice, quantity, 0.0, netCost, netPrice, lineType, lineAttribute, taxable, taxRate, vendorID, vendorName, shippingCost, categoryID, departmentID, costModifier, priceModifier, isSelected, _
+                   spareText01, spareText02, spareText03, spareText04, spareText05, spareText06, spareText07, spareText08, spareText09, spareText10, spareDate01, spareDate02)
+    End Sub
+
+End Class
