@@ -91,6 +91,16 @@ Imports hit.CRM
         End Set
     End Property
 
+    ''' <summary>
+    ''' The document number as a number: the first run of digits in Code, so "1200" and "JS1200"
+    ''' both give 1200. A code without digits gives 0.
+    ''' </summary>
+    Public ReadOnly Property CodeNumber() As Integer
+        Get
+            Return Val(System.Text.RegularExpressions.Regex.Match(m_code, "\d+").Value)
+        End Get
+    End Property
+
     Private m_projectCode As String
 
     'public property for ProjectCode
@@ -115,14 +125,14 @@ Imports hit.CRM
         End Set
     End Property
 
-    Private m_sageSalesDocNo As Integer
+    Private m_sageSalesDocNo As String = ""
     'public property for SageSalesDocNo
-    Public Property SageSalesDocNo() As Integer
+    Public Property SageSalesDocNo() As String
         Get
             Return (m_sageSalesDocNo)
         End Get
 
-        Set(ByVal value As Integer)
+        Set(ByVal value As String)
             m_sageSalesDocNo = value
         End Set
     End Property
@@ -131,7 +141,7 @@ Imports hit.CRM
     ''' Starts as an empty array rather than Nothing so bound-based loops, such as the one in
     ''' DocParseMacroString, simply do not run before the first vendor.
     ''' </summary>
-    Private m_sagePurchaseDocNo() As Integer = New Integer(-1) {}
+    Private m_sagePurchaseDocNo() As String = New String(-1) {}
     'public readable array property for SagePurchaseDocNo
     Public ReadOnly Property SagePurchaseDocNo() As Object
         Get
@@ -140,11 +150,11 @@ Imports hit.CRM
     End Property
 
     'public indexed read/write property for SagePurchaseDocNo
-    Public Property SagePurchaseDocNo(ByVal index As Integer) As Integer
+    Public Property SagePurchaseDocNo(ByVal index As Integer) As String
         Get
             Return m_sagePurchaseDocNo(index)
         End Get
-        Set(ByVal value As Integer)
+        Set(ByVal value As String)
             m_sagePurchaseDocNo(index) = value
         End Set
     End Property
@@ -549,6 +559,17 @@ Imports hit.CRM
         End Get
         Set(ByVal value As String)
             m_docTaxCode = value
+        End Set
+    End Property
+
+    Private m_docTaxScheduleCode As String
+
+    Public Property DocTaxScheduleCode() As String
+        Get
+            Return (m_docTaxScheduleCode)
+        End Get
+        Set(ByVal value As String)
+            m_docTaxScheduleCode = value
         End Set
     End Property
 
@@ -1102,8 +1123,8 @@ Imports hit.CRM
     End Property
 
     Private m_contactShipAddress As New Contact
-    'public readable property for ContactShipAddress
-    Public ReadOnly Property ContactShipAddress() As Contact
+    'public readable property for ContactDelAddress, the delivery contact
+    Public ReadOnly Property ContactDelAddress() As Contact
 
         Get
             Return (m_contactShipAddress)
@@ -1111,8 +1132,8 @@ Imports hit.CRM
     End Property
 
     Private m_contactBillAddress As New Contact
-    'public readable property for ContactBillAddress
-    Public ReadOnly Property ContactBillAddress() As Contact
+    'public readable property for ContactAddress, the billing contact (the Sage MAS customer)
+    Public ReadOnly Property ContactAddress() As Contact
 
         Get
             Return (m_contactBillAddress)
@@ -1531,13 +1552,13 @@ Imports hit.CRM
         End Get
     End Property
 
-    Public ReadOnly Property OverrideBlanksSales() As Boolean()
+    Public ReadOnly Property OverridePresSales() As Boolean()
         Get
             Return (m_OverrideBlanksSales)
         End Get
     End Property
 
-    Public ReadOnly Property OverrideBlanksSales(ByVal Index As Integer) As Boolean
+    Public ReadOnly Property OverridePresSales(ByVal Index As Integer) As Boolean
         Get
             Return (m_OverrideBlanksSales(Index))
         End Get
@@ -1580,13 +1601,13 @@ Imports hit.CRM
         End Get
     End Property
 
-    Public ReadOnly Property OverrideBlanksPurchase() As Boolean()
+    Public ReadOnly Property OverridePresPurchase() As Boolean()
         Get
             Return (m_OverrideBlanksPurchase)
         End Get
     End Property
 
-    Public ReadOnly Property OverrideBlanksPurchase(ByVal Index As Integer) As Boolean
+    Public ReadOnly Property OverridePresPurchase(ByVal Index As Integer) As Boolean
         Get
             Return (m_OverrideBlanksPurchase(Index))
         End Get
@@ -1700,10 +1721,7 @@ Imports hit.CRM
             ' runs for every product line.
             m_lineItems(nLineNumber) = New ProductLineItem(ID, m_numLineItems, codeSales, shortNameSales, longNameSales, codePurchase, shortNamePurchase, longNamePurchase, unitCost, unitPrice, quantity, quantityGroupMultiplier, netCost, netPrice, lineAttribute, taxable, taxRate, vendorID, vendorName, shippingCost, categoryID, departmentID, costModifier, priceModifier, isSelected, spareText01, spareText02, spareText03, spareText04, spareText05, spareText06, spareText07, spareText08, spareText09, spareText10, spareDate01, spareDate02)
 
-            'add the lines total values to the purchase carriage total
             If AddVendor(vendorName) Then
-                Me.m_carriagePurchaseTotal += m_lineItems(nLineNumber).ShippingCost
-                Me.m_carriageTaxPurchaseTotalFromLineSum += m_lineItems(nLineNumber).ShippingCost
                 'hence the count of these attributes
                 If m_lineItems(nLineNumber).TotalPrice >= 0 Then
                     m_positiveLines = True
@@ -1723,14 +1741,6 @@ Imports hit.CRM
                     m_numDontPrintLines += 1
                 End If
 
-
-                If m_lineItems(nLineNumber).NetPrice < 0 Then
-                    m_negativeLines = True
-                    m_numNegativeLines += 1
-                Else
-                    m_positiveLines = True
-                    m_numPositiveLines += 1
-                End If
 
                 ' Product values are multiplied by the QuantityGroupMultiplier the line reports
                 ' before they are added. For example, NetPrice 10 with a multiplier of 3 adds 30
@@ -1811,12 +1821,6 @@ Imports hit.CRM
         If AddLine() Then
             m_lineItems(nLineNumber) = New ChargeLineItem(ID, m_numLineItems, codeSales, shortNameSales, longNameSales, codePurchase, shortNamePurchase, longNamePurchase, unitCost, unitPrice, quantity, netCost, netPrice, lineAttribute, taxable, taxRate, vendorID, vendorName, shippingCost, categoryID, departmentID, costModifier, priceModifier, isSelected, spareText01, spareText02, spareText03, spareText04, spareText05, spareText06, spareText07, spareText08, spareText09, spareText10, spareDate01, spareDate02)
 
-            'add the lines total values to the purchase carriage total
-            'carriage calcs
-            Me.m_carriagePurchaseTotal += m_lineItems(nLineNumber).ShippingCost
-            Me.m_carriageTaxPurchaseTotalFromLineSum += m_lineItems(nLineNumber).ShippingCost
-
-
             'hence the count of these attributes
             If m_lineItems(nLineNumber).TotalPrice >= 0 Then
                 m_positiveLines = True
@@ -1834,15 +1838,6 @@ Imports hit.CRM
             If m_lineItems(nLineNumber).DontPrint Then
                 m_dontPrintLines = True
                 m_numDontPrintLines += 1
-            End If
-
-
-            If m_lineItems(nLineNumber).NetPrice < 0 Then
-                m_negativeLines = True
-                m_numNegativeLines += 1
-            Else
-                m_positiveLines = True
-                m_numPositiveLines += 1
             End If
 
             ' Charge values are added unscaled. ChargeLineItem is not given a group multiplier;
@@ -1983,10 +1978,6 @@ Imports hit.CRM
         If AddLine() Then
             m_lineItems(nLineNumber) = New DiscountLineItem(ID, m_numLineItems, codeSales, shortNameSales, longNameSales, codePurchase, shortNamePurchase, longNamePurchase, unitCost, unitPrice, quantity, netCost, netPrice, lineAttribute, taxable, taxRate, vendorID, vendorName, shippingCost, categoryID, departmentID, costModifier, priceModifier, isSelected, spareText01, spareText02, spareText03, spareText04, spareText05, spareText06, spareText07, spareText08, spareText09, spareText10, spareDate01, spareDate02)
 
-            'add the lines total values to the purchase carriage total
-            'carriage calcs
-            Me.m_carriagePurchaseTotal += m_lineItems(nLineNumber).ShippingCost
-            Me.m_carriageTaxPurchaseTotalFromLineSum += m_lineItems(nLineNumber).ShippingCost
             'hence the count of these attributes
             If m_lineItems(nLineNumber).TotalPrice >= 0 Then
                 m_positiveLines = True
@@ -2004,14 +1995,6 @@ Imports hit.CRM
             If m_lineItems(nLineNumber).DontPrint Then
                 m_dontPrintLines = True
                 m_numDontPrintLines += 1
-            End If
-
-            If m_lineItems(nLineNumber).NetPrice < 0 Then
-                m_negativeLines = True
-                m_numNegativeLines += 1
-            Else
-                m_positiveLines = True
-                m_numPositiveLines += 1
             End If
 
             m_netCost += m_lineItems(nLineNumber).NetCost
@@ -2240,7 +2223,7 @@ Imports hit.CRM
         For iRow = 0 To m_numLineItems - 1
             If Me.m_lineItems(iRow).LineType = hitLineType.ProductService Then
                 If m_lineItems(iRow).SalesNominalCode = "" Then
-                    m_strList = m_strList & sPre & m_lineItems(iRow).CodeSales & sSep & m_lineItems(iRow).ShortNameSales & sSuf
+                    m_strList = m_strList & sPre & m_lineItems(iRow).Code & sSep & m_lineItems(iRow).ShortNameSales & sSuf
                 End If
 
             End If
@@ -2260,7 +2243,7 @@ Imports hit.CRM
                 ' Empty codes and names are replaced by placeholders so each row keeps the same
                 ' shape. IIf evaluates both branches before choosing one. The number shown is the
                 ' LineNumber the line reports, not its array index.
-                m_strList += sPre & "Line " & m_lineItems(iRow).LineNumber & ": " & IIf(m_lineItems(iRow).CodeSales = "", "<No Code>", m_lineItems(iRow).CodeSales) & sSep & IIf(m_lineItems(iRow).ShortNameSales = "", "<No Description>", m_lineItems(iRow).ShortNameSales) & sSuf
+                m_strList += sPre & "Line " & m_lineItems(iRow).LineNumber & ": " & IIf(m_lineItems(iRow).Code = "", "<No Code>", m_lineItems(iRow).Code) & sSep & IIf(m_lineItems(iRow).ShortNameSales = "", "<No Description>", m_lineItems(iRow).ShortNameSales) & sSuf
             End If
         Next
 
@@ -2386,9 +2369,9 @@ Imports hit.CRM
 
         For iRow = Me.m_lineItems.GetLowerBound(0) To Me.m_lineItems.GetUpperBound(0)
             If Me.m_lineItems(iRow).IsSelected AndAlso Me.m_lineItems(iRow).LineType = hitLineType.ProductService Then
-                If HasNonStdChars(Me.m_lineItems(iRow).CodeSales) Then
+                If HasNonStdChars(Me.m_lineItems(iRow).Code) Then
 
-                    sReturn += sPre & Me.m_lineItems(iRow).CodeSales & sSuf
+                    sReturn += sPre & Me.m_lineItems(iRow).Code & sSuf
                     l = True
 
                 End If
@@ -2412,9 +2395,9 @@ Imports hit.CRM
 
             If Me.m_lineItems(iRow).IsSelected AndAlso Me.m_lineItems(iRow).LineType = hitLineType.ProductService Then
 
-                If Me.m_lineItems(iRow).CodeSales.Length > iLen Then
+                If Me.m_lineItems(iRow).Code.Length > iLen Then
 
-                    sReturn += sPre & Me.m_lineItems(iRow).CodeSales & sSuf
+                    sReturn += sPre & Me.m_lineItems(iRow).Code & sSuf
                     HasCodesLongerThan = True
 
                 End If
@@ -2426,7 +2409,7 @@ Imports hit.CRM
     End Function
 
     ''' <summary>
-    ''' The list names each offending line by its CodeSales rather than its short name. As with the
+    ''' The list names each offending line by its Code rather than its short name. As with the
     ''' code check, only selected product/service lines count and sReturn is appended to, not
     ''' cleared.
     ''' </summary>
@@ -2440,7 +2423,7 @@ Imports hit.CRM
 
                 If Me.m_lineItems(iRow).ShortNameSales.Length > iLen Then
 
-                    sReturn += sPre & Me.m_lineItems(iRow).CodeSales & sSuf
+                    sReturn += sPre & Me.m_lineItems(iRow).Code & sSuf
                     HasShortNamesLongerThan = True
 
                 End If
@@ -2521,7 +2504,7 @@ Imports hit.CRM
 
         Dim contactid As Integer = -1 ' nb None Contact Web Service Object Reference ID specified so will overwrite with doc contact
 
-        ' Replaces the whole Contact object, so an earlier reference from ContactShipAddress keeps
+        ' Replaces the whole Contact object, so an earlier reference from ContactDelAddress keeps
         ' the old contact.
         m_contactShipAddress = New Contact(fullName, title, firstName, lastName, companyID, companyCode, companyAccount, companyDivision, companyName, position, department, addressFromSage, address1, address2, address3, address4, address5, postcode, country, countryCode, email, email2, phone, phoneExt, phone2, phone2Ext, mobile, fax, faxExt, contactid)
 
@@ -2559,7 +2542,7 @@ Imports hit.CRM
 
         Dim contactid As Integer = -1 ' nb None Contact Web Service Object Reference ID specified so will overwrite with doc contact
 
-        ' Replaces the whole Contact object, so an earlier reference from ContactBillAddress keeps
+        ' Replaces the whole Contact object, so an earlier reference from ContactAddress keeps
         ' the old contact.
         m_contactBillAddress = New Contact(fullName, title, firstName, lastName, companyID, companyCode, companyAccount, companyDivision, companyName, position, department, addressFromSage, address1, address2, address3, address4, address5, postcode, country, countryCode, email, email2, phone, phoneExt, phone2, phone2Ext, mobile, fax, faxExt, contactid)
 

@@ -312,7 +312,7 @@ Public MustInherit Class LineItem
         End Get
     End Property
 
-    Public Property CodeSales() As String
+    Public Property Code() As String
         Get
             Return m_codeSales
         End Get
@@ -836,6 +836,21 @@ Public MustInherit Class LineItem
     End Property
 
     ''' <summary>
+    ''' The Sage MAS item's own cost, price and tax classes (read by LineItemGetDetails), used in
+    ''' place of the QuoteWerks values when a document is created with the alternate cost or price.
+    ''' </summary>
+    Public Property AlternateUnitCost As Single
+    Public Property AlternateUnitPrice As Single
+    Public Property AlternateSalesTaxCode As String = ""
+    Public Property AlternatePurchaseTaxCode As String = ""
+
+    ''' <summary>
+    ''' Product line and type for a Sage MAS item created from this line; empty takes the defaults.
+    ''' </summary>
+    Public Property ProductLine As String = ""
+    Public Property ProductType As String = ""
+
+    ''' <summary>
     ''' Returns the live array, not a copy, so element changes made by a caller alter this
     ''' line's overrides.
     ''' </summary>
@@ -932,7 +947,7 @@ Public MustInherit Class LineItem
     ''' and blank flag are kept, and True is still returned. The function never returns False:
     ''' it either returns True or throws.
     ''' </summary>
-    Public Function AddOverrideSales(ByRef sField As String, ByRef sValue As String, ByRef bBlank As Boolean) As Boolean
+    Public Function AddOverrideSales(ByRef sField As String, ByRef sValue As String, Optional ByRef bBlank As Boolean = False) As Boolean
         AddOverrideSales = False
         Try
             Dim numlp As Integer
@@ -977,7 +992,7 @@ Public MustInherit Class LineItem
     ''' <summary>
     ''' Same rules as AddOverrideSales, applied only to the purchase set.
     ''' </summary>
-    Public Function AddOverridePurchase(ByRef sField As String, ByRef sValue As String, ByRef bBlank As Boolean) As Boolean
+    Public Function AddOverridePurchase(ByRef sField As String, ByRef sValue As String, Optional ByRef bBlank As Boolean = False) As Boolean
         AddOverridePurchase = False
         Try
             Dim numlp As Integer
