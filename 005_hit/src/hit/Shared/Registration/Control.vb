@@ -43,6 +43,14 @@ Public Class Control
         m_strProductName = strProductCode
         m_blnLicMatchUsers = blnLicMatchUsers
     End Sub
+    ''' <summary>
+    ''' Builds the control through the parameterised constructor from the running QuoteWerks: its
+    ''' primary licence key, logged-in user, user count and installation path.
+    ''' </summary>
+    Public Shared Function FromQuoteWerks() As Control
+        Dim qw As New QWlicense
+        Return New Control("CIT", True, qw.getLicenseKey, qw.getLoggedUser, qw.getQWUserCount, qw.getInstallPath)
+    End Function
     '
     Public Function getRegistrationStatus() As Integer
         '

@@ -9,6 +9,22 @@ Namespace hit.Shared.Registration
         Private qwAppAPI As Object
         Private m_isRunning As Boolean
 
+        ''' <summary>
+        ''' Attaches to the running QuoteWerks application and to its installations (back-end API)
+        ''' and picks the last-used installation. IsRunning stays False when QuoteWerks can't be
+        ''' reached.
+        ''' </summary>
+        Public Sub New()
+            Try
+                qwAppAPI = CreateObject("QuoteWerks.Application")
+                qwBackEndAPI = CreateObject("QWBackEndAPI.Installations")
+                m_instanceIndex = getLastInstallIndex()
+                m_isRunning = True
+            Catch ex As Exception
+                m_isRunning = False
+            End Try
+        End Sub
+
         Public ReadOnly Property IsRunning As Boolean
             Get
                 Return m_isRunning
