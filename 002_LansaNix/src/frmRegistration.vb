@@ -2,7 +2,7 @@ Imports hit.Shared.Registration
 Imports hit.Shared.Response
 
 Public Class frmRegistration
-    Dim lic As License
+    Dim lic As QWlicense
 
     Dim um As New UserMessaging
 
@@ -17,7 +17,7 @@ Public Class frmRegistration
             ' gives "... v2.3.15". Running this a second time would find no placeholders left.
             Me.Text = String.Format(Me.Text, My.Application.Info.Version.Major, My.Application.Info.Version.Minor, My.Application.Info.Version.Build)
 
-            lic = New License
+            lic = New QWlicense
             ' The seed stays blank and the menu, reset and licence buttons stay disabled unless
             ' the licence reports it is running.
             If lic.IsRunning Then
@@ -131,8 +131,8 @@ Public Class frmRegistration
                         String.Compare(Strings.Left(str_line, 24), "Create product(s) in MAS", True) <> 0 And _
                         String.Compare(Strings.Left(str_line, 25), "Create customer(s) in MAS", True) <> 0 And _
                         String.Compare(Strings.Left(str_line, 23), "Create vendor(s) in MAS", True) <> 0 And _
-                        String.Compare(Strings.Left(str_line, 22), "TalsaTo Offline Help", True) <> 0 And _
-                        String.Compare(Strings.Left(str_line, 21), "TalsaTo Online Help", True) <> 0 _
+                        String.Compare(Strings.Left(str_line, 20), "TalsaTo Offline Help", True) <> 0 And _
+                        String.Compare(Strings.Left(str_line, 19), "TalsaTo Online Help", True) <> 0 _
                                 Then
                         ' Not empty and not a line added by CIT so add it to the menu array variable
                         ReDim Preserve str_menuArray(array_size)
@@ -240,10 +240,12 @@ Public Class frmRegistration
 
     Private Sub btnReset_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnReset.Click
         Try
+            ' The licence file sits in the QuoteWerks installation folder.
+            Dim licFile As New License(lic.getInstallPath)
             ' The copy is attempted only after the delete returns True. If either returns False,
             ' no message is shown.
-            If lic.deleteRegInfoFile = True Then
-                If lic.copyRegInfoFile = True Then
+            If licFile.deleteRegInfoFile = True Then
+                If licFile.copyRegInfoFile = True Then
                     Call um.InformationMessage(My.Application.Info.ProductName & " license details successfully reset!" & vbCrLf & vbCrLf & "Please now click the Get License Info button to refresh the license information from the TalsaTo License Server.")
                 End If
             End If
@@ -255,7 +257,7 @@ Public Class frmRegistration
 
     Private Sub btnUpdateLic_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnUpdateLic.Click
         Try
-            Dim reg As New hit.Shared.Registration.Control
+            Dim reg As hit.Shared.Registration.Control = hit.Shared.Registration.Control.FromQuoteWerks
 
             'First check for ctrl-shift-click so name and license key details can be copied to clipboard
             If My.Computer.Keyboard.CtrlKeyDown And My.Computer.Keyboard.ShiftKeyDown Then
