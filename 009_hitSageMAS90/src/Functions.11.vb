@@ -5,7 +5,7 @@ Partial Public Class Functions
     Inherits Connection
 #Region "Document Functions"
 
-    Public Function SOQuoteCreate(ByRef doc As Document, _
+    Public Function SOQuoteCreate(ByRef doc As hit.Document.Document, _
                                   Optional ByRef sDocNo As String = "", _
                                   Optional ByRef bChangeSign As Boolean = False, _
                                   Optional ByRef bStopExcludeLines As Boolean = False, _
@@ -156,7 +156,7 @@ Partial Public Class Functions
                 ' With zero line items, no item lines are added.
                 For nCtr = 0 To doc.NumLineItems - 1
                     Select Case doc.LineItems(nCtr).LineType
-                        Case hitLineType.StandardItem
+                        Case hitLineType.ProductService
                             'Standard item
                             bResult = True
                             ' A standard item is transferred only when every filter passes. The
@@ -232,7 +232,7 @@ Partial Public Class Functions
                                     If nError Then nError = oSalesOrder.oLines.nWrite()
                                 End If
                             End If
-                        Case hitLineType.TextItem
+                        Case hitLineType.Comment
                             'Text item
                             If bTransferComments Then
                                 oSalesOrder.oLines.nAddLine()
@@ -242,7 +242,7 @@ Partial Public Class Functions
                                 If nError Then nError = oSalesOrder.oLines.nSetValue("CommentText$", Left(doc.LineItems(nCtr).ShortNameSales, 2048))
                                 If nError Then nError = oSalesOrder.oLines.nWrite()
                             End If
-                        Case hitLineType.Charge
+                        Case hitLineType.PercentCharge
                             'Charge item
                             If Not doc.LineItems(nCtr).Taxable Or Not bUseSummaryCharge Then
                                 oSalesOrder.oLines.nAddLine()
@@ -262,7 +262,7 @@ Partial Public Class Functions
                                 End If
                                 If nError Then nError = oSalesOrder.oLines.nWrite()
                             End If
-                        Case hitLineType.Discount
+                        Case hitLineType.PercentDiscount
                             'Discount item
                             If Not doc.LineItems(nCtr).Taxable Or Not bUseSummaryDiscount Then
                                 oSalesOrder.oLines.nAddLine()

@@ -159,7 +159,7 @@ Partial Public Class Functions
             If iRet <> 0 Then
                 For i = 0 To doc.NumLineItems - 1
                     Select Case doc.LineItems(i).LineType
-                        Case hitLineType.Product
+                        Case hitLineType.ProductService
                             bInclude = True
                             ' A product line is kept only if it passes every filter. Each filter
                             ' only ever turns bInclude off.
@@ -255,7 +255,7 @@ Partial Public Class Functions
                                 If iRet <> 0 Then iRet = oID.oLines.nWrite()
                             End If
 
-                        Case hitLineType.Charge
+                        Case hitLineType.PercentCharge
                             'charge line - only allow if not using a summary tax amount (otherwise the TAX table will be out of balance) or if the line is not taxable
                             If Not doc.LineItems(i).Taxable Or Not bUseSummaryCharge Then
                                 'Charge
@@ -278,7 +278,7 @@ Partial Public Class Functions
                                 If iRet <> 0 Then iRet = oID.oLines.nWrite()
                             End If
 
-                        Case hitLineType.Discount
+                        Case hitLineType.PercentDiscount
                             'Discount
                             If Not doc.LineItems(i).Taxable Or Not bUseSummaryDiscount Then
                                 oID.oLines.nAddLine()
@@ -371,5 +371,18 @@ Partial Public Class Functions
 
     End Function
 
+    Private m_lastErrorNum As Integer = 0
+    Private m_lastErrorMsg As String = ""
+    Private m_lastErrorMethod As String = ""
+
+    ''' <summary>
+    ''' Sets the last-error record (number, message and the method it belongs to); a create
+    ''' function calls it with 0 and "" to clear the record when it starts.
+    ''' </summary>
+    Private Sub SetLastError(ByVal nNum As Integer, ByVal sMsg As String, ByVal sMethod As String)
+        m_lastErrorNum = nNum
+        m_lastErrorMsg = sMsg
+        m_lastErrorMethod = sMethod
+    End Sub
 
 End Class

@@ -185,7 +185,7 @@ Partial Public Class Functions
 
 					Select Case doc.LineItems(i).LineType
 
-						Case hitLineType.hitNormalLine
+						Case hitLineType.ProductService
 							bWriteLine = True
 
 							' A line is dropped if any filter applies. The zero-price test
@@ -277,7 +277,7 @@ Partial Public Class Functions
 								End If
 							End If
 
-						Case hitLineType.hitComment
+						Case hitLineType.Comment
 							If bTransferComments Then
 								oBus.oLines.nAddLine()
 								' Comment lines use item code "/C" and carry only
@@ -287,7 +287,7 @@ Partial Public Class Functions
 								If lRetCode Then lRetCode = oBus.oLines.nWrite()
 							End If
 
-						Case hitLineType.hitSummaryCharge
+						Case hitLineType.PercentCharge
 							' Non-taxable charges are always written as lines. Taxable ones
 							' are written only when summary charges are off. Otherwise they
 							' reach the header through NetChargeT below.
@@ -308,7 +308,7 @@ Partial Public Class Functions
 								If lRetCode Then lRetCode = oBus.oLines.nWrite()
 							End If
 
-						Case hitLineType.hitSummaryDiscount
+						Case hitLineType.PercentDiscount
 							' Same rule as charges, using bUseSummaryDiscount and
 							' NetDiscountT.
 							If Not doc.LineItems(i).Taxable Or Not bUseSummaryDiscount Then

@@ -131,7 +131,7 @@ Partial Public Class Functions
                 ' The loop stops at the first failed call (see the Exit For below).
                 For i = 0 To doc.NumLineItems - 1
                     Select Case doc.LineItems(i).LineType
-                        Case hitLineType.Product
+                        Case hitLineType.ProductService
                             bLineTransfer = True
                             ' A product line is sent unless a rule rejects it. Each rule is
                             ' skipped when its flag allows the case.
@@ -218,7 +218,7 @@ Partial Public Class Functions
                                 If iAPI Then iAPI = objARCreditMemoBus.oLines.nSetValue("CommentText$", Left(doc.LineItems(i).ShortNameSales, 2048))
                                 If iAPI Then iAPI = objARCreditMemoBus.oLines.nWrite()
                             End If
-                        Case hitLineType.Charge
+                        Case hitLineType.PercentCharge
                             ' Non-taxable charges always become lines. Taxable ones become lines
                             ' only when summary charges are off.
                             If (Not doc.LineItems(i).Taxable) Or (Not bUseSummaryCharge) Then
@@ -240,7 +240,7 @@ Partial Public Class Functions
                                     iAPI = objARCreditMemoBus.oLines.nWrite()
                                 End If
                             End If
-                        Case hitLineType.Discount
+                        Case hitLineType.PercentDiscount
                             ' Same rule as for charges: taxable discounts become lines only when
                             ' summary discounts are off.
                             If (Not doc.LineItems(i).Taxable) Or (Not bUseSummaryDiscount) Then

@@ -194,7 +194,7 @@ Partial Public Class Functions
                 For nLine = 0 To doc.NumLineItems - 1
                     bOutput = False
                     Select Case doc.LineItems(nLine).LineType
-                        Case Document.hitLineType.Product
+                        Case Document.hitLineType.ProductService
                             ' A product line is sent unless one of the filters below drops it.
                             ' Each filter only removes a line and never adds one back.
                             bOutput = True
@@ -326,7 +326,7 @@ Partial Public Class Functions
                                 End If
                             End If
 
-                        Case Document.hitLineType.Charge
+                        Case Document.hitLineType.PercentCharge
                             ' Charge lines are never filtered. They carry a sales account and
                             ' a single extension amount instead of quantity, cost and price.
                             nRet = oAR_Ic_Transaction_Entry_bus.oLines.nAddLine()
@@ -363,7 +363,7 @@ Partial Public Class Functions
                             End If
                         ' Distribution comment lines are built exactly like charge lines,
                         ' including the account, tax class and extension amount.
-                        Case Document.hitLineType.DistributionComment
+                        Case Document.hitLineType.PercentDiscount
                             nRet = oAR_Ic_Transaction_Entry_bus.oLines.nAddLine()
                             If (nRet = 0) Then
                                 nRet = oAR_Ic_Transaction_Entry_bus.oLines.nSetValue("ItemCode$", doc.LineItems(nLine).Code)

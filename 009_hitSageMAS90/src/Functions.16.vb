@@ -147,7 +147,7 @@ Partial Public Class Functions
                 '   *** Cycle through the LineItems arrays in the passed doc object
                 For nCtr = 0 To doc.NumLineItems - 1
                     Select Case doc.LineItems(nCtr).LineType
-                        Case hit.Document.hitLineType.ItemPriority6
+                        Case hit.Document.hitLineType.ProductService
                             bTransferLine = True
                             ' Regular items pass through these filters in turn, and any single
                             ' rule can drop the line. The zero-price test uses NetPrice, or
@@ -238,7 +238,7 @@ Partial Public Class Functions
                         ' Memo lines bypass the exclude, don't-print and zero filters. They carry
                         ' an amount through ExtensionAmt, not through quantity and price, and
                         ' bChangeSign negates it.
-                        Case hit.Document.hitLineType.SageMASCommentFreeMemo
+                        Case hit.Document.hitLineType.PercentCharge
 
                             ' Place Sage Internal Memo text in the Comment Text field.
                             oAR.oLines.nAddLine()
@@ -261,7 +261,7 @@ Partial Public Class Functions
 
                         ' This case matches the memo case field for field. A change to one will
                         ' usually need the same change in the other.
-                        Case hit.Document.hitLineType.SageMASComment
+                        Case hit.Document.hitLineType.PercentDiscount
 
                             oAR.oLines.nAddLine()
                             If nRet Then nRet = oAR.oLines.nSetValue("ItemCode$", doc.LineItems(nCtr).Code)

@@ -62,7 +62,7 @@ Partial Public Class Functions
             ' The first item line for sVendor supplies the header division, account and
             ' supplier address. lLineToUse stays -1 when none matches.
             For lLine = 0 To doc.NumLineItems - 1
-                If doc.LineItems(lLine).LineType = Document.hitLineType.hitLineItem Then
+                If doc.LineItems(lLine).LineType = Document.hitLineType.ProductService Then
                     ' test this line against criteria to check if we should transfer it
                     If doc.LineItems(lLine).VendorName = sVendor Then
                         lLineToUse = lLine
@@ -257,7 +257,7 @@ Partial Public Class Functions
             If lRtnStatus Then
                 For lLine = 0 To doc.NumLineItems - 1
                     Select Case doc.LineItems(lLine).LineType
-                        Case Document.hitLineType.hitLineItem
+                        Case Document.hitLineType.ProductService
                             ' test this line against criteria to check if we should transfer it
                             bvAnyLinesToTransfer = True
                             If doc.LineItems(lLine).Exclude And bStopExcludeLines Then
@@ -387,7 +387,7 @@ Partial Public Class Functions
                             End If
                         ' Note lines are not checked against sVendor, so every note on the
                         ' document becomes a "/C" comment line when bTransferComments is set.
-                        Case Document.hitLineType.hitNote
+                        Case Document.hitLineType.Comment
                             If bTransferComments Then
                                 objPurchaseOrder.oLines().nAddLine()
 

@@ -65,7 +65,7 @@ Partial Public Class Functions
                     doc.LineItems(i).TaxRate = 0
                 End If
 
-                If doc.LineItems(i).LineType = hitLineType.Product Then
+                If doc.LineItems(i).LineType = hitLineType.ProductService Then
 
                     If doc.LineItems(i).Code = "" Then
 
@@ -180,7 +180,7 @@ Partial Public Class Functions
 
                     End If
 
-                ElseIf doc.LineItems(i).LineType = hitLineType.Discount Or doc.LineItems(i).LineType = hitLineType.Other Then
+                ElseIf doc.LineItems(i).LineType = hitLineType.PercentDiscount Or doc.LineItems(i).LineType = hitLineType.PercentCharge Then
 
                     ' Unlike product lines, the upper-cased code is written back to the document
                     ' line.
