@@ -114,8 +114,8 @@ Partial Public Class Functions
             If (iAPI <> 0) And (Not String.IsNullOrEmpty(doc.SoldByDivision)) Then iAPI = objARCreditMemoBus.nSetValue("SalespersonDivisionNo$", doc.SoldByDivision)
             If (iAPI <> 0) And (Not String.IsNullOrEmpty(doc.SoldByCode)) Then iAPI = objARCreditMemoBus.nSetValue("SalespersonNo$", doc.SoldByCode)
 
-            'The document's tax schedule is always transferred, even when blank, so that a non-taxable document does not go out as taxable
-            If iAPI Then iAPI = objARCreditMemoBus.nSetValue("TaxSchedule$", doc.DocTaxScheduleCode)
+            'The tax schedule is always transferred, even when blank, so that a non-taxable document does not go out as taxable
+            If iAPI Then iAPI = objARCreditMemoBus.nSetValue("TaxSchedule$", sTaxClass)
             If (iAPI <> 0) And (Not String.IsNullOrEmpty(doc.DueDate)) Then iAPI = objARCreditMemoBus.nSetValue("InvoiceDueDate$", m_ss.sGetFormattedDate(CStr(doc.DueDate)))
 
             ' Added before the item loop so it becomes the first line. The result of nAddLine is

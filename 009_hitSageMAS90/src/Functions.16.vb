@@ -235,7 +235,7 @@ Partial Public Class Functions
                                 If nRet Then nRet = oAR.oLines.nWrite()
                             End If
 
-                        ' Memo lines bypass the exclude, don't-print and zero filters. They carry
+                        ' Charge lines bypass the exclude, don't-print and zero filters. They carry
                         ' an amount through ExtensionAmt, not through quantity and price, and
                         ' bChangeSign negates it.
                         Case hit.Document.hitLineType.PercentCharge
@@ -259,7 +259,7 @@ Partial Public Class Functions
 
                             If nRet Then nRet = oAR.oLines.nWrite()
 
-                        ' This case matches the memo case field for field. A change to one will
+                        ' This case matches the charge case field for field. A change to one will
                         ' usually need the same change in the other.
                         Case hit.Document.hitLineType.PercentDiscount
 

@@ -34,8 +34,8 @@ Partial Public Class Functions
             iProductLines = -1
             iCount = 0
             ' The module name has its slashes removed to form the field name, e.g. "S/O" gives
-            ' "UseInSO".
-            sUseIn = "UseIn" & Replace(sSalesModule, "/", "")
+            ' "UseInSO$".
+            sUseIn = "UseIn" & Replace(sSalesModule, "/", "") & "$"
             sUseInPO = ""
             bDefCodeFound = False
 
@@ -107,7 +107,7 @@ Partial Public Class Functions
                         End If
                         If iProductLines <> 0 Then bCheckPO = sUseInPO = "Y"
 
-                        iProductLines = objItem.nGetValue("UseInPO", sUseInPO)
+                        iProductLines = objItem.nGetValue("UseInPO$", sUseInPO)
                         If iProductLines <> 0 Then
                             bPurchasable = sUseInPO = "Y"
                         End If
@@ -203,7 +203,7 @@ Partial Public Class Functions
                     End If
                     If iProductLines <> 0 Then bCheckPO = sUseInPO = "Y"
 
-                    iProductLines = objItem.nGetValue("UseInPO", sUseInPO)
+                    iProductLines = objItem.nGetValue("UseInPO$", sUseInPO)
 
                     If iProductLines <> 0 Then
                         bPurchasable = sUseInPO = "Y"
