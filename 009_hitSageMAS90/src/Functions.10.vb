@@ -6,14 +6,14 @@ Partial Public Class Functions
     ''' Returns the next sales order number from the S/O module, or -1 when any step returns zero or
     ''' throws.
     ''' </summary>
-    Public Function SOSalesOrderGetNextNo() As Integer
+    Public Function SOSalesOrderGetNextNo() As String
 
         Dim SOSalesOrder As Object
         ' Set only after NewObject returns, so the catch and Finally touch the object only if it
         ' was created.
         Dim CleanupSOSalesOrder As Boolean = False
         ' Stays -1 unless every step succeeds, so callers can test for -1 as failure.
-        Dim result As Integer = -1
+        Dim result As String = "-1"
 
         Try
             Dim status As Integer
@@ -41,8 +41,8 @@ Partial Public Class Functions
 
                 If (status) Then status = SOSalesOrder.nGetNextSalesOrderNo(nextno)
 
-                ' The number comes back as a string and is converted to Integer here. A
-                ' non-numeric value throws, is reported below, and leaves the result at -1.
+                ' The number is kept as the string MAS gives, leading zeros included, since it
+                ' becomes the document key.
                 If (status) Then result = nextno
 
             Catch e
@@ -74,10 +74,10 @@ Partial Public Class Functions
     ''' <summary>
     ''' Same steps as the sales order lookup, for the S/O invoice object.
     ''' </summary>
-    Public Function SOInvoiceGetNextNo() As Integer
+    Public Function SOInvoiceGetNextNo() As String
         Dim SOInvoice As Object
         Dim CleanupSOInvoice As Boolean = False
-        Dim result As Integer = -1
+        Dim result As String = "-1"
 
         Try
 
@@ -128,9 +128,9 @@ Partial Public Class Functions
     ''' <summary>
     ''' Same steps under the A/R module, for the receivables invoice object.
     ''' </summary>
-    Public Function ARInvoiceGetNextNo() As Integer
+    Public Function ARInvoiceGetNextNo() As String
         Dim ARInvoice As Object
-        Dim result As Integer = -1
+        Dim result As String = "-1"
         Dim cleanupInvoice As Boolean = False
 
         Try

@@ -95,7 +95,7 @@ Partial Public Class Functions
         ' This lookup matches the customer number in any division. The division, if given, is
         ' checked afterwards.
         bReturn = ARCustomerGetAccounts(adKeys, adNames, "CustomerNo$", sAcc)
-        If iDivLen > 0 Then
+        If bReturn And iDivLen > 0 Then
           bReturn = False
           For i As Integer = adKeys.GetLowerBound(0) To adKeys.GetUpperBound(0)
             ' The division is matched case-insensitively against the leading characters of each
@@ -147,7 +147,7 @@ Partial Public Class Functions
     Try
 
       If String.IsNullOrEmpty(sAcc) = False Then
-        bReturn = APVendorGetAccounts(adKeys, adNames, "VendorNo$", sAcc)
+        bReturn = APVendorGetAccounts(adKeys, adNames, "VendorNo$", APVendorFormatAccountNo(sAcc))
       End If
     Catch ex As Exception
       ErrorHandler("Fatal Error checking A/P Vendor account.", ex)
