@@ -156,14 +156,15 @@ Public Class SageTests
     End Sub
 
     <Fact>
-    Public Sub ARCreditCreateWritesTheCreditMemoInTheGivenBatch()
+    Public Sub ARCreditCreateWritesTheCreditMemoUnderTheGivenNumber()
         Dim f As Functions = Sage()
         f.Connect()
         Dim doc As Document = Quote(f, "A/R")
+        doc.SageSalesDocNo = doc.Code
         Assert.True(f.ARCreditCreate(doc, doc.SageSalesDocNo, "00001", bChangeSign:=True))
-        Dim h As Dictionary(Of String, String) = Rows(f, "AR_Invoice", "InvoiceNo$", "0000303").Single()
+        Dim h As Dictionary(Of String, String) = Rows(f, "AR_Invoice", "InvoiceNo$", "1200").Single()
         Assert.Equal({"CM", "00001"}, {h("InvoiceType$"), h("BatchNo$")})
-        Assert.Equal({"-25", "-15"}, Rows(f, "AR_InvoiceDetail", "InvoiceNo$", "0000303").Select(Function(r) If(r("ItemCode$") = "/FREIGHT", r("ExtensionAmt"), r("Price"))).Take(2))
+        Assert.Equal({"-25", "-15"}, Rows(f, "AR_InvoiceDetail", "InvoiceNo$", "1200").Select(Function(r) If(r("ItemCode$") = "/FREIGHT", r("ExtensionAmt"), r("Price"))).Take(2))
     End Sub
 
     <Fact>

@@ -90,15 +90,14 @@ Partial Public Class Functions
                 End If
             End If
 
-            ' With no number supplied, the next invoice number is stored on doc without a suffix,
-            ' and "CM" is added only for the key. For example, "0001234" is stored and "0001234CM"
-            ' is used. Because sDocNo is ByRef, the caller gets the suffixed value. A number
-            ' passed in is used as given, with no suffix.
+            ' With no number supplied, the next invoice number is stored on doc without a suffix.
+            ' "CM" is added for the key, as A/R invoices add "IN": "0001234" gives "0001234CM".
+            ' Because sDocNo is ByRef, the caller gets the suffixed value.
             If nRet And String.IsNullOrEmpty(sDocNo) Then
                 nRet = oAR.nGetNextInvoiceNo(sDocNo)
                 doc.SageSalesDocNo = sDocNo
-                sDocNo &= "CM"
             End If
+            sDocNo &= "CM"
             ' The key must be set before any header field is written.
             If nRet Then nRet = oAR.nSetKey(sDocNo)
 
