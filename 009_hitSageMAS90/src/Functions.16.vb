@@ -90,15 +90,14 @@ Partial Public Class Functions
                 End If
             End If
 
-            ' With no number supplied, the next invoice number is stored on doc without a suffix,
-            ' and "CM" is added only for the key. For example, "0001234" is stored and "0001234CM"
-            ' is used. Because sDocNo is ByRef, the caller gets the suffixed value. A number
-            ' passed in is used as given, with no suffix.
+            ' With no number supplied, the next invoice number is stored on doc without a suffix.
+            ' "CM" is added for the key, as A/R invoices add "IN": "0001234" gives "0001234CM".
+            ' Because sDocNo is ByRef, the caller gets the suffixed value.
             If nRet And String.IsNullOrEmpty(sDocNo) Then
                 nRet = oAR.nGetNextInvoiceNo(sDocNo)
                 doc.SageSalesDocNo = sDocNo
-                sDocNo &= "CM"
             End If
+            sDocNo &= "CM"
             ' The key must be set before any header field is written.
             If nRet Then nRet = oAR.nSetKey(sDocNo)
 
@@ -147,7 +146,7 @@ Partial Public Class Functions
                 '   *** Cycle through the LineItems arrays in the passed doc object
                 For nCtr = 0 To doc.NumLineItems - 1
                     Select Case doc.LineItems(nCtr).LineType
-                        Case hit.Document.hitLineType.ItemPriority6
+                        Case hit.Document.hitLineType.ProductService
                             bTransferLine = True
                             ' Regular items pass through these filters in turn, and any single
                             ' rule can drop the line. The zero-price test uses NetPrice, or
@@ -235,10 +234,10 @@ Partial Public Class Functions
                                 If nRet Then nRet = oAR.oLines.nWrite()
                             End If
 
-                        ' Memo lines bypass the exclude, don't-print and zero filters. They carry
+                        ' Charge lines bypass the exclude, don't-print and zero filters. They carry
                         ' an amount through ExtensionAmt, not through quantity and price, and
                         ' bChangeSign negates it.
-                        Case hit.Document.hitLineType.SageMASCommentFreeMemo
+                        Case hit.Document.hitLineType.PercentCharge
 
                             ' Place Sage Internal Memo text in the Comment Text field.
                             oAR.oLines.nAddLine()
@@ -259,9 +258,9 @@ Partial Public Class Functions
 
                             If nRet Then nRet = oAR.oLines.nWrite()
 
-                        ' This case matches the memo case field for field. A change to one will
+                        ' This case matches the charge case field for field. A change to one will
                         ' usually need the same change in the other.
-                        Case hit.Document.hitLineType.SageMASComment
+                        Case hit.Document.hitLineType.PercentDiscount
 
                             oAR.oLines.nAddLine()
                             If nRet Then nRet = oAR.oLines.nSetValue("ItemCode$", doc.LineItems(nCtr).Code)
