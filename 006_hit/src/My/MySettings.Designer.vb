@@ -1254,5 +1254,30 @@ Namespace My
                 Return CType(Me("QWVEField_ID"),String)
             End Get
         End Property
+        
+        <Global.System.Configuration.ApplicationScopedSettingAttribute(),  _
+         Global.System.Diagnostics.DebuggerNonUserCodeAttribute(),  _
+         Global.System.Configuration.DefaultSettingValueAttribute("10")>  _
+        Public ReadOnly Property DocumentMaxOpenAllowed() As Integer
+            Get
+                Return CType(Me("DocumentMaxOpenAllowed"),Integer)
+            End Get
+        End Property
     End Class
+End Namespace
+
+Namespace My
+    
+    <Global.Microsoft.VisualBasic.HideModuleNameAttribute(),  _
+     Global.System.Diagnostics.DebuggerNonUserCodeAttribute(),  _
+     Global.System.Runtime.CompilerServices.CompilerGeneratedAttribute()>  _
+    Friend Module MySettingsProperty
+        
+        <Global.System.ComponentModel.Design.HelpKeywordAttribute("My.Settings")>  _
+        Friend ReadOnly Property Settings() As Global.hit.My.MySettings
+            Get
+                Return Global.hit.My.MySettings.Default
+            End Get
+        End Property
+    End Module
 End Namespace

@@ -26,6 +26,18 @@ Public Class Application
     Public Property QWVersionMajor45 As Single
     Public Property QWVersionMajor40 As Single
 
+    ''' <summary>
+    ''' Attaches to the running QuoteWerks; where no running instance can be attached to, gets the
+    ''' application object that its ProgId creates.
+    ''' </summary>
+    Public Sub New()
+        Try
+            m_qwapp = GetObject(, "QuoteWerks.Application")
+        Catch ex As Exception
+            m_qwapp = CreateObject("QuoteWerks.Application")
+        End Try
+    End Sub
+
     Public Sub Dispose()
         ' Only drops this reference. The running application is not closed.
         m_qwapp = Nothing
@@ -571,10 +583,10 @@ Public Class Application
         GetContactInfo(doc.ContactSoldAddress, strSoldTo)
 
         ' Ship Details
-        GetContactInfo(doc.ContactShipAddress, strShipTo)
+        GetContactInfo(doc.ContactDelAddress, strShipTo)
 
         ' Bill To Details
-        GetContactInfo(doc.ContactBillAddress, strBillTo)
+        GetContactInfo(doc.ContactAddress, strBillTo)
 
         ' PO Ship Details
         If Not String.IsNullOrEmpty(strPOShipTo) Then

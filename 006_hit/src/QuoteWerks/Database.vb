@@ -932,6 +932,8 @@ Public Class Database
             Dim dr As OleDbDataReader = cmd.ExecuteReader
             If dr.HasRows Then
                 Do While dr.Read
+                    bFound = True
+                    Exit Do
                 Loop
                 If bFound Then
                     str = dr.GetValue(1)
@@ -991,6 +993,8 @@ Public Class Database
             Dim dr As OleDbDataReader = cmd.ExecuteReader
             If dr.HasRows Then
                 Do While dr.Read
+                    bFound = True
+                    Exit Do
                 Loop
                 If bFound Then
                     c = New contact(dr)
