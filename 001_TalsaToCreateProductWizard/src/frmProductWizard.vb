@@ -442,6 +442,38 @@ Public Class frmProductWizard
     Private Function Initialise() As Boolean
         Dim bRegistered As Boolean
         Dim reg As hit.Shared.Registration.Control
+
+        Try
+
+            bRegistered = False
+
+            'Test the registration status
+            reg = hit.Shared.Registration.Control.FromQuoteWerks()
+            ' Only a status below 10 counts as registered. bRegistered is then reused as the
+            ' overall success flag.
+            If reg.getRegistrationStatus < 10 Then
+                bRegistered = True
+            End If
+            If bRegistered Then
+                bRegistered = InitialiseRegistered()
+            End If
+
+            'return status
+            Initialise = bRegistered
+
+        Catch ex As Exception
+            ' Initialise keeps its default False here, so the form closes without a prompt.
+            um.FatalErrorMessage("Logon to Sage MAS failed or an error occured while collating the Sage MAS information. Please check the Sage MAS Logon settings using the TalsaTo Configuration utility and try again." & vbCrLf & vbCrLf & ex.Message)
+        End Try
+
+    End Function
+
+    ''' <summary>
+    ''' What Initialise does once the licence check has passed: configuration, Sage logon and the
+    ''' pick lists. Its errors reach Initialise's handler.
+    ''' </summary>
+    Private Function InitialiseRegistered() As Boolean
+        Dim bRegistered As Boolean
         Dim [function] As hit.Shared.General.Functions
         Dim arrKeys() As String
         Dim arrValue() As String
@@ -457,16 +489,9 @@ Public Class frmProductWizard
 
         Try
 
-            bRegistered = False
+            bRegistered = True
             hasConnected = False
 
-            'Test the registration status
-            reg = New hit.Shared.Registration.Control
-            ' Only a status below 10 counts as registered. bRegistered is then reused as the
-            ' overall success flag.
-            If reg.getRegistrationStatus < 10 Then
-                bRegistered = True
-            End If
             'Set up the configuration file class(es) required by this module
             If bRegistered Then
                 ' An empty setting falls back to cit_main.xml in the application folder;
@@ -658,11 +683,8 @@ Public Class frmProductWizard
             txtDescription.MaxLength = sageFunc.LenIMProductDescription
 
             'return status
-            Initialise = bRegistered
+            InitialiseRegistered = bRegistered
 
-        Catch ex As Exception
-            ' Initialise keeps its default False here, so the form closes without a prompt.
-            um.FatalErrorMessage("Logon to Sage MAS failed or an error occured while collating the Sage MAS information. Please check the Sage MAS Logon settings using the TalsaTo Configuration utility and try again." & vbCrLf & vbCrLf & ex.Message)
         Finally
             If hasConnected Then
                 ' Runs on success, on failure and after an exception.
@@ -729,10 +751,10 @@ Public Class frmProductWizard
                                       [function].ConcatValueLeft(cboStandardUoM.Text, pcArrayKeyNameSep), _
                                        [function].ConcatValueLeft(cboProductLine.Text, pcArrayKeyNameSep), _
                                    Microsoft.VisualBasic.Strings.Left(cboProductType.Text, sageFunc.LenIMProductTypeCode), _
-                                   txtStandardCost.Text, _
-                                   txtStandardPrice.Text, _
-                                   txtRetailPrice.Text, _
-                                   txtVolume.Text, _
+                                   If(txtStandardCost.Text = "", "0", txtStandardCost.Text), _
+                                   If(txtStandardPrice.Text = "", "0", txtStandardPrice.Text), _
+                                   If(txtRetailPrice.Text = "", "0", txtRetailPrice.Text), _
+                                   If(txtVolume.Text = "", "0", txtVolume.Text), _
                                    [function].ConcatValueLeft(cboSalesTaxClass.Text, pcArrayKeyNameSep), _
                                    [function].ConcatValueLeft(cboPurchaseTaxClass.Text, pcArrayKeyNameSep), _
                                    cboValuation.SelectedIndex + 1, _
