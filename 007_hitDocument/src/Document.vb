@@ -73,6 +73,20 @@ Imports hit.CRM
         m_carriagePurchaseTotal = carriagePurchaseTotal
 
     End Sub
+
+    ''' <summary>
+    ''' Loads the active QuoteWerks document through QWApp's LoadDocument (a
+    ''' hit.QuoteWerks.Application, reached late-bound as hit.dll references this library) and
+    ''' takes over the Document it builds. No charge filter and no country variants are passed. A
+    ''' date that won't parse ends in its ApplicationException.
+    ''' </summary>
+    Public Sub New(ByVal QWApp As Object, ByVal confMain As hit.Shared.Config.Settings, ByVal confDoc As hit.Shared.Config.Settings, ByVal frm As frmProgress)
+        Dim doc As Document = Nothing
+        QWApp.LoadDocument(doc, New String() {}, "False", confMain, "", "")
+        For Each f As System.Reflection.FieldInfo In GetType(Document).GetFields(System.Reflection.BindingFlags.Instance Or System.Reflection.BindingFlags.NonPublic)
+            f.SetValue(Me, f.GetValue(doc))
+        Next
+    End Sub
 #End Region
 
 #Region "Properties"
