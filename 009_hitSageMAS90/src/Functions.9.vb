@@ -34,8 +34,8 @@ Partial Public Class Functions
             iProductLines = -1
             iCount = 0
             ' The module name has its slashes removed to form the field name, e.g. "S/O" gives
-            ' "UseInSO".
-            sUseIn = "UseIn" & Replace(sSalesModule, "/", "")
+            ' "UseInSO$".
+            sUseIn = "UseIn" & Replace(sSalesModule, "/", "") & "$"
             sUseInPO = ""
             bDefCodeFound = False
 
@@ -65,7 +65,7 @@ Partial Public Class Functions
                     doc.LineItems(i).TaxRate = 0
                 End If
 
-                If doc.LineItems(i).LineType = hitLineType.Product Then
+                If doc.LineItems(i).LineType = hitLineType.ProductService Then
 
                     If doc.LineItems(i).Code = "" Then
 
@@ -107,7 +107,7 @@ Partial Public Class Functions
                         End If
                         If iProductLines <> 0 Then bCheckPO = sUseInPO = "Y"
 
-                        iProductLines = objItem.nGetValue("UseInPO", sUseInPO)
+                        iProductLines = objItem.nGetValue("UseInPO$", sUseInPO)
                         If iProductLines <> 0 Then
                             bPurchasable = sUseInPO = "Y"
                         End If
@@ -180,7 +180,7 @@ Partial Public Class Functions
 
                     End If
 
-                ElseIf doc.LineItems(i).LineType = hitLineType.Discount Or doc.LineItems(i).LineType = hitLineType.Other Then
+                ElseIf doc.LineItems(i).LineType = hitLineType.PercentDiscount Or doc.LineItems(i).LineType = hitLineType.PercentCharge Then
 
                     ' Unlike product lines, the upper-cased code is written back to the document
                     ' line.
@@ -203,7 +203,7 @@ Partial Public Class Functions
                     End If
                     If iProductLines <> 0 Then bCheckPO = sUseInPO = "Y"
 
-                    iProductLines = objItem.nGetValue("UseInPO", sUseInPO)
+                    iProductLines = objItem.nGetValue("UseInPO$", sUseInPO)
 
                     If iProductLines <> 0 Then
                         bPurchasable = sUseInPO = "Y"
