@@ -27,6 +27,40 @@ Public Class frmCustomerWizard
         Dim bReturn As Boolean = False
         Dim bContinue As Boolean = False
 
+        Try
+            ' Initialisation - Load and Check TalsaTo Configuration
+            Dim RegControl As hit.Shared.Registration.Control
+            bContinue = False
+            RegControl = hit.Shared.Registration.Control.FromQuoteWerks()
+            ' must be Suite or CustWiz Only
+            If RegControl.getRegistrationStatus() < 10 Then
+                ' A status of 10 or more leaves bContinue false, so Initialise returns False and
+                ' the Load handler reports the failure.
+                bContinue = True
+            End If
+
+            If bContinue Then
+                bReturn = InitialiseRegistered()
+            End If
+
+        Catch ex As Exception
+            um.FatalErrorMessage("Logon to Sage MAS failed or an error occured while collating" _
+                    & " the Sage MAS information. Please check the Sage MAS Logon settings using" _
+                    & " the TalsaTo Configuration utility and try again." & ControlChars.CrLf _
+                    & ControlChars.CrLf & ex.Message)
+        End Try
+
+        Return bReturn
+    End Function
+
+    ''' <summary>
+    ''' What Initialise does once the registration check has passed: configuration, Sage logon and
+    ''' the pick lists. Its errors reach Initialise's Catch.
+    ''' </summary>
+    Private Function InitialiseRegistered() As Boolean
+        Dim bReturn As Boolean = False
+        Dim bContinue As Boolean = True
+
         Dim aryARDivisionCode() As String
         Dim aryARDivisionName() As String
 
@@ -36,17 +70,6 @@ Public Class frmCustomerWizard
         Dim bSageConnected As Boolean = False
 
         Try
-            ' Initialisation - Load and Check TalsaTo Configuration
-            Dim RegControl As hit.Shared.Registration.Control
-            bContinue = False
-            RegControl = New hit.Shared.Registration.Control
-            ' must be Suite or CustWiz Only
-            If RegControl.getRegistrationStatus() < 10 Then
-                ' A status of 10 or more leaves bContinue false, so Initialise returns False and
-                ' the Load handler reports the failure.
-                bContinue = True
-            End If
-
             If bContinue Then
                 ' An empty setting falls back to cit_main.xml, or cit_doc.xml below, in the
                 ' executable's folder.
@@ -153,11 +176,6 @@ Public Class frmCustomerWizard
 
             bReturn = bContinue
 
-        Catch ex As Exception
-            um.FatalErrorMessage("Logon to Sage MAS failed or an error occured while collating" _
-                    & " the Sage MAS information. Please check the Sage MAS Logon settings using" _
-                    & " the TalsaTo Configuration utility and try again." & ControlChars.CrLf _
-                    & ControlChars.CrLf & ex.Message)
         Finally
             If bSageConnected Then
                 sageMAS.Disconnect()
@@ -316,9 +334,8 @@ Public Class frmCustomerWizard
                     txtAddress3.Text = ctNew.Address3
                     ' Address4 is taken as the city and Address5 as the state.
                     txtCity.Text = ctNew.Address4
-                    ' cboState is a drop-down list, so this selects an item only when the text
-                    ' matches one.
-                    cboState.Text = ctNew.Address5
+                    ' cboState is a drop-down list of "code - name" items: select the state's.
+                    cboState.SelectedIndex = cboState.FindString(ctNew.Address5 & pcArrayKeyNameSep)
                     txtZipcode.Text = ctNew.Postcode
 
                     ' Set Country.

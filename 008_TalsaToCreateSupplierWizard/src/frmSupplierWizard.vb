@@ -31,20 +31,40 @@ Public Class frmSupplierWizard
 
         Initialise = False
 
-        Dim bSageConnected As Boolean = False
-        Dim sageConnection As hit.SageMAS90.Functions = Nothing
-
         Try
 
             'Check the TalsaTo product registration is valid.
             'We want just enough layers to entice people to buy the product.
             Dim bRegisteredOK As Boolean = False
 
-            Dim regEngine As New Registration.Control
+            Dim regEngine As Registration.Control = Registration.Control.FromQuoteWerks()
 
             ' Only a status below 10 counts as registered. bRegisteredOK then serves as the
             ' overall success flag, so each later stage runs only if every earlier one succeeded.
             If regEngine.getRegistrationStatus < 10 Then bRegisteredOK = True
+
+            If bRegisteredOK Then Initialise = InitialiseRegistered()
+
+        Catch ex As Exception
+            um.FatalErrorMessage("Logon to Sage MAS failed or an error occured while " _
+                               & "collating the Sage MAS information. Please check the Sage " _
+                               & "MAS Logon settings using the TalsaTo Configuration " _
+                               & "utility and try again." & vbCrLf & vbCrLf & ex.Message)
+        End Try
+
+    End Function
+
+    ''' <summary>
+    ''' What Initialise does once the registration check has passed: configuration, Sage logon and
+    ''' the pick lists. Its errors reach Initialise's Catch.
+    ''' </summary>
+    Private Function InitialiseRegistered() As Boolean
+
+        Dim bRegisteredOK As Boolean = True
+        Dim bSageConnected As Boolean = False
+        Dim sageConnection As hit.SageMAS90.Functions = Nothing
+
+        Try
 
             If bRegisteredOK Then
 
@@ -60,7 +80,8 @@ Public Class frmSupplierWizard
 
                 'Connect to Sage MAS
                 sageConnection = New hit.SageMAS90.Functions(confMain.GetOption("SageLogon"), confMain.GetOption("SagePassword"), confMain.GetOption("SageMASHomePath"), confMain.GetOption("SageDefaultCompany"))
-                bRegisteredOK = sageConnection.Connect("SY_Session")
+                bSageConnected = sageConnection.Connect("SY_Session")
+                bRegisteredOK = bSageConnected
 
             End If
 
@@ -142,13 +163,8 @@ Public Class frmSupplierWizard
 
             End If
 
-            Initialise = bRegisteredOK
+            InitialiseRegistered = bRegisteredOK
 
-        Catch ex As Exception
-            um.FatalErrorMessage("Logon to Sage MAS failed or an error occured while " _
-                               & "collating the Sage MAS information. Please check the Sage " _
-                               & "MAS Logon settings using the TalsaTo Configuration " _
-                               & "utility and try again." & vbCrLf & vbCrLf & ex.Message)
         Finally
             If bSageConnected Then sageConnection.Disconnect()
 

@@ -58,7 +58,7 @@ Namespace My
         ''' </summary>
         <Global.System.Configuration.ApplicationScopedSettingAttribute(),  _
          Global.System.Diagnostics.DebuggerNonUserCodeAttribute(),  _
-         Global.System.Configuration.DefaultSettingValueAttribute("United Kingdom - GB")>  _
+         Global.System.Configuration.DefaultSettingValueAttribute("GBR - United Kingdom")>  _
         Public ReadOnly Property CountryUKCaption() As String
             Get
                 ' The indexer key must match the setting name exactly; an unknown name throws
@@ -82,7 +82,7 @@ Namespace My
         
         <Global.System.Configuration.ApplicationScopedSettingAttribute(),  _
          Global.System.Diagnostics.DebuggerNonUserCodeAttribute(),  _
-         Global.System.Configuration.DefaultSettingValueAttribute("United States - US")>  _
+         Global.System.Configuration.DefaultSettingValueAttribute("USA - United States")>  _
         Public ReadOnly Property CountryUSCaption() As String
             Get
                 Return CType(Me("CountryUSCaption"),String)
@@ -119,4 +119,20 @@ Namespace My
             End Get
         End Property
     End Class
+End Namespace
+
+Namespace My
+
+    <Global.Microsoft.VisualBasic.HideModuleNameAttribute(),  _
+     Global.System.Diagnostics.DebuggerNonUserCodeAttribute(),  _
+     Global.System.Runtime.CompilerServices.CompilerGeneratedAttribute()>  _
+    Friend Module MySettingsProperty
+
+        <Global.System.ComponentModel.Design.HelpKeywordAttribute("My.Settings")>  _
+        Friend ReadOnly Property Settings() As Global.TalsaTo_Create_Customer_Wizard.My.MySettings
+            Get
+                Return Global.TalsaTo_Create_Customer_Wizard.My.MySettings.Default
+            End Get
+        End Property
+    End Module
 End Namespace
