@@ -13,16 +13,16 @@ Public Class LansaNixTests
 
     ''' <summary>Clicks the button; when a message box follows, presses its OK (the box's title is blank under the runner).</summary>
     Private Shared Sub Click(f As Form, button As String, Optional answer As Boolean = True)
+        Dim done As Boolean
         Dim t As New Threading.Thread(Sub()
-                                          For i As Integer = 1 To 50
-                                              Threading.Thread.Sleep(200)
-                                              Dim p As Process = Process.Start(New ProcessStartInfo("xdotool", "search --onlyvisible --name ^OK$ windowfocus key Return") With {.UseShellExecute = False})
-                                              p.WaitForExit()
-                                              If p.ExitCode = 0 Then Exit For
-                                          Next
+                                          Do Until done
+                                              Threading.Thread.Sleep(300)
+                                              Process.Start(New ProcessStartInfo("xdotool", "search --onlyvisible --name ^OK$ windowfocus key Return") With {.UseShellExecute = False}).WaitForExit()
+                                          Loop
                                       End Sub)
         If answer Then t.Start()
         CType(f.Controls.Find(button, True)(0), Button).PerformClick()
+        done = True
         If answer Then t.Join()
     End Sub
 
