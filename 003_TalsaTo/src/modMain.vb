@@ -30,7 +30,55 @@ Module modMain
 
         Try
 
-            Dim oReg As New Registration.Control
+            Dim oReg As Registration.Control = Registration.Control.FromQuoteWerks()
+            Dim bResult As Boolean = True
+            Dim sCheckDocNo As String = ""
+
+            'Initialise the ProgressForm
+            Dim pbar As frmProgress = New frmProgress("TalsaTo-MAS90/200")
+            pbar.SetMessageText("Initialising...")
+            pbar.SetMainProcessMin(0)
+            ' The maximum of 10 matches the number of main increments when vendor collation runs.
+            ' The bar is set to the maximum on exit either way.
+            pbar.SetMainProcessMax(10)
+            pbar.SetMainProcessValue(pbar.GetMainProcessMin)
+            pbar.Show()
+
+            pbar.IncrementMainProcess(1)
+            If bResult = True Then
+                'Verify that a command line argument has been received
+                bResult = ValidateCmdArgs(cmdArgs)
+            End If
+            If bResult = True Then
+                'If we have got this far, then we can be quite confident that cmdArgs[0] has a meaningful value; save it
+                sCheckDocNo = cmdArgs(0)
+            End If
+            If bResult = True Then
+                'Confirm that the application has been registered. The validity of any particular feature is handled when the CIT settings are encrypted through the CITUI.
+                If oReg.getRegistrationStatus >= 10 Then
+                    bResult = False
+                End If
+            End If
+
+            If bResult = True Then
+                CreateDocument(sCheckDocNo, pbar)
+            End If
+
+        Catch ex As Exception
+            um.FatalErrorMessage("An error occured running the " & My.Application.Info.ProductName & " utility:" & vbNewLine & vbNewLine & ex.Message)
+
+        End Try
+
+    End Sub
+
+    ''' <summary>
+    ''' The run behind the licence check, for the QuoteWerks document numbered sCheckDocNo, with the
+    ''' progress form that Main shows.
+    ''' </summary>
+    Public Sub CreateDocument(ByVal sCheckDocNo As String, ByVal pbar As frmProgress)
+
+        Try
+
             Dim bResult As Boolean = True
             Dim bSageLoggedOn As Boolean = False
             Dim bStopExcludeLines As Boolean
@@ -48,7 +96,6 @@ Module modMain
             Dim bOverridePriceSales As Boolean
             Dim bOverridePricePurchase As Boolean
             Dim bUseVendorTaxSchedule As Boolean
-            Dim sCheckDocNo As String = ""
             Dim bPurchaseDocNoForMAS As Boolean
             Dim bSalesDocNoForMAS As Boolean
             Dim sSageDocNo As String
@@ -77,32 +124,6 @@ Module modMain
 
             Dim doc As hit.Document.Document
             Dim QWApp As hit.QuoteWerks.Application
-
-            'Initialise the ProgressForm
-            Dim pbar As frmProgress = New frmProgress("TalsaTo-MAS90/200")
-            pbar.SetMessageText("Initialising...")
-            pbar.SetMainProcessMin(0)
-            ' The maximum of 10 matches the number of main increments when vendor collation runs.
-            ' The bar is set to the maximum on exit either way.
-            pbar.SetMainProcessMax(10)
-            pbar.SetMainProcessValue(pbar.GetMainProcessMin)
-            pbar.Show()
-
-            pbar.IncrementMainProcess(1)
-            If bResult = True Then
-                'Verify that a command line argument has been received
-                bResult = ValidateCmdArgs(cmdArgs)
-            End If
-            If bResult = True Then
-                'If we have got this far, then we can be quite confident that cmdArgs[0] has a meaningful value; save it
-                sCheckDocNo = cmdArgs(0)
-            End If
-            If bResult = True Then
-                'Confirm that the application has been registered. The validity of any particular feature is handled when the CIT settings are encrypted through the CITUI.
-                If oReg.getRegistrationStatus >= 10 Then
-                    bResult = False
-                End If
-            End If
 
             If bResult = True Then
                 pbar.IncrementMainProcess(1)
@@ -254,7 +275,7 @@ Module modMain
                 bOverridePriceSales = IIf(String.Compare(confMain.GetOption("OverridePriceSales"), "True", True) = 0, True, False)
                 bTransferCommentsPurchase = IIf(String.Compare(confMain.GetOption("TransferCommentsPurchase"), "True", True) = 0, True, False)
                 bTransferZeroQtyPurchase = IIf(String.Compare(confMain.GetOption("ProductNotZeroQuantityPurchase"), "True", True) = 0, False, True)
-                bTransferZeroPricePurchase = IIf(String.Compare(confMain.GetOption("ProductNotZeroQuantityPurchase"), "True", True) = 0, False, True)
+                bTransferZeroPricePurchase = IIf(String.Compare(confMain.GetOption("ProductNotZeroPricePurchase"), "True", True) = 0, False, True)
                 bOverridePricePurchase = IIf(String.Compare(confMain.GetOption("OverridePricePurchase"), "True", True) = 0, True, False)
                 bUseVendorTaxSchedule = IIf(String.Compare(confMain.GetOption("UseVendorTaxSchedule"), "True", True) = 0, True, False)
                 bTransferDiscounts = IIf(String.Compare(confMain.GetOption("UseSummaryDiscount"), "True", True) = 0, True, False)
@@ -993,11 +1014,11 @@ Module modMain
                     If CBool(confMain.GetOption("SageSuppAddressInSage")) Then
                         If CBool(confMain.GetOption("SageSuppAccountInQW")) Then
                             frm.SetMessageText(sMessage & vbCrLf & "    - Products Vendors Acc Ref in QuoteWerks...")
-                            oVendor.CompanyID = oQWDatabase.GetSupplierAccount(doc.Vendors(i), confMain.GetOption("SageSuppAccountQWField"))
+                            oVendor.CompanyID = oQWDatabase.GetSupplierDetail(doc.Vendors(i), confMain.GetOption("SageSuppAccountQWField"))
                             If oVendor.CompanyID = "" Then
                                 If CInt(confMain.GetOption("SuppNCharacterFind")) < 30 Then
                                     frm.SetMessageText(sMessage & vbCrLf & "    - Product Vendors Acc Ref sequential 'n' character search in QuoteWerks...")
-                                    oVendor.CompanyID = oQWDatabase.GetSupplierAccount(doc.Vendors(i), confMain.GetOption("SageSuppAccountQWField"), CInt(confMain.GetOption("SuppNCharacterFind")))
+                                    oVendor.CompanyID = oQWDatabase.GetSupplierDetail(doc.Vendors(i), confMain.GetOption("SageSuppAccountQWField"), CInt(confMain.GetOption("SuppNCharacterFind")))
                                 End If
                             End If
                         End If
@@ -1041,6 +1062,7 @@ Module modMain
                                 bVendorAccountFound = oSage.APVendorGetAccounts(sArray, sDescArray, "VendorNo$", oVendor.CompanyID)
                                 ariResult = 0
                             End If
+                            bVendorFound = bVendorAccountFound
                             If Not bVendorAccountFound And CBool(confMain.GetOption("SageSuppAccountInQW")) Then
                                 bCustomerNotFound = (um.YesNoMessage("The specified Vendor Account Reference '" & oVendor.CompanyID & "' could not be found in the Sage MAS Accounts." & vbCrLf & vbCrLf & _
                                                 "Would you like TalsaTo to search for the Account Reference using the Company Name?") = vbYes)
@@ -1092,7 +1114,7 @@ Module modMain
                         For iLine = 0 To doc.NumLineItems - 1
                             ' Only product lines whose vendor name matches exactly get the Sage
                             ' MAS vendor.
-                            If doc.LineItems(iLine).LineType = hit.Document.hitLineType.Product AndAlso doc.LineItems(iLine).VendorName = doc.Vendors(i) Then
+                            If doc.LineItems(iLine).LineType = hit.Document.hitLineType.ProductService AndAlso doc.LineItems(iLine).VendorName = doc.Vendors(i) Then
                                 doc.LineItems(iLine).Vendor = oVendor
                             End If
                         Next
@@ -1421,14 +1443,14 @@ Module modMain
                 sOverrideField = confMain.GetOption("OverrideItemFieldSales" & iOverride.ToString("00"))
                 If Not String.IsNullOrEmpty(sOverrideField) Then
                     ' if not empty, we need to work out what we are overriding...
-                    sOverrideValue = QWApp.ParseMacroString(confMain.GetOption("OverrideItemValueSales" & iOverride.ToString("00")), iLine)
+                    sOverrideValue = QWApp.ParseMacroStringItem(confMain.GetOption("OverrideItemValueSales" & iOverride.ToString("00")), iLine)
                     doc.LineItems(iLine).AddOverrideSales(sOverrideField, sOverrideValue)
                 End If
                 ' Then check for additional Purchase Item overrides
                 sOverrideField = confMain.GetOption("OverrideItemFieldPurchase" & iOverride.ToString("00"))
                 If Not String.IsNullOrEmpty(sOverrideField) Then
                     ' if not empty, we need to work out what we are overriding...
-                    sOverrideValue = QWApp.ParseMacroString(confMain.GetOption("OverrideItemValuePurchase" & iOverride.ToString("00")), iLine)
+                    sOverrideValue = QWApp.ParseMacroStringItem(confMain.GetOption("OverrideItemValuePurchase" & iOverride.ToString("00")), iLine)
                     doc.LineItems(iLine).AddOverridePurchase(sOverrideField, sOverrideValue)
                 End If
             Next

@@ -29,6 +29,7 @@ Partial Public Class Functions
             If nRetVal <> 0 Then nRetVal = oVendorSvc.nFind(con.CompanyID)
             'Vendor details
             If nRetVal <> 0 Then nRetVal = oVendorSvc.nGetValue("APDivisionNo$", con.CompanyDivision)
+            If nRetVal <> 0 Then nRetVal = oVendorSvc.nGetValue("VendorName$", con.CompanyName)
             If nRetVal <> 0 Then nRetVal = oVendorSvc.nGetValue("AddressLine1$", con.Address1)
             If nRetVal <> 0 Then nRetVal = oVendorSvc.nGetValue("AddressLine2$", con.Address2)
             If nRetVal <> 0 Then nRetVal = oVendorSvc.nGetValue("AddressLine3$", con.Address3)

@@ -1,0 +1,121 @@
+Imports System.Reflection
+Imports TalsaTo
+
+Public Class TalsaToTests
+
+    ''' <summary>Fresh copies, in a new current folder, of the sample MAS home (where cit_main.xml's
+    ''' SageMASHomePath looks) and of the QuoteWerks sample, of the given type and status, its
+    ''' customer, vendors and parts those of the sample home.</summary>
+    Private Shared Function Sample(docType As String, docStatus As String, Optional customer As String = "01-0000100") As String
+        Dim dir As String = RegistrationTests.SampleQuoteWerks()
+        My.Computer.FileSystem.CopyDirectory(Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "SampleHome"), Path.Combine(dir, "SampleHome"))
+        Environment.CurrentDirectory = dir
+        Dim qw As String = Path.Combine(dir, "quotewerks.txt")
+        File.WriteAllText(qw, File.ReadAllText(qw).Replace("DocType=QUOTE", "DocType=" & docType).Replace("LocalTaxRate=0.2", "LocalTaxRate=0.0725").Replace("DocStatus=Open", "DocStatus=" & docStatus) _
+                          .Replace("ABF0001", customer).Replace("Northwind Traders", "Tech Parts Inc").Replace("Contoso Ltd", "Global Supply Co") _
+                          .Replace("LT-1400", "WIDGET-100").Replace("MN-2400", "CABLE-2M").Replace("CB-HDMI", "CABLE-2M").Replace("64|||", "64|/MISC-TX||"))
+        Return dir
+    End Function
+
+    ''' <summary>Runs the job; each message box that it shows is answered with its default button.
+    ''' Returns the boxes' texts.</summary>
+    Private Shared Function Boxes(job As Action) As List(Of String)
+        Dim texts As New List(Of String)
+        Dim seen As New HashSet(Of Form)
+        Dim done As Boolean = False
+        Dim t As New Threading.Thread(Sub()
+                                          Do Until done
+                                              Threading.Thread.Sleep(200)
+                                              Dim forms() As Form = {}
+                                              Try
+                                                  forms = Application.OpenForms.Cast(Of Form).ToArray()
+                                              Catch ex As InvalidOperationException
+                                              End Try
+                                              For Each f As Form In forms
+                                                  Dim text As FieldInfo = f.GetType().GetField("msgbox_text", BindingFlags.NonPublic Or BindingFlags.Instance)
+                                                  If text IsNot Nothing AndAlso f.Visible Then
+                                                      If seen.Add(f) Then texts.Add(CStr(text.GetValue(f)))
+                                                      Process.Start(New ProcessStartInfo("xdotool", "search --onlyvisible --name ^(OK|Yes)$ windowfocus key Return") With {.UseShellExecute = False}).WaitForExit()
+                                                  End If
+                                              Next
+                                          Loop
+                                      End Sub)
+        t.Start()
+        job()
+        done = True
+        t.Join()
+        Return texts
+    End Function
+
+    Private Shared Function Create(docNo As String) As List(Of String)
+        Return Boxes(Sub() modMain.CreateDocument(docNo, New frmProgress("TalsaTo-MAS90/200")))
+    End Function
+
+    ''' <summary>The records of a table of the sample home's company.</summary>
+    Private Shared Function Rows(dir As String, table As String) As List(Of Dictionary(Of String, String))
+        Dim lines() As String = File.ReadAllLines(Path.Combine(dir, "SampleHome", "ABC", table & ".txt"))
+        Dim cols() As String = lines(0).Split(ControlChars.Tab)
+        Return lines.Skip(1).Where(Function(l) l <> "").Select(Function(l) cols.Zip(l.Split(ControlChars.Tab), Function(c, v) New KeyValuePair(Of String, String)(c, v)).ToDictionary(Function(p) p.Key, Function(p) p.Value)).ToList()
+    End Function
+
+    ''' <summary>A header field of the QuoteWerks document as the stand-in's file holds it.</summary>
+    Private Shared Function QW(dir As String, field As String) As String
+        Return File.ReadAllLines(Path.Combine(dir, "quotewerks.txt")).First(Function(l) l.StartsWith(field & "=")).Substring(field.Length + 1)
+    End Function
+
+    <Theory>
+    <InlineData("Order", "Open", "SO_SalesOrder", "SalesOrderNo$", "0000103", "Ordered")>
+    <InlineData("Invoice", "Open", "SO_Invoice", "InvoiceNo$", "0000203", "Invoiced")>
+    <InlineData("Invoice", "Billing", "AR_Invoice", "InvoiceNo$", "0000303", "Invoiced")>
+    Public Sub SalesDocumentIsCreatedAndWrittenBack(docType As String, docStatus As String, table As String, key As String, number As String, status As String)
+        Dim dir As String = Sample(docType, docStatus)
+        AssertCompleted(Create("Q1001"), dir, status)
+        Dim head As Dictionary(Of String, String) = Rows(dir, table).Last()
+        Assert.Equal({number, "01", "0000100", "PO-778"}, {head(key), head("ARDivisionNo$"), head("CustomerNo$"), head("CustomerPONo$")})
+        Assert.Equal({"WIDGET-100", "CABLE-2M", "/C", "CABLE-2M", "/MISC-TX"}, Rows(dir, table & "Detail").Where(Function(r) r(key) = number).Select(Function(r) r("ItemCode$")))
+        Assert.StartsWith(number, QW(dir, "CustomText02"))
+    End Sub
+
+    <Fact>
+    Public Sub PurchaseOrdersAreCreatedOnePerVendor()
+        Dim dir As String = Sample("Order", "Purchase")
+        AssertCompleted(Create("Q1001"), dir, "Ordered")
+        Assert.Equal({"0000402 01 0000010 Global Supply Co", "0000403 01 0000020 Tech Parts Inc"}, Rows(dir, "PO_PurchaseOrder").Skip(1).Select(Function(r) r("PurchaseOrderNo$") & " " & r("APDivisionNo$") & " " & r("VendorNo$") & " " & r("PurchaseName$")))
+        Assert.Equal({"0000402 CABLE-2M", "0000402 /C", "0000402 CABLE-2M", "0000403 WIDGET-100", "0000403 /C"}, Rows(dir, "PO_PurchaseOrderDetail").Skip(1).Select(Function(r) r("PurchaseOrderNo$") & " " & r("ItemCode$")))
+        Assert.Equal("0000402, 0000403", QW(dir, "CustomText03"))
+        Assert.Equal(2, Rows(dir, "SO_SalesOrder").Count)
+    End Sub
+
+    <Fact>
+    Public Sub SalesOrderAndPurchaseOrdersAreCreatedTogether()
+        Dim dir As String = Sample("Order", "Won")
+        AssertCompleted(Create("Q1001"), dir, "Ordered")
+        Assert.Equal({"0000103", "S"}, {Rows(dir, "SO_SalesOrder").Last()("SalesOrderNo$"), Rows(dir, "SO_SalesOrder").Last()("OrderType$")})
+        Assert.Equal({"0000402", "0000403"}, Rows(dir, "PO_PurchaseOrder").Skip(1).Select(Function(r) r("PurchaseOrderNo$")))
+        Assert.Equal({"0000103", "0000402, 0000403"}, {QW(dir, "CustomText02"), QW(dir, "CustomText03")})
+    End Sub
+
+    <Fact>
+    Public Sub CustomerOnCreditHoldIsStopped()
+        Dim dir As String = Sample("Order", "Open", "01-0000200")
+        Assert.Contains("Customer Account is on Credit Hold", Assert.Single(Create("Q1001")))
+        Assert.Equal(2, Rows(dir, "SO_SalesOrder").Count)
+        Assert.Equal({"Open", "False"}, {QW(dir, "DocStatus"), QW(dir, "DocumentChanged")})
+    End Sub
+
+    <Fact>
+    Public Sub RunStopsWithoutASavedDocumentNumberOrOnAnotherDocument()
+        Dim dir As String = Sample("Order", "Open")
+        Assert.StartsWith("A QuoteWerks document reference number could not be found.", Assert.Single(Boxes(Sub() modMain.Main({}))))
+        Assert.StartsWith("The QuoteWerks document must be saved", Assert.Single(Boxes(Sub() modMain.Main({"UNSAVED"}))))
+        Assert.StartsWith("The active document has changed", Assert.Single(Create("Q1002")))
+        Assert.Equal(2, Rows(dir, "SO_SalesOrder").Count)
+        Assert.Equal("False", QW(dir, "DocumentChanged"))
+    End Sub
+
+    Private Shared Sub AssertCompleted(texts As List(Of String), dir As String, status As String)
+        Assert.StartsWith("TalsaTo completed successfully!", Assert.Single(texts))
+        Assert.Equal({status, "True", Now.Date.ToShortDateString}, {QW(dir, "DocStatus"), QW(dir, "Locked"), QW(dir, "CustomDate01")})
+    End Sub
+
+End Class
