@@ -13,17 +13,8 @@ Public Class LansaNixTests
 
     ''' <summary>Clicks the button; when a message box follows, presses its OK (the box's title is blank under the runner).</summary>
     Private Shared Sub Click(f As Form, button As String, Optional answer As Boolean = True)
-        Dim done As Boolean
-        Dim t As New Threading.Thread(Sub()
-                                          Do Until done
-                                              Threading.Thread.Sleep(300)
-                                              Process.Start(New ProcessStartInfo("xdotool", "search --onlyvisible --name ^OK$ windowfocus key Return") With {.UseShellExecute = False}).WaitForExit()
-                                          Loop
-                                      End Sub)
-        If answer Then t.Start()
-        CType(f.Controls.Find(button, True)(0), Button).PerformClick()
-        done = True
-        If answer Then t.Join()
+        Dim b As Button = CType(f.Controls.Find(button, True)(0), Button)
+        If answer Then MessageBoxes.Answering(Sub() b.PerformClick()) Else b.PerformClick()
     End Sub
 
     <Fact>

@@ -25,17 +25,7 @@ Public Class ProductWizardTests
 
     ''' <summary>Runs a button's handler, answering each message box it shows with its default button.</summary>
     Private Shared Sub Click(f As frmProductWizard, handler As String)
-        Dim done As Boolean
-        Dim t As New Threading.Thread(Sub()
-                                          Do Until done
-                                              Threading.Thread.Sleep(300)
-                                              Process.Start(New ProcessStartInfo("xdotool", "search --onlyvisible --name ^&?(OK|Yes)$ windowfocus key Return") With {.UseShellExecute = False}).WaitForExit()
-                                          Loop
-                                      End Sub)
-        t.Start()
-        Run(f, handler, f, EventArgs.Empty)
-        done = True
-        t.Join()
+        MessageBoxes.Answering(Sub() Run(f, handler, f, EventArgs.Empty))
     End Sub
 
     Private Shared Sub SetText(f As Form, name As String, value As String)

@@ -1,4 +1,3 @@
-Imports System.Reflection
 Imports TalsaTo
 
 Public Class TalsaToTests
@@ -17,38 +16,8 @@ Public Class TalsaToTests
         Return dir
     End Function
 
-    ''' <summary>Runs the job; each message box that it shows is answered with its default button.
-    ''' Returns the boxes' texts.</summary>
-    Private Shared Function Boxes(job As Action) As List(Of String)
-        Dim texts As New List(Of String)
-        Dim seen As New HashSet(Of Form)
-        Dim done As Boolean = False
-        Dim t As New Threading.Thread(Sub()
-                                          Do Until done
-                                              Threading.Thread.Sleep(200)
-                                              Dim forms() As Form = {}
-                                              Try
-                                                  forms = Application.OpenForms.Cast(Of Form).ToArray()
-                                              Catch ex As InvalidOperationException
-                                              End Try
-                                              For Each f As Form In forms
-                                                  Dim text As FieldInfo = f.GetType().GetField("msgbox_text", BindingFlags.NonPublic Or BindingFlags.Instance)
-                                                  If text IsNot Nothing AndAlso f.Visible Then
-                                                      If seen.Add(f) Then texts.Add(CStr(text.GetValue(f)))
-                                                      Process.Start(New ProcessStartInfo("xdotool", "search --onlyvisible --name ^(OK|Yes)$ windowfocus key Return") With {.UseShellExecute = False}).WaitForExit()
-                                                  End If
-                                              Next
-                                          Loop
-                                      End Sub)
-        t.Start()
-        job()
-        done = True
-        t.Join()
-        Return texts
-    End Function
-
     Private Shared Function Create(docNo As String) As List(Of String)
-        Return Boxes(Sub() modMain.CreateDocument(docNo, New frmProgress("TalsaTo-MAS90/200")))
+        Return MessageBoxes.Answering(Sub() modMain.CreateDocument(docNo, New frmProgress("TalsaTo-MAS90/200")))
     End Function
 
     ''' <summary>The records of a table of the sample home's company.</summary>
@@ -106,8 +75,8 @@ Public Class TalsaToTests
     <Fact>
     Public Sub RunStopsWithoutASavedDocumentNumberOrOnAnotherDocument()
         Dim dir As String = Sample("Order", "Open")
-        Assert.StartsWith("A QuoteWerks document reference number could not be found.", Assert.Single(Boxes(Sub() modMain.Main({}))))
-        Assert.StartsWith("The QuoteWerks document must be saved", Assert.Single(Boxes(Sub() modMain.Main({"UNSAVED"}))))
+        Assert.StartsWith("A QuoteWerks document reference number could not be found.", Assert.Single(MessageBoxes.Answering(Sub() modMain.Main({}))))
+        Assert.StartsWith("The QuoteWerks document must be saved", Assert.Single(MessageBoxes.Answering(Sub() modMain.Main({"UNSAVED"}))))
         Assert.StartsWith("The active document has changed", Assert.Single(Create("Q1002")))
         Assert.Equal(2, Rows(dir, "SO_SalesOrder").Count)
         Assert.Equal("False", QW(dir, "DocumentChanged"))
