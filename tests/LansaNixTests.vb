@@ -38,6 +38,8 @@ Public Class LansaNixTests
         Dim dir As String = Nothing
         Dim f As frmRegistration = Open(dir)
         Dim menu As String = Path.Combine(dir, "install", "menuopts.add")
+        ' a new file left by a run that failed before its rename is replaced, not added to
+        File.WriteAllText(menu & ".new", "[Menu]" & vbCrLf & "Stale=x" & vbCrLf)
         Click(f, "btnCreateMenu")
         Click(f, "btnCreateMenu")
         Dim lines() As String = File.ReadAllLines(menu)

@@ -169,7 +169,7 @@ Public Class frmRegistration
             Loop
 
             ' Write changes to menuopts.add file
-            Using writer As IO.StreamWriter = IO.File.AppendText(str_cmdFile & ".new")
+            Using writer As IO.StreamWriter = IO.File.CreateText(str_cmdFile & ".new")
                 ' amended existing menu options
                 For i = 0 To array_size - 1
                     writer.WriteLine(str_menuArray(i))
