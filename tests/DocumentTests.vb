@@ -7,8 +7,8 @@ Public Class DocumentTests
         Dim doc As New Document("Quote", "JS1200")
         doc.AddLineProduct(1, "W-1", "Widget", 10, 2, 1, unitCost:=6, taxRate:=20, vendorName:="ACME", shippingCost:=5)
         doc.AddLineProduct(2, "W-2", "Gadget", 5, 1, 2, lineAttribute:=hitLineAttribute.Exclude Or hitLineAttribute.DontPrint, taxable:=False, taxRate:=0, vendorName:="acme", shippingCost:=3)
-        doc.AddLineCharge(3, "FRT", "Freight", 8, 1, taxRate:=20)
-        doc.AddLineDiscount(4, "DISC", "Discount", -4, 1, taxRate:=20)
+        doc.AddLineCharge(3, "FRT", "Freight", 8, 1, taxRate:=20, shippingCost:=2)
+        doc.AddLineDiscount(4, "DISC", "Discount", -4, 1, taxRate:=20, shippingCost:=2)
         doc.AddLineComment(5, "", "Note", 0, 0)
         doc.AddLineGroupHeader(6, "", "Group", 0, 0, priceModifier:="10%")
         doc.AddLineOther(7, hitLineType.SubTotal, "", "Subtotal", 0, 0)
@@ -19,8 +19,8 @@ Public Class DocumentTests
         ' one count and one shipping amount per line
         Assert.Equal({3, 1, 1, 1}, {doc.NumPositiveLines, doc.NumNegativeLines, doc.NumExcludeLines, doc.NumDontPrintLines})
         Assert.True(doc.NegativeLines And doc.ExcludeLines And doc.DontPrintLines And doc.IsPriceModifierOnGroupHeader)
-        Assert.Equal(8, doc.CarriagePurchaseTotal)
-        Assert.Equal(1, doc.CarriageTaxPurchaseTotalFromLineSum, 3)
+        Assert.Equal(12, doc.CarriagePurchaseTotal)
+        Assert.Equal(1.8, doc.CarriageTaxPurchaseTotalFromLineSum, 3)
         ' the second product counts twice (its group multiplier); the NT line carries no tax
         Assert.Equal(34, doc.NetPrice, 3)
         Assert.Equal(38.8, doc.TotalPrice, 3)
