@@ -181,6 +181,7 @@ Public Class frmSelector
           If bOneSelected Then
             um.ErrorMessage("Only one company file can be selected, please correct and try again.")
             checkOK = False
+            Exit For
           Else
             bOneSelected = True
           End If
@@ -218,8 +219,8 @@ Public Class frmSelector
             Exit Sub
           End If
         Else  'When selecting the modules, these arnt required
-          ' Cancelled is not cleared here, so for a non-supplier list with nothing ticked the
-          ' caller sees Cancelled True together with NoneSelected True.
+          ' Ok with nothing ticked is a confirmed empty choice: Cancelled False, NoneSelected True.
+          m_blnCancelled = False
           m_bNoneSelected = True
           Me.Hide()
         End If

@@ -264,7 +264,7 @@ Public Class Settings
 					Select Case sType
 						Case "CheckBox", "RadioButton"
 							If ValidateValue(sDataType, sConfigValue) Then
-								ctl.Checked = Boolean.Parse(sConfigValue)
+								ctl.Checked = CBool(sConfigValue)
 							Else
 								' The default must be "True" or "False" here, and a whole number
 								' for NumericUpDown, or parsing throws.

@@ -115,7 +115,8 @@ Namespace hit.Shared.General
                         strRtn = "'" & strText & "'"
                     Case "int", "smallint", "tinyint", "float", "money", "integer", "single", "double"
                         If IsNumeric(strText) Then
-                            strRtn = strText
+                            ' Separators, currency signs and a culture's decimal comma don't reach the SQL.
+                            strRtn = CDbl(strText).ToString(Globalization.CultureInfo.InvariantCulture)
                         Else
                             strRtn = "0"
                         End If
