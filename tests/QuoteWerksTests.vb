@@ -26,6 +26,19 @@ Public Class QuoteWerksTests
     End Sub
 
     <Fact>
+    Public Sub EuroTaxCodeZeroRatesOnlyANamedCountryOutsideBothLists()
+        Dim qwFile As String = Path.Combine(RegistrationTests.SampleQuoteWerks(), "quotewerks.txt")
+        Dim confMain As hit.Shared.Config.Settings = Conf("cit_main.xml")
+        confMain.SetOption("EnableEuroTaxCode", "True")
+        Dim doc As Document = Nothing
+        For Each country As String In {"USA", ""}
+            File.WriteAllText(qwFile, File.ReadAllText(qwFile).Replace("ShipToCountry=USA", "ShipToCountry=" & country))
+            Assert.True(New hit.QuoteWerks.Application().LoadDocument(doc, {}, "False", confMain, "France|FR", "UK|GB"))
+            Assert.Equal(If(country = "", 20.0F, 0.0F), doc.DocTaxRate)
+        Next
+    End Sub
+
+    <Fact>
     Public Sub MacrosExpandFromHeaderAndLine()
         RegistrationTests.SampleQuoteWerks()
         Dim qw As New hit.QuoteWerks.Application

@@ -167,6 +167,8 @@ Public Class Database
             dr = cmd.ExecuteReader
             If dr.HasRows Then
                 While dr.Read
+                    gotRows = True
+                    Exit While
                 End While
                 If gotRows Then
                     retVal = dr.GetString(1)
@@ -304,6 +306,7 @@ Public Class Database
             pbar.SetMessageText("Creating new document....")
             pbar.IncrementMainProcess(1)
 
+            cmd.Connection.Close()
             dsDocs = New DataSet
             strSQL = "Select Top 1 * FROM " & IIf(m_isOnSQL, m_dbOwner & ".", "") & " DocumentItems"
             cmd = New OleDb.OleDbCommand(strSQL, m_con)
@@ -378,7 +381,7 @@ Public Class Database
             dr = cmd.ExecuteReader
             If dr.HasRows Then
                 dr.Read()
-                retVal = dr.GetInt32(0) + 1
+                retVal = dr.GetInt32(0)
                 dr.Close()
 
                 SQL = "UPDATE " & IIf(m_isOnSQL, m_dbOwner & ".", "") & "DocumentNumbering" & " SET Next" & sType & "Number = Next" & sType & "Number + 1"

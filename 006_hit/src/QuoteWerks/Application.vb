@@ -566,9 +566,10 @@ Public Class Application
 
         'Added 23/02/2021 Virgin Islands (British) not in EU but not UK either
         If String.Compare(confmain.GetOption("EnableEuroTaxCode"), "True", True) = 0 Then
-            ' Countries in neither list get ZeroRatedTaxCode at rate 0. This must run before the
-            ' line loop, because every line takes its tax rate from doc.DocTaxRate.
-            If Not blnFinalIsEuroCountry And Not blnFinalIsUKCountry Then
+            ' Countries in neither list get ZeroRatedTaxCode at rate 0; an empty country keeps the
+            ' default. This must run before the line loop, because every line takes its tax rate
+            ' from doc.DocTaxRate.
+            If Not blnFinalIsEuroCountry And Not blnFinalIsUKCountry And Not String.IsNullOrEmpty(strQW) Then
                 ' Overide StandardTaxCode for Other countries e.g. Isle of Man
                 doc.DocTaxCode = confmain.GetOption("ZeroRatedTaxCode")
                 doc.DocTaxRate = 0

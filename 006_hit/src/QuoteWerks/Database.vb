@@ -853,6 +853,7 @@ Public Class Database
         End If
         m_con = New System.Data.OleDb.OleDbConnection(m_conString)
         m_con.Open()
+        m_connected = True
         bol = True
         Connect = bol
     End Function
@@ -1176,7 +1177,6 @@ Public Class Database
                 dr.Read()
                 i = dr.GetInt32(0)
                 dr.Close()
-                i += 1
                 strSQL = "UPDATE " & IIf(m_isOnSQL, m_dbOwner & ".", "").ToString & "DocumentNumbering SET Next" & sType & "Number = Next" & sType & "Number + 1"
                 cmd.CommandText = strSQL
                 cmd.ExecuteScalar()
@@ -1283,6 +1283,10 @@ Public Class Database
         Dim strSQL As String = ""
         Dim objCommand As New OleDbCommand()
         Dim strAlternateCurrency As String = ""
+
+        If datDate = Nothing Then
+            datDate = Date.Today
+        End If
 
         If Not String.IsNullOrEmpty(strCurrencyCode) Then
             strAlternateCurrency = strCurrencyCode & ProductField_AlternateCurrencySep1
