@@ -23,6 +23,14 @@ Public Class SageTests
         Return Rows(f, sTable, sColumn, sValue).Select(Function(r) r("ItemCode$")).ToArray()
     End Function
 
+    ''' <summary>Takes a column out of a stand-in table, so that MAS refuses every value set in it.</summary>
+    Private Shared Sub DropColumn(f As Functions, sTable As String, sColumn As String)
+        Dim sFile As String = Path.Combine(f.Home, "ABC", sTable & ".txt")
+        Dim asLines As String() = File.ReadAllLines(sFile)
+        Dim i As Integer = Array.IndexOf(asLines(0).Split(ControlChars.Tab), sColumn)
+        File.WriteAllLines(sFile, asLines.Select(Function(l) String.Join(ControlChars.Tab, l.Split(ControlChars.Tab).Where(Function(c, j) j <> i))))
+    End Sub
+
     ''' <summary>A QuoteWerks document for Acme Widgets as the QuoteWerks loader fills it (a product for
     ''' Global Supply Co, a comment, a non-taxable charge, a taxable discount), then completed as
     ''' TalsaTo does: the customer found by name, the document and line details read from MAS.</summary>
@@ -88,11 +96,12 @@ Public Class SageTests
         con = New Contact With {.CompanyID = "010000030"}
         Assert.True(f.APVendorGetDetails(con))
         Assert.Equal({"Cable World", "Austin", "TX"}, {Rows(f, "AP_Vendor", "VendorNo$", "0000030").Single()("VendorName$"), con.Address4, con.Address5})
-        Assert.True(f.CIItemCreate("HUB-8", "Eight Port Hub", True, True, True, False, "EACH", "EACH", "EACH", "HARD", "F", 20, 45))
+        Assert.True(f.CIItemCreate("HUB-8", "Eight Port 19"" Hub", True, True, True, False, "EACH", "EACH", "EACH", "HARD", "F", 20, 45, bAllowReturns:=True, bAllocateLandedCost:=True))
         Dim asKeys As String() = Nothing, asNames As String() = Nothing
-        Assert.True(f.CIItemGetCodes(asKeys, asNames, "ItemCode$", "HUB-8"))
-        Assert.Equal({"Eight Port Hub"}, asNames)
-        Assert.Equal("45", Rows(f, "CI_ItemCode", "ItemCode$", "HUB-8").Single()("StandardUnitPrice"))
+        Assert.True(f.CIItemGetCodes(asKeys, asNames, "ItemCodeDesc$", "Eight Port 19"" Hub"))
+        Assert.Equal({"HUB-8"}, asKeys)
+        Dim item As Dictionary(Of String, String) = Rows(f, "CI_ItemCode", "ItemCode$", "HUB-8").Single()
+        Assert.Equal({"45", "Y", "N", "Y"}, {item("StandardUnitPrice"), item("AllowReturns$"), item("AllowBackOrders$"), item("AllocateLandedCost$")})
     End Sub
 
     <Fact>
@@ -165,6 +174,42 @@ Public Class SageTests
         Dim h As Dictionary(Of String, String) = Rows(f, "AR_Invoice", "InvoiceNo$", "1200").Single()
         Assert.Equal({"CM", "00001"}, {h("InvoiceType$"), h("BatchNo$")})
         Assert.Equal({"-25", "-15"}, Rows(f, "AR_InvoiceDetail", "InvoiceNo$", "1200").Select(Function(r) If(r("ItemCode$") = "/FREIGHT", r("ExtensionAmt"), r("Price"))).Take(2))
+    End Sub
+
+    <Fact>
+    Public Sub ACostMASRefusesStopsTheDocument()
+        Dim f As Functions = Sage()
+        f.Connect()
+        DropColumn(f, "SO_SalesOrderDetail", "UnitCost")
+        DropColumn(f, "SO_InvoiceDetail", "UnitCost")
+        DropColumn(f, "AR_InvoiceDetail", "Cost")
+        Dim doc As Document = Quote(f)
+        Assert.Contains("Column UnitCost", Assert.Throws(Of ApplicationException)(Function() f.SOSalesOrderCreate(doc)).Message)
+        Assert.Contains("Column UnitCost", Assert.Throws(Of ApplicationException)(Function() f.SOInvoiceCreate(doc)).Message)
+        doc = Quote(f, "A/R")
+        Assert.Contains("Column Cost", Assert.Throws(Of ApplicationException)(Function() f.ARCreditCreate(doc, doc.Code, "00001")).Message)
+    End Sub
+
+    <Fact>
+    Public Sub UnknownProductsTakeTheDefaultCodesWhenAllowed()
+        Dim f As Functions = Sage()
+        f.Connect()
+        Dim doc As Document = Quote(f)
+        doc.AddLineProduct(5, "NEW-1", "New part", 5, 1, 1, taxRate:=7.25)
+        doc.AddLineProduct(6, "NEW-2", "New part", 5, 1, 1, taxable:=False, taxRate:=0)
+        Assert.True(f.LineItemGetDetails("S/O", False, doc, True, "/MISC-TX", "/MISC-NT", New frmProgress))
+        Assert.Equal({"/MISC-TX", "/MISC-NT"}, doc.LineItems().Skip(4).Select(Function(l) l.Code))
+    End Sub
+
+    <Fact>
+    Public Sub MaintenanceScreensShowTheRecordGivenAndReportAnError()
+        Dim f As Functions = Sage()
+        f.Connect()
+        Assert.True(f.APVendorShowMaintenance("010000010", "Global Supply Co"))
+        Assert.Equal({"0000010", "0000020"}, Rows(f, "AP_Vendor", "APDivisionNo$", "01").Select(Function(r) r("VendorNo$")))
+        ' an account number too large to format fails before the screen object exists
+        Dim ex As Exception = Assert.Throws(Of ApplicationException)(Function() f.ARCustomerShowMaintenance("01", "99999999999"))
+        Assert.Contains("Fatal Error displaying the A/R Customer Maintenance screen", ex.Message)
     End Sub
 
     <Fact>

@@ -227,10 +227,13 @@ Public Class Connection
                 Throw New System.ApplicationException()
             End If
         Catch ex As Exception
-            ErrorHandler("An error occurred connecting to the Sage MAS accounts.", ex)
-            m_ignoreErrors = True
-            Disconnect()
-            m_ignoreErrors = False
+            Try
+                ErrorHandler("An error occurred connecting to the Sage MAS accounts.", ex)
+            Finally
+                m_ignoreErrors = True
+                Disconnect()
+                m_ignoreErrors = False
+            End Try
         End Try
     End Function
 

@@ -193,7 +193,7 @@ Partial Public Class Functions
                                         sngPrice = -sngPrice
                                     End If
                                     nError = oSalesOrder.oLines.nSetValue("UnitCost", sngCost)
-                                    nError = oSalesOrder.oLines.nSetValue("UnitPrice", sngPrice)
+                                    If nError Then nError = oSalesOrder.oLines.nSetValue("UnitPrice", sngPrice)
                                 End If
 
                                 If doc.LineItems(nCtr).NumOverridesSales > 0 Then

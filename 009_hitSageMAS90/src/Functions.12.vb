@@ -205,7 +205,7 @@ Partial Public Class Functions
                                         g = -g
                                     End If
                                     iRet = oID.oLines.nSetValue("UnitCost", f)
-                                    iRet = oID.oLines.nSetValue("UnitPrice", g)
+                                    If iRet <> 0 Then iRet = oID.oLines.nSetValue("UnitPrice", g)
                                 End If
                                 ' Line overrides come after all fixed fields, so an override that
                                 ' names UnitPrice, TaxClass or another field replaces the value

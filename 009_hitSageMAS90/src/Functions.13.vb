@@ -225,7 +225,7 @@ Partial Public Class Functions
 									End If
 
 									lRetCode = oBus.oLines.nSetValue("UnitCost", unitCost)
-									lRetCode = oBus.oLines.nSetValue("UnitPrice", unitPrice)
+									If lRetCode Then lRetCode = oBus.oLines.nSetValue("UnitPrice", unitPrice)
 								End If
 
 								'UDF LINE HORIZONTAL

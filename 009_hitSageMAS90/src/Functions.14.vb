@@ -172,7 +172,7 @@ Partial Public Class Functions
                                     End If
 
                                     iAPI = objARCreditMemoBus.oLines.nSetValue("UnitCost", fUnitCost)
-                                    iAPI = objARCreditMemoBus.oLines.nSetValue("UnitPrice", fUnitPrice)
+                                    If iAPI Then iAPI = objARCreditMemoBus.oLines.nSetValue("UnitPrice", fUnitPrice)
                                 End If
                                 'Write any Override fields...
                                 If doc.LineItems(i).NumOverridesSales > 0 Then

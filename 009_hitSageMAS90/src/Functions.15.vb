@@ -239,7 +239,7 @@ Partial Public Class Functions
                                     End If
                                     nRet = oAR_Ic_Transaction_Entry_bus.oLines.nSetValue("Cost", fLineUnitCost)
 
-                                    nRet = oAR_Ic_Transaction_Entry_bus.oLines.nSetValue("Price", fLineUnitPrice)
+                                    If nRet <> 0 Then nRet = oAR_Ic_Transaction_Entry_bus.oLines.nSetValue("Price", fLineUnitPrice)
 
                                 End If
 

@@ -186,7 +186,7 @@ Partial Public Class Functions
                                         fUnitPrice = -fUnitPrice
                                     End If
                                     nRet = oAR.oLines.nSetValue("Cost", fUnitCost)
-                                    nRet = oAR.oLines.nSetValue("Price", fUnitPrice)
+                                    If nRet Then nRet = oAR.oLines.nSetValue("Price", fUnitPrice)
                                 End If
 
                                 '   *** Checking overrides for varying OR fields on each lineitem

@@ -47,14 +47,14 @@ Partial Public Class Functions
             ARCustomerShowMaintenance = True
         Catch ex As Exception
             Dim sMsg As String = "Fatal Error displaying the A/R Customer Maintenance screen in Sage MAS."
-            If bProgramCreated = True Then sMsg &= vbCrLf & vbCrLf & oTaskObj.sLastErrorNum & " - " & oTaskObj.sLastErrorMsg
+            If oTaskObj IsNot Nothing Then sMsg &= vbCrLf & vbCrLf & oTaskObj.sLastErrorNum & " - " & oTaskObj.sLastErrorMsg
             If bProgramCreated = True Then sMsg &= vbCrLf & vbCrLf & oBusObj.sLastErrorNum & " - " & oBusObj.sLastErrorMsg
             ErrorHandler(sMsg, ex)
         Finally
             ' DropObject releases the objects on the Sage side; clearing the references alone
             ' does not.
             If bProgramCreated = True Then
-                oTaskObj.DropObject()
+                If oTaskObj IsNot Nothing Then oTaskObj.DropObject()
                 oBusObj.DropObject()
             End If
             oTaskObj = Nothing
@@ -80,7 +80,6 @@ Partial Public Class Functions
                 bProgramCreated = True
             End If
 
-            sAccNo = "01AAA"
             nRetVal = oBusObj.nSetKey(sAccNo)
             ' The name is set after the key and before nWrite, so it is saved with the record.
             nRetVal = oBusObj.nSetValue("VendorName$", sName)
@@ -93,12 +92,12 @@ Partial Public Class Functions
             APVendorShowMaintenance = True
         Catch ex As Exception
             Dim sMsg As String = "Fatal Error displaying the A/P Vendor Maintenance screen in Sage MAS."
-            If bProgramCreated = True Then sMsg &= vbCrLf & vbCrLf & oTaskObj.sLastErrorNum & " - " & oTaskObj.sLastErrorMsg
+            If oTaskObj IsNot Nothing Then sMsg &= vbCrLf & vbCrLf & oTaskObj.sLastErrorNum & " - " & oTaskObj.sLastErrorMsg
             If bProgramCreated = True Then sMsg &= vbCrLf & vbCrLf & oBusObj.sLastErrorNum & " - " & oBusObj.sLastErrorMsg
             ErrorHandler(sMsg, ex)
         Finally
             If bProgramCreated = True Then
-                oTaskObj.DropObject()
+                If oTaskObj IsNot Nothing Then oTaskObj.DropObject()
                 oBusObj.DropObject()
             End If
             oTaskObj = Nothing
@@ -135,12 +134,12 @@ Partial Public Class Functions
             CIMiscItemShowMaintenance = True
         Catch ex As Exception
             Dim sMsg As String = "Fatal Error displaying the C/I Miscellaneous Item Maintenance screen in Sage MAS."
-            If bProgramCreated = True Then sMsg &= vbCrLf & vbCrLf & oTaskObj.sLastErrorNum & " - " & oTaskObj.sLastErrorMsg
+            If oTaskObj IsNot Nothing Then sMsg &= vbCrLf & vbCrLf & oTaskObj.sLastErrorNum & " - " & oTaskObj.sLastErrorMsg
             If bProgramCreated = True Then sMsg &= vbCrLf & vbCrLf & oBusObj.sLastErrorNum & " - " & oBusObj.sLastErrorMsg
             ErrorHandler(sMsg, ex)
         Finally
             If bProgramCreated = True Then
-                oTaskObj.DropObject()
+                If oTaskObj IsNot Nothing Then oTaskObj.DropObject()
                 oBusObj.DropObject()
             End If
             oTaskObj = Nothing

@@ -124,7 +124,7 @@ Partial Public Class Functions
                 End Select
 
                 'Use the filter value to get only relevant result sets
-                sFILTER_STRING = sFilterField & " = " & Chr(34) & sFilterValue & Chr(34)
+                sFILTER_STRING = sFilterField & " = " & Chr(34) & Replace(sFilterValue, """", """""") & Chr(34)
             End If
 
             'Create a new instance of the A/P Vendor Service Object

@@ -200,7 +200,7 @@ Partial Public Class Functions
                         sFilterValue = Left(sFilterValue, 50)
                 End Select
                 ' Builds a filter such as ItemCode$ = "A100" from field ItemCode$ and value A100.
-                sFilter = sFilterField & " = """ & sFilterValue & """"
+                sFilter = sFilterField & " = """ & Replace(sFilterValue, """", """""") & """"
             End If
 
             'create the service object

@@ -199,7 +199,7 @@ Partial Public Class Functions
                     Case Else
                 End Select
 
-                sFCriteria = sFilterField & " = " & Chr(34) & sFilterValue & Chr(34)
+                sFCriteria = sFilterField & " = " & Chr(34) & Replace(sFilterValue, """", """""") & Chr(34)
 
             End If
 

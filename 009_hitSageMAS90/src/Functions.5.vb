@@ -148,9 +148,8 @@ Partial Public Class Functions
             If sFilterValue = "" Then
                 sFilter = ""
             Else
-                ' Truncation applies to Description$, while the name column requested below is
-                ' WarehouseDesc$.
-                If sFilterField = "Description$" Then
+                ' A description filter is cut to the 30 characters of WarehouseDesc$.
+                If sFilterField = "WarehouseDesc$" Then
                     sFilterValue = Left$(sFilterValue, 30)
                 End If
                 sFilter = sFilterField & " = """ & Replace(sFilterValue, """", """""") & """"

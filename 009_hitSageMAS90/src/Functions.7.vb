@@ -150,7 +150,7 @@ Partial Public Class Functions
 
             oSSvc = m_script.NewObject("ar_TermsCode_svc", m_ss)
             bDone = True
-            iRet = oSSvc.nGetResultSets("TermsCode$", "TermsCodeDesc$", sOutKeys, sOutValues, "TermsCodeDesc$ = """ & sName & """", "", "")
+            iRet = oSSvc.nGetResultSets("TermsCode$", "TermsCodeDesc$", sOutKeys, sOutValues, "TermsCodeDesc$ = """ & Replace(sName, """", """""") & """", "", "")
 
             If iRet Then
 

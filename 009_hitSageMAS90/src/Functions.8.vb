@@ -118,7 +118,7 @@ Partial Public Class Functions
             bAPTermsInit = True
 
             'Get the result set
-            iResultSet = oAPTerms.nGetResultSets("TermsCode$", "TermsCodeDesc$", sAPTermsCodes, sAPTermsCodeDescs, "TermsCodeDesc$ = """ & sName & """", "", "")
+            iResultSet = oAPTerms.nGetResultSets("TermsCode$", "TermsCodeDesc$", sAPTermsCodes, sAPTermsCodeDescs, "TermsCodeDesc$ = """ & Replace(sName, """", """""") & """", "", "")
 
             'Parse the code and description
             If iResultSet <> 0 Then
@@ -253,7 +253,7 @@ Partial Public Class Functions
             bSOShippingRateInit = True
 
             'Get the result set
-            iResultSet = oSOShippingRate.nGetResultSets("ShippingCode$", "ShippingCodeDesc$", sSOShippingRateCodes, sSOShippingRateCodeDescs, sField & " = """ & sName & """", "", "")
+            iResultSet = oSOShippingRate.nGetResultSets("ShippingCode$", "ShippingCodeDesc$", sSOShippingRateCodes, sSOShippingRateCodeDescs, sField & " = """ & Replace(sName, """", """""") & """", "", "")
 
             'Parse the code and description
             If iResultSet <> 0 Then

@@ -149,6 +149,7 @@ Partial Public Class Functions
 
                                 End If
                             End If
+                            bCheckPO = bDefCodeFound
 
                             ' The line keeps bCheckSync False, so no alternate costs, prices or
                             ' tax classes are read for a substituted code.
