@@ -16,8 +16,20 @@ Public Class TalsaToTests
         Return dir
     End Function
 
-    Private Shared Function Create(docNo As String) As List(Of String)
-        Return MessageBoxes.Answering(Sub() modMain.CreateDocument(docNo, New frmProgress("TalsaTo-MAS90/200")))
+    Private Shared Function Create(docNo As String, Optional no As String = Nothing) As List(Of String)
+        Return MessageBoxes.Answering(Sub() modMain.CreateDocument(docNo, New frmProgress("TalsaTo-MAS90/200")), no)
+    End Function
+
+    ''' <summary>Runs the job with an option of the shipped cit_main.xml set to value, then puts the file back.</summary>
+    Private Shared Function WithOption(name As String, value As String, job As Func(Of List(Of String))) As List(Of String)
+        Dim conf As String = Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "cit_main.xml")
+        Dim kept As String = File.ReadAllText(conf)
+        Try
+            File.WriteAllText(conf, Text.RegularExpressions.Regex.Replace(kept, "(<OptionName>" & name & "</OptionName><OptionValue>)[^<]*", "${1}" & value))
+            Return job()
+        Finally
+            File.WriteAllText(conf, kept)
+        End Try
     End Function
 
     ''' <summary>The records of a table of the sample home's company.</summary>
@@ -62,6 +74,24 @@ Public Class TalsaToTests
         Assert.Equal({"0000103", "S"}, {Rows(dir, "SO_SalesOrder").Last()("SalesOrderNo$"), Rows(dir, "SO_SalesOrder").Last()("OrderType$")})
         Assert.Equal({"0000402", "0000403"}, Rows(dir, "PO_PurchaseOrder").Skip(1).Select(Function(r) r("PurchaseOrderNo$")))
         Assert.Equal({"0000103", "0000402, 0000403"}, {QW(dir, "CustomText02"), QW(dir, "CustomText03")})
+    End Sub
+
+    <Fact>
+    Public Sub AccountFoundInUpperCaseIsTheCustomer()
+        Dim dir As String = Sample("Order", "Open", "01-acme100")
+        Dim customers As String = Path.Combine(dir, "SampleHome", "ABC", "AR_Customer.txt")
+        File.AppendAllLines(customers, {File.ReadAllLines(customers)(1).Replace("0000100" & vbTab & "Acme Widgets Ltd", "ACME100" & vbTab & "Acme West")})
+        AssertCompleted(Create("Q1001"), dir, "Ordered")
+        Assert.Equal("ACME100", Rows(dir, "SO_SalesOrder").Last()("CustomerNo$"))
+    End Sub
+
+    <Fact>
+    Public Sub NoToTheExcludeLinesPromptStopsTheRun()
+        Dim dir As String = Sample("Order", "Open")
+        Dim qw As String = Path.Combine(dir, "quotewerks.txt")
+        File.WriteAllText(qw, File.ReadAllText(qw).Replace("1798.00|0|Y|0|", "1798.00|0|Y|1|").Replace("537.00|0|Y|0|", "537.00|0|Y|4|"))
+        Assert.StartsWith("'Exclude' lines appear", Assert.Single(WithOption("SuppressValidationCheckHidden", "False", Function() Create("Q1001", "'Exclude' lines"))))
+        Assert.Equal(2, Rows(dir, "SO_SalesOrder").Count)
     End Sub
 
     <Fact>

@@ -77,10 +77,12 @@ Module modMain
     ''' </summary>
     Public Sub CreateDocument(ByVal sCheckDocNo As String, ByVal pbar As frmProgress)
 
+        Dim bSageLoggedOn As Boolean = False
+        Dim SDO As Functions
+
         Try
 
             Dim bResult As Boolean = True
-            Dim bSageLoggedOn As Boolean = False
             Dim bStopExcludeLines As Boolean
             Dim bStopDontPrintLines As Boolean
             Dim bChangeSignSales As Boolean
@@ -120,7 +122,6 @@ Module modMain
             'Declare Settings file(s)
             Dim confMain As Settings
             Dim confDoc As Settings
-            Dim SDO As Functions
 
             Dim doc As hit.Document.Document
             Dim QWApp As hit.QuoteWerks.Application
@@ -296,7 +297,7 @@ Module modMain
                         End If
                     End If
 
-                    If doc.DontPrintLines Then
+                    If bResult And doc.DontPrintLines Then
                         'Transaction will be created but lines will not be copied to the sales doc
                         If bStopDontPrintLines Then
                             bResult = um.YesNoMessage("'Don't Print' lines appear on the QuoteWerks document." & vbCrLf &
@@ -686,11 +687,6 @@ Module modMain
                 ' combined-field case.
                 Complete(QWApp, sCheckDocNo, doc.SageSalesDocNo, sPurchaseDocs, confMain, confDoc)
             End If
-            ' If Sage has been logged on to - then log off.
-            If bSageLoggedOn = True Then
-                ' Disconnect is skipped when logon never got past the constructor or Connect.
-                SDO.Disconnect()
-            End If
 
             pbar.Hide()
 
@@ -698,7 +694,11 @@ Module modMain
             um.FatalErrorMessage("An error occured running the " & My.Application.Info.ProductName & " utility:" & vbNewLine & vbNewLine & ex.Message)
 
         Finally
-
+            ' If Sage has been logged on to - then log off, after an error too.
+            If bSageLoggedOn = True Then
+                ' Disconnect is skipped when logon never got past the constructor or Connect.
+                SDO.Disconnect()
+            End If
         End Try
 
     End Sub
@@ -873,6 +873,7 @@ Module modMain
                 End If
             End If
             If bResultCustomer Then
+                bCustomerNotFound = False
                 'If the Customer Account is found, then GetDetails will populate the correct Company ID case
                 bResultCustomer = oSage.ARCustomerGetAccounts(sArray, sDescArray, "CustomerNo$", doc.ContactAddress.CompanyID)
                 ' A single record is taken as is. Several records mean the account search matched
@@ -1057,6 +1058,7 @@ Module modMain
                                 End If
                             End If
                             If bVendorAccountFound Then
+                                bCustomerNotFound = False
                                 ' After the account check passes, the first returned record is
                                 ' used.
                                 bVendorAccountFound = oSage.APVendorGetAccounts(sArray, sDescArray, "VendorNo$", oVendor.CompanyID)
@@ -1372,6 +1374,7 @@ Module modMain
             End If
 
         Catch ex As Exception
+            bCreateSuccess = False
             um.FatalErrorMessage("Fatal Error creating Product Purchase Order documents in Sage MAS." & vbCrLf & vbCrLf & ex.Message)
         End Try
 
