@@ -367,8 +367,8 @@ Public Class frmCustomerWizard
                         Next
                     End If
 
-                    ' Check native country value
-                    If Not bCountrySet Then
+                    ' Check native country value; an empty one would match the first item.
+                    If Not bCountrySet And Not String.IsNullOrEmpty(ctNew.Country) Then
                         For iLoop = 0 To cboCountry.Items.Count - 1
                             ' This is a prefix match with case ignored. A Country of "CA" selects
                             ' the first item whose text begins with "CA".
