@@ -677,10 +677,12 @@ Public Class frmProductWizard
             End If
 
             'set the max length of the code and desc fields
-            txtCode.MaxLength = sageFunc.LenIMProductCode
-            ' These limits replace the designer's 15 and 30 with the lengths from Sage. The Create
-            ' All checks still use 15 and 30.
-            txtDescription.MaxLength = sageFunc.LenIMProductDescription
+            If bRegistered Then
+                txtCode.MaxLength = sageFunc.LenIMProductCode
+                ' These limits replace the designer's 15 and 30 with the lengths from Sage. The Create
+                ' All checks still use 15 and 30.
+                txtDescription.MaxLength = sageFunc.LenIMProductDescription
+            End If
 
             'return status
             InitialiseRegistered = bRegistered
