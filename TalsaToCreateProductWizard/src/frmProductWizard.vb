@@ -361,7 +361,7 @@ Public Class frmProductWizard
                 um.ErrorMessage("Initialisation failed. The TalsaTo Create Product Wizard will now close.")
                 Me.Close()
             End If
-            CType(sp, Form).Close()
+            sp.Close()
         Catch ex As Exception
             um.FatalErrorMessage("An error occured starting the TalsaTo Create Product Wizard." & vbCrLf & vbCrLf & ex.Message)
             Me.Close()
