@@ -473,7 +473,7 @@ Public Class frmProductWizard
     ''' pick lists. Its errors reach Initialise's handler.
     ''' </summary>
     Private Function InitialiseRegistered() As Boolean
-        Dim bRegistered As Boolean
+        Dim bInitialised As Boolean
         Dim [function] As hit.Shared.General.Functions
         Dim arrKeys() As String
         Dim arrValue() As String
@@ -489,20 +489,20 @@ Public Class frmProductWizard
 
         Try
 
-            bRegistered = True
+            bInitialised = True
             hasConnected = False
 
             'Set up the configuration file class(es) required by this module
-            If bRegistered Then
+            If bInitialised Then
                 ' An empty setting falls back to cit_main.xml in the application folder;
                 ' cit_doc.xml below works the same way.
                 confMain = New hit.Shared.Config.Settings(CType(IIf(String.IsNullOrEmpty(My.Settings.ConfigFileNameMain), My.Application.Info.DirectoryPath & "\cit_main.xml", My.Settings.ConfigFileNameMain), String))
                 confDoc = New hit.Shared.Config.Settings(CType(IIf(String.IsNullOrEmpty(My.Settings.ConfigFileNameDoc), My.Application.Info.DirectoryPath & "\cit_doc.xml", My.Settings.ConfigFileNameDoc), String))
-                bRegistered = (confMain.Initialised And confDoc.Initialised)
+                bInitialised = (confMain.Initialised And confDoc.Initialised)
             End If
 
             'Configuration setting loaded ok?
-            If bRegistered Then
+            If bInitialised Then
                 'Logon to Sage MAS and get the values require to populate the controls
                 SageMAS90Logon = confMain.GetOption("SageLogon")
                 SageMAS90Password = confMain.GetOption("SagePassword")
@@ -512,14 +512,14 @@ Public Class frmProductWizard
                 '***********************
                 'create connection to sage
                 '***********************
-                bRegistered = sageFunc.Connect("SY_Session")
+                bInitialised = sageFunc.Connect("SY_Session")
                 ' Set once Connect returns, even if it returned False, so Finally still
                 ' disconnects. If Connect throws, this flag stays False.
                 hasConnected = True
             End If
 
 
-            If bRegistered Then
+            If bInitialised Then
                 [function] = New hit.Shared.General.Functions
 
                 '** Get Product Lines for the combo
@@ -677,7 +677,7 @@ Public Class frmProductWizard
             End If
 
             'set the max length of the code and desc fields
-            If bRegistered Then
+            If bInitialised Then
                 txtCode.MaxLength = sageFunc.LenIMProductCode
                 ' These limits replace the designer's 15 and 30 with the lengths from Sage. The Create
                 ' All checks still use 15 and 30.
@@ -685,7 +685,7 @@ Public Class frmProductWizard
             End If
 
             'return status
-            InitialiseRegistered = bRegistered
+            InitialiseRegistered = bInitialised
 
         Finally
             If hasConnected Then
