@@ -788,9 +788,9 @@ Public Class frmProductWizard
     ''' order below.
     ''' </summary>
     Private Function ValidateProduct() As Boolean
-        Dim bTransferOK As Boolean
+        Dim bValid As Boolean
 
-        bTransferOK = False
+        bValid = False
         'Validate inputs
         If String.IsNullOrEmpty(txtDescription.Text) Then
             Throw New ApplicationException("A Description must be entered for the Product.")
@@ -816,10 +816,10 @@ Public Class frmProductWizard
         ElseIf Not String.IsNullOrEmpty(txtVolume.Text) AndAlso Not IsNumeric(txtVolume.Text) Then
             Throw New ApplicationException("Volume must be numeric.")
         Else
-            bTransferOK = True
+            bValid = True
         End If
 
-        Return bTransferOK
+        Return bValid
 
     End Function
 
