@@ -185,7 +185,7 @@ Public Class frmCustomerWizard
         Return bReturn
     End Function
 
-    Private Sub frmProductWizard_Load(ByVal sender As Object, ByVal e As System.EventArgs) Handles MyBase.Load
+    Private Sub frmCustomerWizard_Load(ByVal sender As Object, ByVal e As System.EventArgs) Handles MyBase.Load
         Try
             Dim frmSplash As New Splash
             frmSplash.Show()
@@ -500,7 +500,7 @@ Public Class frmCustomerWizard
         End If
     End Sub
 
-    Private Sub frmProductWizard_FormClosing(ByVal sender As Object, ByVal e As System.Windows.Forms.FormClosingEventArgs) Handles Me.FormClosing
+    Private Sub frmCustomerWizard_FormClosing(ByVal sender As Object, ByVal e As System.Windows.Forms.FormClosingEventArgs) Handles Me.FormClosing
         ' This flag is set only after a successful Initialise and is cleared before the close that
         ' follows a finished create, so those closes don't prompt.
         If Me.bShowCloseMsg Then
@@ -589,7 +589,7 @@ Public Class frmCustomerWizard
     ''' Typed codes are upper-cased when focus leaves the box. Setting the text in code raises no
     ''' Leave, so CreateFromQW applies UCase itself.
     ''' </summary>
-    Private Sub txtAccountRef_Leave(ByVal sender As Object, ByVal e As System.EventArgs) Handles txtCode.Leave
+    Private Sub txtCode_Leave(ByVal sender As Object, ByVal e As System.EventArgs) Handles txtCode.Leave
         ' Map UCase onto the key/code for the Customer
         sender.Text = UCase(sender.Text)
     End Sub
