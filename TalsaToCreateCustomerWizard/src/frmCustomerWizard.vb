@@ -61,10 +61,10 @@ Public Class frmCustomerWizard
         Dim bReturn As Boolean = False
         Dim bContinue As Boolean = True
 
-        Dim aryARDivisionCode() As String
-        Dim aryARDivisionName() As String
+        Dim aryCode() As String
+        Dim aryName() As String
 
-        Dim aryCustomerCode() As String
+        Dim aryItems() As String
 
         Dim sageMAS As hit.SageMAS90.Functions
         Dim bSageConnected As Boolean = False
@@ -92,17 +92,17 @@ Public Class frmCustomerWizard
                 Dim fn As New hit.Shared.General.Functions
 
                 ' A/R Division List
-                ReDim aryARDivisionCode(0)
-                ReDim aryARDivisionName(0)
+                ReDim aryCode(0)
+                ReDim aryName(0)
                 ' The same two arrays are reused for every list and reset before each lookup. If a
                 ' lookup leaves the first entry empty, that list gets no items.
-                Call sageMAS.ARDivisionGetCodes(aryARDivisionCode, aryARDivisionName, "ARDivisionNo$")
+                Call sageMAS.ARDivisionGetCodes(aryCode, aryName, "ARDivisionNo$")
                 ' Items join code and name with pcArrayKeyNameSep. CreateCustomer takes them apart
                 ' with the same constant, so both sides must keep using it.
-                Call fn.ConcatArrays(aryCustomerCode, aryARDivisionCode, aryARDivisionName, pcArrayKeyNameSep)
+                Call fn.ConcatArrays(aryItems, aryCode, aryName, pcArrayKeyNameSep)
                 cboARDivision.Items.Clear()
-                If Not String.IsNullOrEmpty(aryCustomerCode(0)) Then
-                    cboARDivision.Items.AddRange(aryCustomerCode)
+                If Not String.IsNullOrEmpty(aryItems(0)) Then
+                    cboARDivision.Items.AddRange(aryItems)
                 End If
                 If cboARDivision.Items.Count > 0 Then
                     ' Only division and salesperson get a default selection, and ValidateCustomer
@@ -111,66 +111,66 @@ Public Class frmCustomerWizard
                 End If
 
                 ' Salesperson List
-                ReDim aryARDivisionCode(0)
-                ReDim aryARDivisionName(0)
-                Call sageMAS.ARSalesPersonGetCodes(aryARDivisionCode, aryARDivisionName, "SalesPersonName$")
-                Call fn.ConcatArrays(aryCustomerCode, aryARDivisionCode, aryARDivisionName, pcArrayKeyNameSep)
+                ReDim aryCode(0)
+                ReDim aryName(0)
+                Call sageMAS.ARSalesPersonGetCodes(aryCode, aryName, "SalesPersonName$")
+                Call fn.ConcatArrays(aryItems, aryCode, aryName, pcArrayKeyNameSep)
                 cboSalesperson.Items.Clear()
-                If Not String.IsNullOrEmpty(aryCustomerCode(0)) Then
-                    cboSalesperson.Items.AddRange(aryCustomerCode)
+                If Not String.IsNullOrEmpty(aryItems(0)) Then
+                    cboSalesperson.Items.AddRange(aryItems)
                 End If
                 If cboSalesperson.Items.Count > 0 Then
                     cboSalesperson.SelectedIndex = 0
                 End If
 
                 ' State List
-                ReDim aryARDivisionCode(0)
-                ReDim aryARDivisionName(0)
-                Call sageMAS.SYStateGetCodes(aryARDivisionCode, aryARDivisionName, "StateName$")
-                Call fn.ConcatArrays(aryCustomerCode, aryARDivisionCode, aryARDivisionName, pcArrayKeyNameSep)
+                ReDim aryCode(0)
+                ReDim aryName(0)
+                Call sageMAS.SYStateGetCodes(aryCode, aryName, "StateName$")
+                Call fn.ConcatArrays(aryItems, aryCode, aryName, pcArrayKeyNameSep)
                 cboState.Items.Clear()
-                If Not String.IsNullOrEmpty(aryCustomerCode(0)) Then
-                    cboState.Items.AddRange(aryCustomerCode)
+                If Not String.IsNullOrEmpty(aryItems(0)) Then
+                    cboState.Items.AddRange(aryItems)
                 End If
 
                 ' Country List
-                ReDim aryARDivisionCode(0)
-                ReDim aryARDivisionName(0)
-                Call sageMAS.SYCountryGetCodes(aryARDivisionCode, aryARDivisionName, "CountryName$")
-                Call fn.ConcatArrays(aryCustomerCode, aryARDivisionCode, aryARDivisionName, pcArrayKeyNameSep)
+                ReDim aryCode(0)
+                ReDim aryName(0)
+                Call sageMAS.SYCountryGetCodes(aryCode, aryName, "CountryName$")
+                Call fn.ConcatArrays(aryItems, aryCode, aryName, pcArrayKeyNameSep)
                 cboCountry.Items.Clear()
-                If Not String.IsNullOrEmpty(aryCustomerCode(0)) Then
-                    cboCountry.Items.AddRange(aryCustomerCode)
+                If Not String.IsNullOrEmpty(aryItems(0)) Then
+                    cboCountry.Items.AddRange(aryItems)
                 End If
 
                 ' Terms List
-                ReDim aryARDivisionCode(0)
-                ReDim aryARDivisionName(0)
-                Call sageMAS.ARTermsGetCodes(aryARDivisionCode, aryARDivisionName, "TermsCode$")
-                Call fn.ConcatArrays(aryCustomerCode, aryARDivisionCode, aryARDivisionName, pcArrayKeyNameSep)
+                ReDim aryCode(0)
+                ReDim aryName(0)
+                Call sageMAS.ARTermsGetCodes(aryCode, aryName, "TermsCode$")
+                Call fn.ConcatArrays(aryItems, aryCode, aryName, pcArrayKeyNameSep)
                 cboTermsCode.Items.Clear()
-                If Not String.IsNullOrEmpty(aryCustomerCode(0)) Then
-                    cboTermsCode.Items.AddRange(aryCustomerCode)
+                If Not String.IsNullOrEmpty(aryItems(0)) Then
+                    cboTermsCode.Items.AddRange(aryItems)
                 End If
 
                 ' Ship Code List
-                ReDim aryARDivisionCode(0)
-                ReDim aryARDivisionName(0)
-                Call sageMAS.SOShippingRateGetCodes(aryARDivisionCode, aryARDivisionName, "ShippingCode$")
-                Call fn.ConcatArrays(aryCustomerCode, aryARDivisionCode, aryARDivisionName, pcArrayKeyNameSep)
+                ReDim aryCode(0)
+                ReDim aryName(0)
+                Call sageMAS.SOShippingRateGetCodes(aryCode, aryName, "ShippingCode$")
+                Call fn.ConcatArrays(aryItems, aryCode, aryName, pcArrayKeyNameSep)
                 cboShipCode.Items.Clear()
-                If Not String.IsNullOrEmpty(aryCustomerCode(0)) Then
-                    cboShipCode.Items.AddRange(aryCustomerCode)
+                If Not String.IsNullOrEmpty(aryItems(0)) Then
+                    cboShipCode.Items.AddRange(aryItems)
                 End If
 
                 ' Tax Schedule List
-                ReDim aryARDivisionCode(0)
-                ReDim aryARDivisionName(0)
-                Call sageMAS.SYSalesTaxScheduleGetCodes(aryARDivisionCode, aryARDivisionName, "TaxSchedule$")
-                Call fn.ConcatArrays(aryCustomerCode, aryARDivisionCode, aryARDivisionName, pcArrayKeyNameSep)
+                ReDim aryCode(0)
+                ReDim aryName(0)
+                Call sageMAS.SYSalesTaxScheduleGetCodes(aryCode, aryName, "TaxSchedule$")
+                Call fn.ConcatArrays(aryItems, aryCode, aryName, pcArrayKeyNameSep)
                 cboTaxSchedule.Items.Clear()
-                If Not String.IsNullOrEmpty(aryCustomerCode(0)) Then
-                    cboTaxSchedule.Items.AddRange(aryCustomerCode)
+                If Not String.IsNullOrEmpty(aryItems(0)) Then
+                    cboTaxSchedule.Items.AddRange(aryItems)
                 End If
             End If
 
