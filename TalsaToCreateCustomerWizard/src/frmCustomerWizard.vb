@@ -217,7 +217,7 @@ Public Class frmCustomerWizard
         Dim frmProgress As New frmProgress
         Dim qw As hit.QuoteWerks.Application
         Dim ctNew As hit.CRM.Contact
-        Dim customer As hit.Document.Document
+        Dim doc As hit.Document.Document
         Dim iLoop As Integer
         Dim bOK As Boolean
         Dim bHasNonStd As Boolean = False
@@ -258,7 +258,7 @@ Public Class frmCustomerWizard
                     frmProgress.IncrementMainProcess(1)
                     Try
                         ctNew = New hit.CRM.Contact
-                        customer = New hit.Document.Document
+                        doc = New hit.Document.Document
                         ' Tag is "SoldTo", "ShipTo" or "BillTo", set in the designer, and picks
                         ' which contact GetContactInfo reads.
                         bOK = qw.GetContactInfo(ctNew, sender.Tag)
@@ -283,7 +283,7 @@ Public Class frmCustomerWizard
                         ' The suppress option must read "True" or "False" (any case).
                         ' Boolean.Parse throws on anything else, and the outer Catch ends the
                         ' create.
-                        bHasNonStd = customer.HasNonStdChars(sCode)
+                        bHasNonStd = doc.HasNonStdChars(sCode)
                     End If
                     ' sCode is "" if the InputBox was cancelled. The empty code still loads into
                     ' the form and ValidateCustomer then rejects it.
