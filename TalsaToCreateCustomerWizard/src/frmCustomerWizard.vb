@@ -347,7 +347,7 @@ Public Class frmCustomerWizard
                     ' and a match uses the caption from settings rather than the contact's own
                     ' text.
                     For iLoop = aryCountry.GetLowerBound(0) To aryCountry.GetUpperBound(0)
-                        If String.Compare(IIf(String.IsNullOrEmpty(ctNew.Country), "", ctNew.Country), aryCountry(iLoop).ToString(), True) = 0 Then
+                        If String.Compare(IIf(String.IsNullOrEmpty(ctNew.Country), "", ctNew.Country), aryCountry(iLoop), True) = 0 Then
                             ' Country in config as UK
                             cboCountry.Text = My.Settings.CountryUKCaption
                             bCountrySet = True
@@ -358,7 +358,7 @@ Public Class frmCustomerWizard
                     If Not bCountrySet Then
                         aryCountry = Split(My.Settings.CountryUSVariants, "|")
                         For iLoop = aryCountry.GetLowerBound(0) To aryCountry.GetUpperBound(0)
-                            If String.Compare(IIf(String.IsNullOrEmpty(ctNew.Country), "", ctNew.Country), aryCountry(iLoop).ToString(), True) = 0 Then
+                            If String.Compare(IIf(String.IsNullOrEmpty(ctNew.Country), "", ctNew.Country), aryCountry(iLoop), True) = 0 Then
                                 ' Country in config as US
                                 cboCountry.Text = My.Settings.CountryUSCaption
                                 bCountrySet = True
