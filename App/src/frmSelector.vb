@@ -21,7 +21,7 @@ Public Class frmSelector
   Private m_blnDefault As Boolean = True
   Private m_blnCancelled As Boolean = True
   Private m_bNoneSelected As Boolean = False
-  Private m_bIngnoreNoSuppliers As Boolean = False 'Ignore the no suppliers selected message
+  Private m_bIgnoreNoSuppliers As Boolean = False 'Ignore the no suppliers selected message
   Private m_bIsSupplierSelect As Boolean = True
   Private m_bAllowMultiSelect As Boolean = True   'Allow the selection of multiple rows
   Private m_iCheckColIndex As Integer = 0
@@ -58,10 +58,10 @@ Public Class frmSelector
 
   Public Property IgnoreNoSuppliers() As Boolean
     Get
-      Return m_bIngnoreNoSuppliers
+      Return m_bIgnoreNoSuppliers
     End Get
     Set(ByVal value As Boolean)
-      m_bIngnoreNoSuppliers = value
+      m_bIgnoreNoSuppliers = value
     End Set
   End Property
 
@@ -86,28 +86,28 @@ Public Class frmSelector
 
 #End Region
 
-  Private Sub Form1_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MyBase.Load
+  Private Sub frmSelector_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MyBase.Load
     'Bind the selector with an items array
-    Dim dvSelector As New DataTable("Documents")
+    Dim dtSelector As New DataTable("Documents")
     Dim dcSelector As DataColumn
     Dim drSelector As DataRow
     Dim idx As System.Int32
     'Add the columns.
-    dcSelector = dvSelector.Columns.Add(m_aryGridTitles(0), System.Type.GetType("System.String"))  'Add the Title Column
+    dcSelector = dtSelector.Columns.Add(m_aryGridTitles(0), System.Type.GetType("System.String"))  'Add the Title Column
     ' Only the tick column stays editable.
     dcSelector.ReadOnly = True
-    dcSelector = dvSelector.Columns.Add(m_aryGridTitles(1), System.Type.GetType("System.Boolean"))  'Add the checkbox column
+    dcSelector = dtSelector.Columns.Add(m_aryGridTitles(1), System.Type.GetType("System.Boolean"))  'Add the checkbox column
     m_iCheckColIndex = 1
 
     'Now populate the datatable with the array values
 
     For Each s As String In m_aryOptions
-      drSelector = dvSelector.NewRow
+      drSelector = dtSelector.NewRow
         drSelector(m_aryGridTitles(0)) = s
       drSelector(m_aryGridTitles(1)) = m_blnDefault
-      dvSelector.Rows.Add(drSelector)   'Add to the table
+      dtSelector.Rows.Add(drSelector)   'Add to the table
     Next
-    Me.dgvSelector.DataSource = dvSelector   'Set the datagrid's source to the table
+    Me.dgvSelector.DataSource = dtSelector   'Set the datagrid's source to the table
 
     'Lastly specify how we want the data to be displayed.
 
@@ -208,7 +208,7 @@ Public Class frmSelector
         If m_bIsSupplierSelect Then
           ' With IgnoreNoSuppliers the user may confirm an empty choice. Answering No keeps the
           ' dialog open.
-          If m_bIngnoreNoSuppliers Then
+          If m_bIgnoreNoSuppliers Then
             If um.YesNoMessage("No suppliers have been selected, No Purchase Orders will be created in sage. Would you like to continue?") = MsgBoxResult.Yes Then
               m_blnCancelled = False
               m_bNoneSelected = True
