@@ -29,16 +29,14 @@ Public Class frmProgress
         Windows.Forms.Application.DoEvents()
     End Sub
     Public Function GetMessageText() As String
-        Dim s As String = lblMessage.Text
-        Return s
+        Return lblMessage.Text
     End Function
     Public Sub SetMessageVisible(ByRef b As Boolean)
         lblMessage.Visible = b
         Windows.Forms.Application.DoEvents()
     End Sub
     Public Function GetMessageVisible() As Boolean
-        Dim b As Boolean = lblMessage.Visible
-        Return b
+        Return lblMessage.Visible
     End Function
     Public Sub SetMainProcessMin(ByRef i As Integer)
         proMainProcess.Minimum = i
@@ -69,24 +67,20 @@ Public Class frmProgress
         Windows.Forms.Application.DoEvents()
     End Sub
     Public Function GetMainProcessMin() As Integer
-        Dim i As Integer = proMainProcess.Minimum
-        Return i
+        Return proMainProcess.Minimum
     End Function
     Public Function GetMainProcessMax() As Integer
-        Dim i As Integer = proMainProcess.Maximum
-        Return i
+        Return proMainProcess.Maximum
     End Function
     Public Function GetMainProcessValue() As Integer
-        Dim i As Integer = proMainProcess.Value
-        Return i
+        Return proMainProcess.Value
     End Function
     Public Sub SetMainProcessVisible(ByRef b As Boolean)
         proMainProcess.Visible = b
         Windows.Forms.Application.DoEvents()
     End Sub
     Public Function GetMainProcessVisible() As Boolean
-        Dim b As Boolean = proMainProcess.Visible
-        Return b
+        Return proMainProcess.Visible
     End Function
     Public Sub SetSubProcessMin(ByRef i As Integer)
         proSubProcess.Minimum = i
@@ -105,16 +99,13 @@ Public Class frmProgress
         Windows.Forms.Application.DoEvents()
     End Sub
     Public Function GetSubProcessMin() As Integer
-        Dim i As Integer = proSubProcess.Minimum
-        Return i
+        Return proSubProcess.Minimum
     End Function
     Public Function GetSubProcessMax() As Integer
-        Dim i As Integer = proSubProcess.Maximum
-        Return i
+        Return proSubProcess.Maximum
     End Function
     Public Function GetSubProcessValue() As Integer
-        Dim i As Integer = proSubProcess.Value
-        Return i
+        Return proSubProcess.Value
     End Function
     ''' <summary>
     ''' The sub-step bar starts hidden.
@@ -124,7 +115,6 @@ Public Class frmProgress
         Windows.Forms.Application.DoEvents()
     End Sub
     Public Function GetSubProcessVisible() As Boolean
-        Dim b As Boolean = proSubProcess.Visible
-        Return b
+        Return proSubProcess.Visible
     End Function
 End Class

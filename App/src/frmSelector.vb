@@ -232,11 +232,9 @@ Public Class frmSelector
 
   Private Sub resizeComponents()
     Dim iWidth As Integer
-    Dim i As Integer
     'Find the width of the grid
     iWidth = dgvSelector.Columns(0).Width
-    i = dgvSelector.Columns(1).Width
-    iWidth += i
+    iWidth += dgvSelector.Columns(1).Width
     iWidth += 60
     dgvSelector.Width = iWidth
     TxtCaption.Width = iWidth

@@ -87,15 +87,13 @@ Namespace hit.Shared.General
                 s = Replace(s, "  ", " ")
             End If
 
-            Dim strNew As String = s
-            Return strNew
+            Return s
         End Function
         ''' <summary>
         ''' Only doubles single quotes. The caller still adds the surrounding quotes.
         ''' </summary>
         Public Function StripUnwantedCharactersDB(ByRef str As String) As String
-            Dim strTemp As String = Replace(str, "'", "''")
-            Return strTemp
+            Return Replace(str, "'", "''")
         End Function
 
 
