@@ -75,8 +75,8 @@ Public Class Settings
 				' With no file, an empty table is built so lookups return "" and SetOption can add
 				' rows. The file appears only on Store.
 				Dim dt As DataTable = New DataTable("ConfigValues")
-				dt.Columns.Add("OptionName", Type.[GetType]("System.String"))
-				dt.Columns.Add("OptionValue", Type.[GetType]("System.String"))
+				dt.Columns.Add("OptionName", Type.GetType("System.String"))
+				dt.Columns.Add("OptionValue", Type.GetType("System.String"))
 				m_ds.Tables.Add(dt)
 			End If
 			m_Initialised = True
