@@ -426,7 +426,7 @@ Public Class Application
         Dim NominalCodePurchase As String
         Dim DepartmentNumber As String
         Dim sngCarriageTaxPurchase As Single
-        Dim sngCarriageTaxPurchasePercent As Single
+        Dim sngCarriagePurchase As Single
 
         strQW = "DocNo"
         strDocNo = GetActiveDocValue(strQW)
@@ -675,11 +675,11 @@ Public Class Application
             docQtyGroupMultiplier = GetActiveLineItemValue(i, strQW)
 
             strQW = "ShippingAmount"
-            sngCarriageTaxPurchasePercent = GetActiveLineItemValue(i, strQW)
+            sngCarriagePurchase = GetActiveLineItemValue(i, strQW)
 
             ' When purchase carriage is not taxable, the line's ShippingAmount is taxed at the
             ' document rate and rounded to 2 places. For example, 12.50 at 20 gives 2.50.
-            sngCarriageTaxPurchase = IIf(blnCarriageTaxablePurchase, 0, Math.Round(sngCarriageTaxPurchasePercent * (doc.DocTaxRate / 100), 2))
+            sngCarriageTaxPurchase = IIf(blnCarriageTaxablePurchase, 0, Math.Round(sngCarriagePurchase * (doc.DocTaxRate / 100), 2))
 
             strQW = "CostModifier"
             docCostModifier = GetActiveLineItemValue(i, strQW)
@@ -709,21 +709,21 @@ Public Class Application
                     iHitLineType = Config.hitLineType.ltProduct
                     iHitLineAttribute = docLineAttribute
                     docSalesTax = doc.DocTaxRate
-                    doc.AddLineProduct(i, strItemCode, strDescription, docUnitPriceSales, docQtyInSage, docQtyGroupMultiplier, strComment, strProductCode, strDescriptionPurchase, strCommentPurchase, docUnitPricePurchase, docLineTotalPurchase, docLineTotalSales, iHitLineAttribute, docLineTaxable, docSalesTax, -1, strVendorCode, sngCarriageTaxPurchasePercent, -1, -1, docCostModifier, docPriceModifier, iLineIsSelected)
+                    doc.AddLineProduct(i, strItemCode, strDescription, docUnitPriceSales, docQtyInSage, docQtyGroupMultiplier, strComment, strProductCode, strDescriptionPurchase, strCommentPurchase, docUnitPricePurchase, docLineTotalPurchase, docLineTotalSales, iHitLineAttribute, docLineTaxable, docSalesTax, -1, strVendorCode, sngCarriagePurchase, -1, -1, docCostModifier, docPriceModifier, iLineIsSelected)
                     doc.DocTaxRate = docSalesTax
                     docLineAttribute = iHitLineAttribute
                 Case Config.hitLineType.ltComment
                     iHitLineType = Config.hitLineType.ltComment
                     iHitLineAttribute = docLineAttribute
                     docSalesTax = doc.DocTaxRate
-                    doc.AddLineComment(i, strItemCode, strDescription, docUnitPriceSales, docQtyInSage, strComment, strProductCode, strDescriptionPurchase, strCommentPurchase, docUnitPricePurchase, docLineTotalPurchase, docLineTotalSales, iHitLineAttribute, docLineTaxable, docSalesTax, -1, strVendorCode, sngCarriageTaxPurchasePercent, -1, -1, docCostModifier, docPriceModifier, iLineIsSelected)
+                    doc.AddLineComment(i, strItemCode, strDescription, docUnitPriceSales, docQtyInSage, strComment, strProductCode, strDescriptionPurchase, strCommentPurchase, docUnitPricePurchase, docLineTotalPurchase, docLineTotalSales, iHitLineAttribute, docLineTaxable, docSalesTax, -1, strVendorCode, sngCarriagePurchase, -1, -1, docCostModifier, docPriceModifier, iLineIsSelected)
                     doc.DocTaxRate = docSalesTax
                     docLineAttribute = iHitLineAttribute
                 Case Config.hitLineType.ltSubProduct
                     iHitLineType = Config.hitLineType.ltSubProduct
                     iHitLineAttribute = docLineAttribute
                     docSalesTax = doc.DocTaxRate
-                    doc.AddLineOther(i, iHitLineType, strItemCode, strDescription, docUnitPriceSales, docQtyInSage, strComment, strProductCode, strDescriptionPurchase, strCommentPurchase, docUnitPricePurchase, docLineTotalPurchase, docLineTotalSales, iHitLineAttribute, docLineTaxable, docSalesTax, -1, strVendorCode, sngCarriageTaxPurchasePercent, -1, -1, docCostModifier, docPriceModifier, iLineIsSelected)
+                    doc.AddLineOther(i, iHitLineType, strItemCode, strDescription, docUnitPriceSales, docQtyInSage, strComment, strProductCode, strDescriptionPurchase, strCommentPurchase, docUnitPricePurchase, docLineTotalPurchase, docLineTotalSales, iHitLineAttribute, docLineTaxable, docSalesTax, -1, strVendorCode, sngCarriagePurchase, -1, -1, docCostModifier, docPriceModifier, iLineIsSelected)
                     doc.DocTaxRate = docSalesTax
                     docLineAttribute = iHitLineAttribute
                 ' QuoteWerks group lines become group header lines.
@@ -731,14 +731,14 @@ Public Class Application
                     iHitLineType = Config.hitLineType.ltGroupHeader
                     iHitLineAttribute = docLineAttribute
                     docSalesTax = doc.DocTaxRate
-                    doc.AddLineGroupHeader(i, strItemCode, strDescription, docUnitPriceSales, docQtyInSage, strComment, strProductCode, strDescriptionPurchase, strCommentPurchase, docUnitPricePurchase, docLineTotalPurchase, docLineTotalSales, iHitLineAttribute, docLineTaxable, docSalesTax, -1, strVendorCode, sngCarriageTaxPurchasePercent, -1, -1, docCostModifier, docPriceModifier, iLineIsSelected)
+                    doc.AddLineGroupHeader(i, strItemCode, strDescription, docUnitPriceSales, docQtyInSage, strComment, strProductCode, strDescriptionPurchase, strCommentPurchase, docUnitPricePurchase, docLineTotalPurchase, docLineTotalSales, iHitLineAttribute, docLineTaxable, docSalesTax, -1, strVendorCode, sngCarriagePurchase, -1, -1, docCostModifier, docPriceModifier, iLineIsSelected)
                     doc.DocTaxRate = docSalesTax
                     docLineAttribute = iHitLineAttribute
                 Case Config.hitLineType.ltSubOption  'Lists all components of Bundles or Assemblies
                     iHitLineType = Config.hitLineType.ltSubOption
                     iHitLineAttribute = docLineAttribute
                     docSalesTax = doc.DocTaxRate
-                    doc.AddLineOther(i, Config.hitLineType.ltSubOption, strItemCode, strDescription, docUnitPriceSales, docQtyInSage, strComment, strProductCode, strDescriptionPurchase, strCommentPurchase, docUnitPricePurchase, docLineTotalPurchase, docLineTotalSales, iHitLineAttribute, docLineTaxable, docSalesTax, -1, strVendorCode, sngCarriageTaxPurchasePercent, -1, -1, docCostModifier, docPriceModifier, iLineIsSelected)
+                    doc.AddLineOther(i, Config.hitLineType.ltSubOption, strItemCode, strDescription, docUnitPriceSales, docQtyInSage, strComment, strProductCode, strDescriptionPurchase, strCommentPurchase, docUnitPricePurchase, docLineTotalPurchase, docLineTotalSales, iHitLineAttribute, docLineTaxable, docSalesTax, -1, strVendorCode, sngCarriagePurchase, -1, -1, docCostModifier, docPriceModifier, iLineIsSelected)
                     doc.DocTaxRate = docSalesTax
                     docLineAttribute = iHitLineAttribute
                 ' Discount, charge and unsupported lines send a fixed 1 in the slot where product
@@ -749,7 +749,7 @@ Public Class Application
                     iHitLineAttribute = docLineAttribute
                     iHitLineType = Config.hitLineType.ltDiscount
                     docTaxRate = doc.DocTaxRate
-                    doc.AddLineDiscount(i, strItemCode, strDescription, docUnitPriceSales, docSalesTax, strComment, strProductCode, strDescriptionPurchase, strCommentPurchase, docUnitPricePurchase, docLineTotalPurchase, docLineTotalSales, iHitLineAttribute, docLineTaxable, docTaxRate, -1, strVendorCode, sngCarriageTaxPurchasePercent, -1, -1, docCostModifier, docPriceModifier, iLineIsSelected)
+                    doc.AddLineDiscount(i, strItemCode, strDescription, docUnitPriceSales, docSalesTax, strComment, strProductCode, strDescriptionPurchase, strCommentPurchase, docUnitPricePurchase, docLineTotalPurchase, docLineTotalSales, iHitLineAttribute, docLineTaxable, docTaxRate, -1, strVendorCode, sngCarriagePurchase, -1, -1, docCostModifier, docPriceModifier, iLineIsSelected)
                     doc.DocTaxRate = docTaxRate
                     docLineAttribute = iHitLineAttribute
                 Case Config.hitLineType.ltCharge
@@ -757,7 +757,7 @@ Public Class Application
                     iHitLineAttribute = docLineAttribute
                     iHitLineType = Config.hitLineType.ltCharge
                     docSalesTax = doc.DocTaxRate
-                    doc.AddLineCharge(i, strItemCode, strDescription, docUnitPriceSales, docTaxRate, strComment, strProductCode, strDescriptionPurchase, strCommentPurchase, docUnitPricePurchase, docLineTotalPurchase, docLineTotalSales, iHitLineAttribute, docLineTaxable, docSalesTax, -1, strVendorCode, sngCarriageTaxPurchasePercent, -1, -1, docCostModifier, docPriceModifier, iLineIsSelected)
+                    doc.AddLineCharge(i, strItemCode, strDescription, docUnitPriceSales, docTaxRate, strComment, strProductCode, strDescriptionPurchase, strCommentPurchase, docUnitPricePurchase, docLineTotalPurchase, docLineTotalSales, iHitLineAttribute, docLineTaxable, docSalesTax, -1, strVendorCode, sngCarriagePurchase, -1, -1, docCostModifier, docPriceModifier, iLineIsSelected)
                     doc.DocTaxRate = docSalesTax
                     docLineAttribute = iHitLineAttribute
 
@@ -767,7 +767,7 @@ Public Class Application
                     docTaxRate = 1
                     iHitLineAttribute = docLineAttribute
                     docSalesTax = doc.DocTaxRate
-                    doc.AddLineOther(i, iHitLineType, strItemCode, strDescription, docUnitPriceSales, docTaxRate, strComment, strProductCode, strDescriptionPurchase, strCommentPurchase, docUnitPricePurchase, docLineTotalPurchase, docLineTotalSales, iHitLineAttribute, docLineTaxable, docSalesTax, -1, strVendorCode, sngCarriageTaxPurchasePercent, -1, -1, docCostModifier, docPriceModifier, iLineIsSelected)
+                    doc.AddLineOther(i, iHitLineType, strItemCode, strDescription, docUnitPriceSales, docTaxRate, strComment, strProductCode, strDescriptionPurchase, strCommentPurchase, docUnitPricePurchase, docLineTotalPurchase, docLineTotalSales, iHitLineAttribute, docLineTaxable, docSalesTax, -1, strVendorCode, sngCarriagePurchase, -1, -1, docCostModifier, docPriceModifier, iLineIsSelected)
                     doc.DocTaxRate = docSalesTax
                     docLineAttribute = iHitLineAttribute
                     iQWLineType = iHitLineType
@@ -777,7 +777,7 @@ Public Class Application
                     docTaxRate = 1
                     iHitLineAttribute = docLineAttribute
                     docSalesTax = doc.DocTaxRate
-                    doc.AddLineOther(i, iHitLineType, strItemCode, strDescription, docUnitPriceSales, docTaxRate, strComment, strProductCode, strDescriptionPurchase, strCommentPurchase, docUnitPricePurchase, docLineTotalPurchase, docLineTotalSales, iHitLineAttribute, docLineTaxable, docSalesTax, -1, strVendorCode, sngCarriageTaxPurchasePercent, -1, -1, docCostModifier, docPriceModifier, iLineIsSelected)
+                    doc.AddLineOther(i, iHitLineType, strItemCode, strDescription, docUnitPriceSales, docTaxRate, strComment, strProductCode, strDescriptionPurchase, strCommentPurchase, docUnitPricePurchase, docLineTotalPurchase, docLineTotalSales, iHitLineAttribute, docLineTaxable, docSalesTax, -1, strVendorCode, sngCarriagePurchase, -1, -1, docCostModifier, docPriceModifier, iLineIsSelected)
                     doc.DocTaxRate = docSalesTax
                     docLineAttribute = iHitLineAttribute
                     iQWLineType = iHitLineType
