@@ -381,7 +381,7 @@ Public Class Application
         Dim strSalesRep As String
         Dim docShippingAmount As Single
         Dim docShippingCost As Single
-        Dim strEuroVariantsFinalCountry() As String
+        Dim strCountryVariants() As String
         Dim blnFinalIsEuroCountry As Boolean
         Dim blnFinalIsUKCountry As Boolean
         Dim strCountryVariable As String
@@ -533,22 +533,22 @@ Public Class Application
         ' The ship-to country must equal one pipe-separated variant as a whole string, ignoring
         ' case. For example, "fr" matches the list "France|FR".
         If String.Compare(confmain.GetOption("EnableEuroTaxCode"), "True", True) = 0 Then
-            strEuroVariantsFinalCountry = Split(strCountryEuroVariants, "|")
-            qw_high = strEuroVariantsFinalCountry.GetUpperBound(0)
+            strCountryVariants = Split(strCountryEuroVariants, "|")
+            qw_high = strCountryVariants.GetUpperBound(0)
 
             For i = 0 To qw_high
-                If String.Compare(IIf(String.IsNullOrEmpty(strQW), "", strQW), strEuroVariantsFinalCountry(i), True) = 0 Then
+                If String.Compare(IIf(String.IsNullOrEmpty(strQW), "", strQW), strCountryVariants(i), True) = 0 Then
                     blnFinalIsEuroCountry = True
                     Exit For
                 End If
             Next
 
             'Added 23/02/2021 as there may be other reasons why the tax code shouldn't be applied.
-            strEuroVariantsFinalCountry = Split(strCountryUKVariants, "|")
-            qw_high = strEuroVariantsFinalCountry.GetUpperBound(0)
+            strCountryVariants = Split(strCountryUKVariants, "|")
+            qw_high = strCountryVariants.GetUpperBound(0)
 
             For i = 0 To qw_high
-                If String.Compare(IIf(String.IsNullOrEmpty(strQW), "", strQW), strEuroVariantsFinalCountry(i), True) = 0 Then
+                If String.Compare(IIf(String.IsNullOrEmpty(strQW), "", strQW), strCountryVariants(i), True) = 0 Then
                     blnFinalIsUKCountry = True
                     Exit For
                 End If
