@@ -144,8 +144,8 @@ Public Class Application
         Dim str As String
         Dim i As Integer
         Dim qwstr() As String
-        Dim str1 As String
-        Dim str2 As String
+        Dim sSearch As String
+        Dim sValue As String
         Dim qwdocfunc As Object
 
         ' Every name here is expanded as "&QWDH_" plus the name, in list order, and matching
@@ -166,11 +166,11 @@ Public Class Application
         i = qwdocfunc.GetActiveDocumentIndex
         If i <> -1 Then
             For i = qwstr_low To qwstr_high
-                str1 = "&QWDH_" & qwstr(i)
+                sSearch = "&QWDH_" & qwstr(i)
                 ' Checking first avoids a COM call for tokens the text does not contain.
-                If InStr(str, str1, CompareMethod.Text) > 0 Then
-                    str2 = qwdocfunc.GetDocumentHeaderValue(qwstr(i))
-                    str = Replace(str, str1, str2, , , CompareMethod.Text)
+                If InStr(str, sSearch, CompareMethod.Text) > 0 Then
+                    sValue = qwdocfunc.GetDocumentHeaderValue(qwstr(i))
+                    str = Replace(str, sSearch, sValue, , , CompareMethod.Text)
                 End If
             Next
         End If
@@ -187,8 +187,8 @@ Public Class Application
         Dim rstr As String
         Dim i As Integer
         Dim qwstr() As String
-        Dim str1 As String
-        Dim str2 As String
+        Dim sSearch As String
+        Dim sValue As String
         Dim qwitemfunc As Object
 
         ' Same ordering rule as the header list: ManufacturerPartNumber before Manufacturer,
@@ -209,10 +209,10 @@ Public Class Application
         ' GetActiveDocumentIndex instead.
         If i <> -2 Then
             For i = qwstr_low To qwstr_high
-                str1 = "&QWDI_" & qwstr(i)
-                If InStr(rstr, str1, CompareMethod.Text) > 0 Then
-                    str2 = qwitemfunc.LineItemGetValue(row, qwstr(i))
-                    rstr = Replace(rstr, str1, str2, , , CompareMethod.Text)
+                sSearch = "&QWDI_" & qwstr(i)
+                If InStr(rstr, sSearch, CompareMethod.Text) > 0 Then
+                    sValue = qwitemfunc.LineItemGetValue(row, qwstr(i))
+                    rstr = Replace(rstr, sSearch, sValue, , , CompareMethod.Text)
                 End If
             Next
         End If
