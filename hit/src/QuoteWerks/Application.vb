@@ -395,7 +395,6 @@ Public Class Application
         Dim strCurrencyAbbrPurchase As String
         Dim sngExchangeRateSales As Single
         Dim sngExchangeRatePurchase As Single
-        Dim int1 As Integer
         Dim iQWLineType As Integer
         Dim strItemCode As String
         Dim strDescription As String
@@ -419,8 +418,8 @@ Public Class Application
         Dim docSalesTax As Single
         Dim strVendorCode As String
         Dim iLineIsSelected As Boolean
-        Dim iHitLineAttribute As Hit.Document.hitLineAttribute
-        Dim iHitLineType As Hit.Document.hitLineType
+        Dim iHitLineAttribute As hit.Document.hitLineAttribute
+        Dim iHitLineType As hit.Document.hitLineType
 
         Dim NominalCodeSales As String
         Dim NominalCodePurchase As String

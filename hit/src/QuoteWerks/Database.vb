@@ -964,7 +964,7 @@ Public Class Database
             Dim dr As OleDbDataReader = cmd.ExecuteReader
             If dr.HasRows Then
                 dr.Read()
-                c = New contact(dr)
+                c = New Contact(dr)
                 bol = True
             End If
             dr.Close()
@@ -998,7 +998,7 @@ Public Class Database
                     Exit Do
                 Loop
                 If bFound Then
-                    c = New contact(dr)
+                    c = New Contact(dr)
                     bol = True
                 End If
             End If
