@@ -1375,8 +1375,8 @@ Public Class Database
     Public Function ParseMacroStringSupplier(ByRef strVendor As String, ByRef strParse As String) As String
         Dim i As Integer
         Dim arrFields() As String
-        Dim intFllwr As Integer
-        Dim intFupr As Integer
+        Dim intLower As Integer
+        Dim intUpper As Integer
         Dim strFind As String
         Dim strReplace As String
         Dim intID As Integer = -1
@@ -1384,8 +1384,8 @@ Public Class Database
         arrFields = Split("AccountNumber,CompanyName,CostModifier,DefaultNotes,Department,Email,ID,MinOrderAmount,MinOrderFee,Mobile,Name,ReturnAddress1,ReturnAddress2," &
                           "ReturnAddress3,ReturnCity,ReturnContact,ReturnCountry,ReturnFax,ReturnPhone,ReturnPostalCode,ReturnState,Address1,Address2,Address3,City,State," &
                           "PostalCode,Country,PhoneExt,Phone,FaxExt,Fax,SalesRep,Terms,Title,FreeShippingMinimum", ",")
-        intFllwr = arrFields.GetLowerBound(0)
-        intFupr = arrFields.GetUpperBound(0)
+        intLower = arrFields.GetLowerBound(0)
+        intUpper = arrFields.GetUpperBound(0)
         ParseMacroStringSupplier = strParse
         If strVendor <> Nothing Then
             Dim strSupplierID As String = GetSupplierDetail(strVendor, My.Settings.QWVEField_ID)
@@ -1395,7 +1395,7 @@ Public Class Database
         End If
 
         If intID > 0 Then
-            For i = intFllwr To intFupr
+            For i = intLower To intUpper
                 strFind = "&QWVE_" & arrFields(i)
                 If InStr(ParseMacroStringSupplier, strFind, vbTextCompare) > 0 Then
                     strReplace = GetSupplierDetail(strVendor, arrFields(i))
