@@ -220,14 +220,14 @@ Public Class Application
     ''' </summary>
     Public Function IsActiveDocDirty() As Boolean
 
-        Dim m_iDocIndex As Integer
+        Dim iDocIndex As Integer
         Dim bReturn As Boolean = False
 
         With m_qwapp.DocFunctions
 
-            m_iDocIndex = .GetActiveDocumentIndex
+            iDocIndex = .GetActiveDocumentIndex
 
-            If m_iDocIndex <> -1 Then
+            If iDocIndex <> -1 Then
                 bReturn = m_qwapp.DocFunctions.DocumentChanged
             End If
 
