@@ -385,16 +385,7 @@ Public Class Application
         Dim blnFinalIsEuroCountry As Boolean
         Dim blnFinalIsUKCountry As Boolean
         Dim strCountryVariable As String
-        Dim qw_low As Integer
         Dim qw_high As Integer
-        Dim strTitle As String
-        Dim strDirections As String
-        Dim strURL As String
-        Dim strField As String
-        Dim strCurrencyAbbrSales As String
-        Dim strCurrencyAbbrPurchase As String
-        Dim sngExchangeRateSales As Single
-        Dim sngExchangeRatePurchase As Single
         Dim iQWLineType As Integer
         Dim strItemCode As String
         Dim strDescription As String
@@ -402,8 +393,6 @@ Public Class Application
         Dim strProductCode As String
         Dim strCommentPurchase As String
         Dim docTaxRate As Single
-        Dim docTaxCode As String
-        Dim docItemType As Integer
         Dim docQtyInSage As Single
         Dim docQtyGroupMultiplier As Single
         Dim docUnitPriceSales As Single
@@ -421,9 +410,6 @@ Public Class Application
         Dim iHitLineAttribute As hit.Document.hitLineAttribute
         Dim iHitLineType As hit.Document.hitLineType
 
-        Dim NominalCodeSales As String
-        Dim NominalCodePurchase As String
-        Dim DepartmentNumber As String
         Dim sngCarriageTaxPurchase As Single
         Dim sngCarriagePurchase As Single
 
