@@ -385,7 +385,7 @@ Public Class Application
         Dim blnFinalIsEuroCountry As Boolean
         Dim blnFinalIsUKCountry As Boolean
         Dim strCountryVariable As String
-        Dim qw_high As Integer
+        Dim iVariantsUpper As Integer
         Dim iQWLineType As Integer
         Dim strItemCode As String
         Dim strDescription As String
@@ -519,9 +519,9 @@ Public Class Application
         ' case. For example, "fr" matches the list "France|FR".
         If String.Compare(confmain.GetOption("EnableEuroTaxCode"), "True", True) = 0 Then
             strCountryVariants = Split(strCountryEuroVariants, "|")
-            qw_high = strCountryVariants.GetUpperBound(0)
+            iVariantsUpper = strCountryVariants.GetUpperBound(0)
 
-            For i = 0 To qw_high
+            For i = 0 To iVariantsUpper
                 If String.Compare(IIf(String.IsNullOrEmpty(strQW), "", strQW), strCountryVariants(i), True) = 0 Then
                     blnFinalIsEuroCountry = True
                     Exit For
@@ -530,9 +530,9 @@ Public Class Application
 
             'Added 23/02/2021 as there may be other reasons why the tax code shouldn't be applied.
             strCountryVariants = Split(strCountryUKVariants, "|")
-            qw_high = strCountryVariants.GetUpperBound(0)
+            iVariantsUpper = strCountryVariants.GetUpperBound(0)
 
-            For i = 0 To qw_high
+            For i = 0 To iVariantsUpper
                 If String.Compare(IIf(String.IsNullOrEmpty(strQW), "", strQW), strCountryVariants(i), True) = 0 Then
                     blnFinalIsUKCountry = True
                     Exit For
