@@ -87,14 +87,14 @@ Public Class Application
     Public Function SetActiveDocValue(ByRef sField As String, ByRef sValue As String) As Boolean
         Dim bret As Boolean
         Dim qwdocfunc As Object
-        Dim idocfunc As Object
+        Dim oRetVal As Object
 
         bret = False
         qwdocfunc = m_qwapp.DocFunctions
         If CInt(qwdocfunc.GetActiveDocumentIndex) <> -1 Then
-            idocfunc = qwdocfunc.SetDocumentHeaderValue(sField, sValue, True)
+            oRetVal = qwdocfunc.SetDocumentHeaderValue(sField, sValue, True)
             ' Only a return value of 0 counts as success.
-            If idocfunc = 0 Then
+            If oRetVal = 0 Then
                 bret = True
             End If
         End If
@@ -110,13 +110,13 @@ Public Class Application
     Public Function SetActiveDocValue(ByRef sField As String, ByRef bValue As Boolean) As Boolean
         Dim bret As Boolean
         Dim qwdocfunc As Object
-        Dim idocfunc As Object
+        Dim oRetVal As Object
 
         bret = False
         qwdocfunc = m_qwapp.DocFunctions
         If CInt(qwdocfunc.GetActiveDocumentIndex) <> -1 Then
-            idocfunc = qwdocfunc.SetDocumentHeaderValue(sField, bValue, True)
-            If idocfunc = 0 Then
+            oRetVal = qwdocfunc.SetDocumentHeaderValue(sField, bValue, True)
+            If oRetVal = 0 Then
                 bret = True
             End If
         End If
