@@ -1540,7 +1540,7 @@ Imports hit.CRM
     'Sales Document Header Overrides array
     Private m_overrideFieldsSales() As String = New String(-1) {}
     Private m_overrideValuesSales() As String = New String(-1) {}
-    Private m_OverrideBlanksSales() As Boolean = New Boolean(-1) {}
+    Private m_overridePresSales() As Boolean = New Boolean(-1) {}
 
     Public ReadOnly Property OverrideFieldsSales() As String()
         Get
@@ -1568,13 +1568,13 @@ Imports hit.CRM
 
     Public ReadOnly Property OverridePresSales() As Boolean()
         Get
-            Return (m_OverrideBlanksSales)
+            Return (m_overridePresSales)
         End Get
     End Property
 
     Public ReadOnly Property OverridePresSales(ByVal Index As Integer) As Boolean
         Get
-            Return (m_OverrideBlanksSales(Index))
+            Return (m_overridePresSales(Index))
         End Get
     End Property
 
@@ -1589,7 +1589,7 @@ Imports hit.CRM
     'Purchase Document Header Overrides array
     Private m_overrideFieldsPurchase() As String = New String(-1) {}
     Private m_overrideValuesPurchase() As String = New String(-1) {}
-    Private m_OverrideBlanksPurchase() As Boolean = New Boolean(-1) {}
+    Private m_overridePresPurchase() As Boolean = New Boolean(-1) {}
 
     Public ReadOnly Property OverrideFieldsPurchase() As String()
         Get
@@ -1617,13 +1617,13 @@ Imports hit.CRM
 
     Public ReadOnly Property OverridePresPurchase() As Boolean()
         Get
-            Return (m_OverrideBlanksPurchase)
+            Return (m_overridePresPurchase)
         End Get
     End Property
 
     Public ReadOnly Property OverridePresPurchase(ByVal Index As Integer) As Boolean
         Get
-            Return (m_OverrideBlanksPurchase(Index))
+            Return (m_overridePresPurchase(Index))
         End Get
     End Property
 
@@ -2564,10 +2564,10 @@ Imports hit.CRM
 
     ''' <summary>
     ''' Field names are unique, compared case-insensitively. A repeated field keeps its first value
-    ''' and blank flag and silently drops the new ones, yet the function still returns True. The
+    ''' and pre flag and silently drops the new ones, yet the function still returns True. The
     ''' three arrays stay aligned by index, and failures are rethrown as ApplicationException.
     ''' </summary>
-    Public Function AddOverrideSales(ByRef sField As String, ByRef sValue As String, ByRef bBlank As Boolean) As Boolean
+    Public Function AddOverrideSales(ByRef sField As String, ByRef sValue As String, ByRef bPre As Boolean) As Boolean
 
         AddOverrideSales = False
 
@@ -2594,11 +2594,11 @@ Imports hit.CRM
                 ' add a new override
                 ReDim Preserve m_overrideFieldsSales(m_numOverridesSales)
                 ReDim Preserve m_overrideValuesSales(m_numOverridesSales)
-                ReDim Preserve m_OverrideBlanksSales(m_numOverridesSales)
+                ReDim Preserve m_overridePresSales(m_numOverridesSales)
 
                 m_overrideFieldsSales(m_numOverridesSales) = sField
                 m_overrideValuesSales(m_numOverridesSales) = sValue
-                m_OverrideBlanksSales(m_numOverridesSales) = bBlank
+                m_overridePresSales(m_numOverridesSales) = bPre
 
                 m_numOverridesSales += 1
 
@@ -2623,14 +2623,14 @@ Imports hit.CRM
 
         ReDim m_overrideFieldsSales(-1)
         ReDim m_overrideValuesSales(-1)
-        ReDim m_OverrideBlanksSales(-1)
+        ReDim m_overridePresSales(-1)
     End Sub
 
     ''' <summary>
     ''' Follows the same rules as AddOverrideSales but uses its own arrays, so the same field name
     ''' may appear in both the sales and the purchase lists.
     ''' </summary>
-    Public Function AddOverridePurchase(ByRef sField As String, ByRef sValue As String, ByRef bBlank As Boolean) As Boolean
+    Public Function AddOverridePurchase(ByRef sField As String, ByRef sValue As String, ByRef bPre As Boolean) As Boolean
 
         AddOverridePurchase = False
 
@@ -2657,11 +2657,11 @@ Imports hit.CRM
                 ' add a new override
                 ReDim Preserve m_overrideFieldsPurchase(m_numOverridesPurchase)
                 ReDim Preserve m_overrideValuesPurchase(m_numOverridesPurchase)
-                ReDim Preserve m_OverrideBlanksPurchase(m_numOverridesPurchase)
+                ReDim Preserve m_overridePresPurchase(m_numOverridesPurchase)
 
                 m_overrideFieldsPurchase(m_numOverridesPurchase) = sField
                 m_overrideValuesPurchase(m_numOverridesPurchase) = sValue
-                m_OverrideBlanksPurchase(m_numOverridesPurchase) = bBlank
+                m_overridePresPurchase(m_numOverridesPurchase) = bPre
 
                 m_numOverridesPurchase += 1
 
@@ -2686,7 +2686,7 @@ Imports hit.CRM
 
         ReDim m_overrideFieldsPurchase(-1)
         ReDim m_overrideValuesPurchase(-1)
-        ReDim m_OverrideBlanksPurchase(-1)
+        ReDim m_overridePresPurchase(-1)
     End Sub
 
 #End Region
