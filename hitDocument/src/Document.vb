@@ -612,10 +612,10 @@ Imports hit.CRM
     End Property
 
     'readable indexed property for LineItems
-    Public ReadOnly Property LineItems(ByVal myLineNumber As Integer) As LineItem
+    Public ReadOnly Property LineItems(ByVal index As Integer) As LineItem
         Get
             ' The index is zero-based, so LineItems(0) is the line whose LineNumber is 1.
-            Return (m_lineItems(myLineNumber))
+            Return (m_lineItems(index))
         End Get
     End Property
 
@@ -642,9 +642,9 @@ Imports hit.CRM
     End Property
 
     'readable indexed property for Vendors
-    Public ReadOnly Property Vendors(ByVal myLineNumber As Integer) As String
+    Public ReadOnly Property Vendors(ByVal index As Integer) As String
         Get
-            Return (m_vendors(myLineNumber))
+            Return (m_vendors(index))
         End Get
     End Property
 
@@ -1509,12 +1509,12 @@ Imports hit.CRM
     End Property
 
     ''' <summary>
-    ''' Renames an existing vendor slot and never adds one, so mylinenumber must lie between 0 and
+    ''' Renames an existing vendor slot and never adds one, so index must lie between 0 and
     ''' NumVendors - 1 or IndexOutOfRangeException is thrown. There is no duplicate check, so two
     ''' slots can end up with the same name; AddVendor then matches the first of them.
     ''' </summary>
-    Public Sub SetVendors(ByRef mylinenumber As Integer, ByRef strName As String)
-        m_vendors(mylinenumber) = strName
+    Public Sub SetVendors(ByRef index As Integer, ByRef strName As String)
+        m_vendors(index) = strName
     End Sub
 
     Private m_vatNumber As String = ""
