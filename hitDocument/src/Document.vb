@@ -2230,26 +2230,26 @@ Imports hit.CRM
     ''' </summary>
     Public Function ListProductsWithoutNC(ByRef sPre As String, ByRef sSep As String, ByRef sSuf As String) As String
 
-        Dim m_strList As String = ""
+        Dim strList As String = ""
         Dim iRow As Integer
 
 
         For iRow = 0 To m_numLineItems - 1
             If Me.m_lineItems(iRow).LineType = hitLineType.ProductService Then
                 If m_lineItems(iRow).SalesNominalCode = "" Then
-                    m_strList = m_strList & sPre & m_lineItems(iRow).Code & sSep & m_lineItems(iRow).ShortNameSales & sSuf
+                    strList = strList & sPre & m_lineItems(iRow).Code & sSep & m_lineItems(iRow).ShortNameSales & sSuf
                 End If
 
             End If
         Next
 
-        Return (m_strList)
+        Return (strList)
 
     End Function
 
     Public Function ListProductsWithError(ByRef sPre As String, ByRef sSep As String, ByRef sSuf As String) As String
 
-        Dim m_strList As String = ""
+        Dim strList As String = ""
         Dim iRow As Integer
 
         For iRow = 0 To m_numLineItems - 1
@@ -2257,11 +2257,11 @@ Imports hit.CRM
                 ' Empty codes and names are replaced by placeholders so each row keeps the same
                 ' shape. IIf evaluates both branches before choosing one. The number shown is the
                 ' LineNumber the line reports, not its array index.
-                m_strList += sPre & "Line " & m_lineItems(iRow).LineNumber & ": " & IIf(m_lineItems(iRow).Code = "", "<No Code>", m_lineItems(iRow).Code) & sSep & IIf(m_lineItems(iRow).ShortNameSales = "", "<No Description>", m_lineItems(iRow).ShortNameSales) & sSuf
+                strList += sPre & "Line " & m_lineItems(iRow).LineNumber & ": " & IIf(m_lineItems(iRow).Code = "", "<No Code>", m_lineItems(iRow).Code) & sSep & IIf(m_lineItems(iRow).ShortNameSales = "", "<No Description>", m_lineItems(iRow).ShortNameSales) & sSuf
             End If
         Next
 
-        Return (m_strList)
+        Return (strList)
 
     End Function
 
@@ -2357,17 +2357,17 @@ Imports hit.CRM
     ''' </summary>
     Public Function HasNonStdChars(ByRef sCode As String) As Boolean
 
-        Dim l As Boolean = False
+        Dim bNonStd As Boolean = False
 
         For i = 0 To sCode.Length - 1
             If Not Char.IsLetterOrDigit(sCode.Chars(i)) Then
                 If (sCode.Chars(i) <> "_") And (sCode.Chars(i) <> "-") And (sCode.Chars(i) <> ".") And (sCode.Chars(i) <> "/") Then
-                    l = True
+                    bNonStd = True
                 End If
             End If
         Next
 
-        Return (l)
+        Return (bNonStd)
 
     End Function
 
@@ -2378,7 +2378,7 @@ Imports hit.CRM
     ''' </summary>
     Public Function HasNonStdChars(ByRef sReturn As String, ByRef sPre As String, ByRef sSuf As String) As Boolean
 
-        Dim l As Boolean = False
+        Dim bNonStd As Boolean = False
 
 
         For iRow = Me.m_lineItems.GetLowerBound(0) To Me.m_lineItems.GetUpperBound(0)
@@ -2386,13 +2386,13 @@ Imports hit.CRM
                 If HasNonStdChars(Me.m_lineItems(iRow).Code) Then
 
                     sReturn += sPre & Me.m_lineItems(iRow).Code & sSuf
-                    l = True
+                    bNonStd = True
 
                 End If
             End If
         Next
 
-        Return (l)
+        Return (bNonStd)
 
     End Function
 
