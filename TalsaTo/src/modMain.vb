@@ -117,7 +117,7 @@ Module modMain
             Dim bUseCustomerTermsCode As Boolean
             Dim bUseProductTaxClassSales As Boolean
             Dim bUseProductTaxClassPurchase As Boolean
-            Dim sSuppressValidationCheckDirty As Boolean
+            Dim bSuppressValidationCheckDirty As Boolean
 
             'Declare Settings file(s)
             Dim confMain As Settings
@@ -168,8 +168,8 @@ Module modMain
                     psSageDocumentType = confDoc.GetOption(psQWDocumentType, psQWDocumentStatus, "SageDocumentType")
                     ' The option text is converted implicitly to Boolean. "True" or "False"
                     ' convert, and other text throws into the outer handler.
-                    sSuppressValidationCheckDirty = confMain.GetOption("SuppressValidationCheckDirty")
-                    bResult = ValidateQuoteWerksDoc(QWApp, sSuppressValidationCheckDirty)
+                    bSuppressValidationCheckDirty = confMain.GetOption("SuppressValidationCheckDirty")
+                    bResult = ValidateQuoteWerksDoc(QWApp, bSuppressValidationCheckDirty)
                 End If
             End If
 
