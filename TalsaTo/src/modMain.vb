@@ -1233,9 +1233,9 @@ Module modMain
     ''' <remarks>Updates the QuoteWerks quote status, locks the QuoteWerks document, writes the Sage MAS DocNo and/or the CreationDate back to QuoteWerks.</remarks>
     Private Sub Complete(ByRef QWApp As hit.QuoteWerks.Application, ByRef sCheckDocNo As String, ByRef sSageSalesDocRef As String, ByRef sSagePurchaseDocRef As String, ByRef confMain As Settings, ByRef confDoc As Settings)
         Dim bLockDocument As Boolean
-        Dim sDNTLDField As String
+        Dim sPDField As String
         Dim sSDField As String
-        Dim bsUpdateStatusValue As String
+        Dim sUpdateStatusValue As String
         Dim sCreationDateDest As String
         Dim sCreationDateValue As String
 
@@ -1245,10 +1245,10 @@ Module modMain
         If StrComp(sReadDocNo, sCheckDocNo, CompareMethod.Text) = 0 Then
             'All is cool so we can complete the Quote
             'Get the status value to set the QW document to after creating the MAS doc(s)
-            bsUpdateStatusValue = confDoc.GetOption(psQWDocumentType, psQWDocumentStatus, "QWEndingStatus")
+            sUpdateStatusValue = confDoc.GetOption(psQWDocumentType, psQWDocumentStatus, "QWEndingStatus")
             ' The ending status is looked up with the type and status read at the start of the
             ' run, not the current values.
-            QWApp.SetActiveDocValue("DocStatus", bsUpdateStatusValue)
+            QWApp.SetActiveDocValue("DocStatus", sUpdateStatusValue)
 
             'Should the document be locked - test the attribute
             bLockDocument = Not (String.Compare(confMain.GetOption("DoNotLockDocument"), "True", True) = 0)
@@ -1261,16 +1261,16 @@ Module modMain
             'Is the DocNo to be transferred to Quote from Sage (and there is no Service call to do this) then use
             If Boolean.Parse(confMain.GetOption("SageDocNumberTransferred")) Then
                 sSDField = confMain.GetOption("SageSalesDocNumberDest")
-                sDNTLDField = confMain.GetOption("SagePurchaseDocNumberDest")
+                sPDField = confMain.GetOption("SagePurchaseDocNumberDest")
                 ' Both references must be present for the combined write. When both destinations
                 ' name the same field, one value carries both, for example "1205, 1205A, 1205B".
                 ' Otherwise each goes to its own field.
                 If Not String.IsNullOrEmpty(sSageSalesDocRef) And Not String.IsNullOrEmpty(sSagePurchaseDocRef) Then
                     'There are significant businesses that do not use 'Sales Doc' numbering as the Sales and Purchasing documents are interlinked
-                    If StrComp(sSDField, sDNTLDField, CompareMethod.Text) = 0 Then
+                    If StrComp(sSDField, sPDField, CompareMethod.Text) = 0 Then
                         QWApp.SetActiveDocValue(sSDField, sSageSalesDocRef + ", " + sSagePurchaseDocRef)
                     Else
-                        QWApp.SetActiveDocValue(sDNTLDField, sSagePurchaseDocRef)
+                        QWApp.SetActiveDocValue(sPDField, sSagePurchaseDocRef)
                         QWApp.SetActiveDocValue(sSDField, sSageSalesDocRef)
                     End If
                 Else
@@ -1279,7 +1279,7 @@ Module modMain
                         QWApp.SetActiveDocValue(sSDField, sSageSalesDocRef)
                     End If
                     If Not String.IsNullOrEmpty(sSagePurchaseDocRef) Then
-                        QWApp.SetActiveDocValue(sDNTLDField, sSagePurchaseDocRef)
+                        QWApp.SetActiveDocValue(sPDField, sSagePurchaseDocRef)
                     End If
                 End If
             End If
