@@ -100,7 +100,7 @@ Module modMain
             Dim bUseVendorTaxSchedule As Boolean
             Dim bPurchaseDocNoForMAS As Boolean
             Dim bSalesDocNoForMAS As Boolean
-            Dim sSageDocNo As String
+            Dim sSagePurchaseDocNo As String
             Dim sSalesDocNoIncr As String
             Dim sPurchaseDocNoIncr As String
             Dim iSalesDocNoIncr As Integer
@@ -458,7 +458,7 @@ Module modMain
                 bPurchaseDocNoForMAS = IIf(String.Compare(confMain.GetOption("TransferQWDocNoForMASPurchase"), "True", True) = 0, True, False)
                 sPurchaseDocNoIncr = confMain.GetOption("TransferQWDocNoForMASPurchaseIncr")
                 iPurchDocNoIncr = Integer.Parse(IIf(IsNumeric(sPurchaseDocNoIncr), sPurchaseDocNoIncr, 0))
-                sSageDocNo = IIf(bPurchaseDocNoForMAS = True, (doc.CodeNumber + iPurchDocNoIncr).ToString, "")
+                sSagePurchaseDocNo = IIf(bPurchaseDocNoForMAS = True, (doc.CodeNumber + iPurchDocNoIncr).ToString, "")
                 bTransferDocHeaderSales = IIf(String.Compare(confMain.GetOption("TransferDocHeaderSales"), "True", True) = 0, True, False)
                 optHeaderField = confMain.GetOption("TransferDocHeaderSalesCode")
                 ' A blank code setting falls back to "/C" for the header comment line.
@@ -496,7 +496,7 @@ Module modMain
                     Case "A/R Credit Memo"
                         bResult = SDO.ARCreditCreate(doc, doc.SageSalesDocNo, confDoc.GetOption(psQWDocumentType, psQWDocumentStatus, "BatchNo"), bChangeSignSales, bStopExcludeLines, bStopDontPrintLines, bTransferComments, bTransferZeroQtySales, bTransferZeroPriceSales, bOverrideCostSales, bOverridePriceSales, bTransferDocHeaderSales, sDocHeaderSalesCode, sDocHeaderSalesValue, bUseProductTaxClassSales)
                     Case "P/O Purchase Order"
-                        bResult = CreatePOs(doc, SDO, sPurchaseDocs, bChangeSignSales, bStopExcludeLines, bStopDontPrintLines, bTransferCommentsPurchase, bTransferZeroQtyPurchase, bTransferZeroPricePurchase, bTransferCharges, bTransferDiscounts, bCreatePO, bOverridePricePurchase, bPurchaseDocNoForMAS, sSageDocNo, bTransferDocHeaderPurchase, sDocHeaderPurchaseCode, sDocHeaderPurchaseValue, bUseProductTaxClassPurchase)
+                        bResult = CreatePOs(doc, SDO, sPurchaseDocs, bChangeSignSales, bStopExcludeLines, bStopDontPrintLines, bTransferCommentsPurchase, bTransferZeroQtyPurchase, bTransferZeroPricePurchase, bTransferCharges, bTransferDiscounts, bCreatePO, bOverridePricePurchase, bPurchaseDocNoForMAS, sSagePurchaseDocNo, bTransferDocHeaderPurchase, sDocHeaderPurchaseCode, sDocHeaderPurchaseValue, bUseProductTaxClassPurchase)
                     Case Else
                         If psSageDocumentType = "S/O Quote & P/O Purchase Order" Then
                             ' The next number is only fetched when the QuoteWerks number is not
@@ -529,7 +529,7 @@ Module modMain
                                 End If
 
                                 'Create the Purchase Order(s) and link the Sales Doc Ref to the Purchase Order number(s)
-                                bResult = CreatePOs(doc, SDO, sPurchaseDocs, bChangeSignSales, bStopExcludeLines, bStopDontPrintLines, bTransferCommentsPurchase, bTransferZeroQtyPurchase, bTransferZeroPricePurchase, bTransferCharges, bTransferDiscounts, bCreatePO, bOverridePricePurchase, bPurchaseDocNoForMAS, sSageDocNo, bTransferDocHeaderPurchase, sDocHeaderPurchaseCode, sDocHeaderPurchaseValue, bUseProductTaxClassPurchase)
+                                bResult = CreatePOs(doc, SDO, sPurchaseDocs, bChangeSignSales, bStopExcludeLines, bStopDontPrintLines, bTransferCommentsPurchase, bTransferZeroQtyPurchase, bTransferZeroPricePurchase, bTransferCharges, bTransferDiscounts, bCreatePO, bOverridePricePurchase, bPurchaseDocNoForMAS, sSagePurchaseDocNo, bTransferDocHeaderPurchase, sDocHeaderPurchaseCode, sDocHeaderPurchaseValue, bUseProductTaxClassPurchase)
                             End If
                             ' This runs only if the purchase orders succeeded. A failed purchase
                             ' order therefore leaves no quote in Sage MAS.
@@ -568,7 +568,7 @@ Module modMain
                                 End If
 
                                 'Create the Purchase Order(s) and link the Sales Doc Ref to the Purchase Order number(s)
-                                bResult = CreatePOs(doc, SDO, sPurchaseDocs, bChangeSignSales, bStopExcludeLines, bStopDontPrintLines, bTransferCommentsPurchase, bTransferZeroQtyPurchase, bTransferZeroPricePurchase, bTransferCharges, bTransferDiscounts, bCreatePO, bOverridePricePurchase, bPurchaseDocNoForMAS, sSageDocNo, bTransferDocHeaderPurchase, sDocHeaderPurchaseCode, sDocHeaderPurchaseValue, bUseProductTaxClassPurchase)
+                                bResult = CreatePOs(doc, SDO, sPurchaseDocs, bChangeSignSales, bStopExcludeLines, bStopDontPrintLines, bTransferCommentsPurchase, bTransferZeroQtyPurchase, bTransferZeroPricePurchase, bTransferCharges, bTransferDiscounts, bCreatePO, bOverridePricePurchase, bPurchaseDocNoForMAS, sSagePurchaseDocNo, bTransferDocHeaderPurchase, sDocHeaderPurchaseCode, sDocHeaderPurchaseValue, bUseProductTaxClassPurchase)
                             End If
                             ' The sales order is only created after the purchase orders succeed.
                             ' SalesNotes03 takes their number list unless it already holds text.
@@ -608,7 +608,7 @@ Module modMain
                                 End If
 
                                 'Create the Purchase Order(s) and link the Sales Doc Ref to the Purchase Order number(s)
-                                bResult = CreatePOs(doc, SDO, sPurchaseDocs, bChangeSignSales, bStopExcludeLines, bStopDontPrintLines, bTransferCommentsPurchase, bTransferZeroQtyPurchase, bTransferZeroPricePurchase, bTransferCharges, bTransferDiscounts, bCreatePO, bOverridePricePurchase, bPurchaseDocNoForMAS, sSageDocNo, bTransferDocHeaderPurchase, sDocHeaderPurchaseCode, sDocHeaderPurchaseValue, bUseProductTaxClassPurchase)
+                                bResult = CreatePOs(doc, SDO, sPurchaseDocs, bChangeSignSales, bStopExcludeLines, bStopDontPrintLines, bTransferCommentsPurchase, bTransferZeroQtyPurchase, bTransferZeroPricePurchase, bTransferCharges, bTransferDiscounts, bCreatePO, bOverridePricePurchase, bPurchaseDocNoForMAS, sSagePurchaseDocNo, bTransferDocHeaderPurchase, sDocHeaderPurchaseCode, sDocHeaderPurchaseValue, bUseProductTaxClassPurchase)
                             End If
                             ' The invoice is only created after the purchase orders succeed.
                             If bResult Then
@@ -647,7 +647,7 @@ Module modMain
                                 End If
 
                                 'Create the Purchase Order(s) and link the Sales Doc Ref to the Purchase Order number(s)
-                                bResult = CreatePOs(doc, SDO, sPurchaseDocs, bChangeSignSales, bStopExcludeLines, bStopDontPrintLines, bTransferCommentsPurchase, bTransferZeroQtyPurchase, bTransferZeroPricePurchase, bTransferCharges, bTransferDiscounts, bCreatePO, bOverridePricePurchase, bPurchaseDocNoForMAS, sSageDocNo, bTransferDocHeaderPurchase, sDocHeaderPurchaseCode, sDocHeaderPurchaseValue, bUseProductTaxClassPurchase)
+                                bResult = CreatePOs(doc, SDO, sPurchaseDocs, bChangeSignSales, bStopExcludeLines, bStopDontPrintLines, bTransferCommentsPurchase, bTransferZeroQtyPurchase, bTransferZeroPricePurchase, bTransferCharges, bTransferDiscounts, bCreatePO, bOverridePricePurchase, bPurchaseDocNoForMAS, sSagePurchaseDocNo, bTransferDocHeaderPurchase, sDocHeaderPurchaseCode, sDocHeaderPurchaseValue, bUseProductTaxClassPurchase)
                             End If
                             ' The A/R invoice is only created after the purchase orders succeed,
                             ' with their numbers in SalesNotes03 unless it already holds text.
