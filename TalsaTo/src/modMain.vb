@@ -819,7 +819,6 @@ Module modMain
         'Attempt to search Sage MAS for Account References matching information stored on the QuoteWerks Document
 
         Dim bResult As Boolean = False
-        Dim bTempResult As Boolean
         Dim bProductMatch As Boolean
         Dim bResultCustomer As Boolean = False
         Dim bResultProduct As Boolean = True
@@ -991,8 +990,7 @@ Module modMain
         ' The first three characters give the module prefix: "S/O", "A/R" or "P/O". The combined
         ' types all start with their sales module, so "S/O Invoice & P/O Purchase Order" gives
         ' "S/O".
-        bTempResult = oSage.LineItemGetDetails(Left(psSageDocumentType, 3), bSupplier, doc, confMain.GetOption("ProductNotExistAllowed"), confMain.GetOption("ProductDefaultCodeTaxable"), confMain.GetOption("ProductDefaultCodeNonTaxable"), frm, False, sOverrideCostField, sOverridePriceField, bRemoveSpaces, bCreateProducts, sProductLine, sProductType, bUseCost, bUseSelling, bProductMatch)
-        bResultProduct = bTempResult
+        bResultProduct = oSage.LineItemGetDetails(Left(psSageDocumentType, 3), bSupplier, doc, confMain.GetOption("ProductNotExistAllowed"), confMain.GetOption("ProductDefaultCodeTaxable"), confMain.GetOption("ProductDefaultCodeNonTaxable"), frm, False, sOverrideCostField, sOverridePriceField, bRemoveSpaces, bCreateProducts, sProductLine, sProductType, bUseCost, bUseSelling, bProductMatch)
         ' Charge lines are not checked separately here, so this flag is always True.
         bResultCharge = True
 
