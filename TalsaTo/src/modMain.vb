@@ -1501,7 +1501,7 @@ Module modMain
             If iNumChars > 0 Then sFind = Left(sFind, iNumChars)
 
             'Loop round each record/Use 'InStr' or 'StrComp' method
-            For iLoop = CInt(sCode.GetLowerBound(0)) To iMax
+            For iLoop = sCode.GetLowerBound(0) To iMax
                 'Reset flag
                 bResult = False
                 'Get string
