@@ -172,7 +172,7 @@ Public Class frmSupplierWizard
 
     End Function
 
-    Private Sub frmProductWizard_Load(ByVal sender As Object, ByVal e As System.EventArgs) Handles MyBase.Load
+    Private Sub frmSupplierWizard_Load(ByVal sender As Object, ByVal e As System.EventArgs) Handles MyBase.Load
 
         Try
 
@@ -297,7 +297,7 @@ Public Class frmSupplierWizard
 
     End Sub
 
-    Private Sub frmProductWizard_FormClosing(ByVal sender As Object, ByVal e As System.Windows.Forms.FormClosingEventArgs) Handles Me.FormClosing
+    Private Sub frmSupplierWizard_FormClosing(ByVal sender As Object, ByVal e As System.Windows.Forms.FormClosingEventArgs) Handles Me.FormClosing
 
         If bShowCloseMsg Then
 
@@ -397,7 +397,7 @@ Public Class frmSupplierWizard
     ''' The vendor number is upper-cased when the field is left. The text box limits it to 7
     ''' characters.
     ''' </summary>
-    Private Sub txtAccountRef_Leave(ByVal sender As Object, ByVal e As System.EventArgs) Handles txtCode.Leave
+    Private Sub txtCode_Leave(ByVal sender As Object, ByVal e As System.EventArgs) Handles txtCode.Leave
         sender.Text = UCase(sender.Text)
     End Sub
 
