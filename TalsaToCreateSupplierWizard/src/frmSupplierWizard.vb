@@ -60,32 +60,32 @@ Public Class frmSupplierWizard
     ''' </summary>
     Private Function InitialiseRegistered() As Boolean
 
-        Dim bRegisteredOK As Boolean = True
+        Dim bContinue As Boolean = True
         Dim bSageConnected As Boolean = False
         Dim sageConnection As hit.SageMAS90.Functions = Nothing
 
         Try
 
-            If bRegisteredOK Then
+            If bContinue Then
 
                 'Read the config file
                 confMain = New Settings(IIf(String.IsNullOrEmpty(My.Settings.ConfigFileNameMain), My.Application.Info.DirectoryPath & "\cit_main.xml", My.Settings.ConfigFileNameMain))
                 confDoc = New Settings(IIf(String.IsNullOrEmpty(My.Settings.ConfigFileNameDoc), My.Application.Info.DirectoryPath & "\cit_doc.xml", My.Settings.ConfigFileNameDoc))
 
-                bRegisteredOK = confMain.Initialised And confDoc.Initialised
+                bContinue = confMain.Initialised And confDoc.Initialised
 
             End If
 
-            If bRegisteredOK Then
+            If bContinue Then
 
                 'Connect to Sage MAS
                 sageConnection = New hit.SageMAS90.Functions(confMain.GetOption("SageLogon"), confMain.GetOption("SagePassword"), confMain.GetOption("SageMASHomePath"), confMain.GetOption("SageDefaultCompany"))
                 bSageConnected = sageConnection.Connect("SY_Session")
-                bRegisteredOK = bSageConnected
+                bContinue = bSageConnected
 
             End If
 
-            If bRegisteredOK Then
+            If bContinue Then
 
                 Dim myGeneralFunctions As New hit.Shared.General.Functions
 
@@ -163,7 +163,7 @@ Public Class frmSupplierWizard
 
             End If
 
-            InitialiseRegistered = bRegisteredOK
+            InitialiseRegistered = bContinue
 
         Finally
             If bSageConnected Then sageConnection.Disconnect()
