@@ -409,7 +409,7 @@ Public Class frmSupplierWizard
         Dim myGeneralFunctions As New hit.Shared.General.Functions
 
         Dim bSageConnected As Boolean = False
-        Dim bAliasExists As Boolean
+        Dim bVendorExists As Boolean
         Dim bVendorCreated As Boolean = False
 
         'Connect to Sage MAS
@@ -422,9 +422,9 @@ Public Class frmSupplierWizard
             If ValidateVendor() Then
 
                 'Vendor Exists?
-                bAliasExists = sageConnection.APVendorCheckAccount(txtCode.Text)
+                bVendorExists = sageConnection.APVendorCheckAccount(txtCode.Text)
 
-                If bAliasExists Then
+                If bVendorExists Then
 
                     ' This is an ApplicationException, so btnFinish_Click shows it as an ordinary
                     ' error rather than a fatal one.
