@@ -182,7 +182,7 @@ Public Class frmSupplierWizard
 
             ' The caption's {0}.{1:0}.{2:0} placeholders are filled with the version. For example,
             ' version 2.1.5 gives "v2.1.5".
-            Me.Text() = (String.Format(Me.Text(), My.Application.Info.Version.Major, My.Application.Info.Version.Minor, My.Application.Info.Version.Build))
+            Me.Text = String.Format(Me.Text, My.Application.Info.Version.Major, My.Application.Info.Version.Minor, My.Application.Info.Version.Build)
 
             ' The result also decides whether closing the form asks for confirmation. After a
             ' failed start the form closes without asking.
@@ -360,7 +360,7 @@ Public Class frmSupplierWizard
     ''' before reaching the Complete page.
     ''' </summary>
     Private Sub pan1_Intro_VisibleChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles pan1_Intro.VisibleChanged
-        If CBool(sender.Visible) Then
+        If sender.Visible Then
 
             Me.btnBack.Enabled = False
             Me.btnFinish.Enabled = False
@@ -375,7 +375,7 @@ Public Class frmSupplierWizard
     ''' Back is disabled on the mandatory page as well as on the intro page.
     ''' </summary>
     Private Sub pan2_Mandatory_VisibleChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles pan2_Mandatory.VisibleChanged
-        If CBool(sender.Visible) Then
+        If sender.Visible Then
             Me.btnBack.Enabled = False
         Else
             Me.btnBack.Enabled = True
@@ -386,7 +386,7 @@ Public Class frmSupplierWizard
     ''' Next is disabled only on the Complete page because it has no following page.
     ''' </summary>
     Private Sub pan10_Complete_VisibleChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles pan10_Complete.VisibleChanged
-        If CBool(sender.Visible) Then
+        If sender.Visible Then
             Me.btnNext.Enabled = False
         Else
             Me.btnNext.Enabled = True
