@@ -5,7 +5,6 @@ Imports hit.Shared.Config
 Imports hit.Shared.General
 Imports hit.Shared.Response
 Imports hit.SageMAS90
-Imports hit.TalsaTo
 
 Public Class frmSupplierWizard
 
