@@ -200,8 +200,8 @@ Public Class frmRegistration
             End If
 
             'Rename the current file to .old and the new file to the current name
-            System.IO.File.Move((str_cmdFile), (str_cmdFile & ".old"))
-            System.IO.File.Move((str_cmdFile & ".new"), (str_cmdFile))
+            System.IO.File.Move(str_cmdFile, str_cmdFile & ".old")
+            System.IO.File.Move(str_cmdFile & ".new", str_cmdFile)
 
             b_result = True
 
