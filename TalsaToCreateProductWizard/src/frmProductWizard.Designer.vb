@@ -89,8 +89,8 @@ Partial Class frmProductWizard
         Me.lbl1_Title = New System.Windows.Forms.Label
         Me.pan5_PurchaseDetails = New System.Windows.Forms.Panel
         Me.chkReturns = New System.Windows.Forms.CheckBox
-        Me.cboSetupCharge = New System.Windows.Forms.CheckBox
-        Me.cboPlannedByMRP = New System.Windows.Forms.CheckBox
+        Me.chkSetupCharge = New System.Windows.Forms.CheckBox
+        Me.chkPlannedByMRP = New System.Windows.Forms.CheckBox
         Me.chkAllocateLandedCost = New System.Windows.Forms.CheckBox
         Me.chkDropShip = New System.Windows.Forms.CheckBox
         Me.chkCalculateCommission = New System.Windows.Forms.CheckBox
@@ -810,8 +810,8 @@ Partial Class frmProductWizard
         'pan5_PurchaseDetails
         '
         Me.pan5_PurchaseDetails.Controls.Add(Me.chkReturns)
-        Me.pan5_PurchaseDetails.Controls.Add(Me.cboSetupCharge)
-        Me.pan5_PurchaseDetails.Controls.Add(Me.cboPlannedByMRP)
+        Me.pan5_PurchaseDetails.Controls.Add(Me.chkSetupCharge)
+        Me.pan5_PurchaseDetails.Controls.Add(Me.chkPlannedByMRP)
         Me.pan5_PurchaseDetails.Controls.Add(Me.chkAllocateLandedCost)
         Me.pan5_PurchaseDetails.Controls.Add(Me.chkDropShip)
         Me.pan5_PurchaseDetails.Controls.Add(Me.chkCalculateCommission)
@@ -839,27 +839,27 @@ Partial Class frmProductWizard
         Me.chkReturns.UseVisualStyleBackColor = True
         Me.chkReturns.Visible = False
         '
-        'cboSetupCharge
+        'chkSetupCharge
         '
-        Me.cboSetupCharge.AutoSize = True
-        Me.cboSetupCharge.Location = New System.Drawing.Point(229, 177)
-        Me.cboSetupCharge.Name = "cboSetupCharge"
-        Me.cboSetupCharge.Size = New System.Drawing.Size(91, 17)
-        Me.cboSetupCharge.TabIndex = 9
-        Me.cboSetupCharge.Text = "Setup Charge"
-        Me.cboSetupCharge.UseVisualStyleBackColor = True
-        Me.cboSetupCharge.Visible = False
+        Me.chkSetupCharge.AutoSize = True
+        Me.chkSetupCharge.Location = New System.Drawing.Point(229, 177)
+        Me.chkSetupCharge.Name = "chkSetupCharge"
+        Me.chkSetupCharge.Size = New System.Drawing.Size(91, 17)
+        Me.chkSetupCharge.TabIndex = 9
+        Me.chkSetupCharge.Text = "Setup Charge"
+        Me.chkSetupCharge.UseVisualStyleBackColor = True
+        Me.chkSetupCharge.Visible = False
         '
-        'cboPlannedByMRP
+        'chkPlannedByMRP
         '
-        Me.cboPlannedByMRP.AutoSize = True
-        Me.cboPlannedByMRP.Location = New System.Drawing.Point(229, 154)
-        Me.cboPlannedByMRP.Name = "cboPlannedByMRP"
-        Me.cboPlannedByMRP.Size = New System.Drawing.Size(107, 17)
-        Me.cboPlannedByMRP.TabIndex = 8
-        Me.cboPlannedByMRP.Text = "Planned By MRP"
-        Me.cboPlannedByMRP.UseVisualStyleBackColor = True
-        Me.cboPlannedByMRP.Visible = False
+        Me.chkPlannedByMRP.AutoSize = True
+        Me.chkPlannedByMRP.Location = New System.Drawing.Point(229, 154)
+        Me.chkPlannedByMRP.Name = "chkPlannedByMRP"
+        Me.chkPlannedByMRP.Size = New System.Drawing.Size(107, 17)
+        Me.chkPlannedByMRP.TabIndex = 8
+        Me.chkPlannedByMRP.Text = "Planned By MRP"
+        Me.chkPlannedByMRP.UseVisualStyleBackColor = True
+        Me.chkPlannedByMRP.Visible = False
         '
         'chkAllocateLandedCost
         '
@@ -1104,8 +1104,8 @@ Partial Class frmProductWizard
     Friend WithEvents chkAllocateLandedCost As System.Windows.Forms.CheckBox
     Friend WithEvents cboRestockMethod As System.Windows.Forms.ComboBox
     Friend WithEvents lblRestockMethod As System.Windows.Forms.Label
-    Friend WithEvents cboSetupCharge As System.Windows.Forms.CheckBox
-    Friend WithEvents cboPlannedByMRP As System.Windows.Forms.CheckBox
+    Friend WithEvents chkSetupCharge As System.Windows.Forms.CheckBox
+    Friend WithEvents chkPlannedByMRP As System.Windows.Forms.CheckBox
     Friend WithEvents cboPurchaseUoM As System.Windows.Forms.ComboBox
     Friend WithEvents cboSalesUoM As System.Windows.Forms.ComboBox
     Friend WithEvents lblSalesUoM As System.Windows.Forms.Label
