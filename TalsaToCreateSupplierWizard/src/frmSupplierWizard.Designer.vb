@@ -71,7 +71,7 @@ Partial Class frmSupplierWizard
         Me.lbl4_Notes = New System.Windows.Forms.Label
         Me.lbl4_Title = New System.Windows.Forms.Label
         Me.pan7_Additional3 = New System.Windows.Forms.Panel
-        Me.chkExcemptNo = New System.Windows.Forms.CheckBox
+        Me.chkExemptNo = New System.Windows.Forms.CheckBox
         Me.chkHoldPayment = New System.Windows.Forms.CheckBox
         Me.chkCreditCard = New System.Windows.Forms.CheckBox
         Me.txtReference = New System.Windows.Forms.TextBox
@@ -570,7 +570,7 @@ Partial Class frmSupplierWizard
         '
         'pan7_Additional3
         '
-        Me.pan7_Additional3.Controls.Add(Me.chkExcemptNo)
+        Me.pan7_Additional3.Controls.Add(Me.chkExemptNo)
         Me.pan7_Additional3.Controls.Add(Me.chkHoldPayment)
         Me.pan7_Additional3.Controls.Add(Me.chkCreditCard)
         Me.pan7_Additional3.Controls.Add(Me.txtReference)
@@ -588,15 +588,15 @@ Partial Class frmSupplierWizard
         Me.pan7_Additional3.TabIndex = 48
         Me.pan7_Additional3.Visible = False
         '
-        'chkExcemptNo
+        'chkExemptNo
         '
-        Me.chkExcemptNo.CheckAlign = System.Drawing.ContentAlignment.MiddleRight
-        Me.chkExcemptNo.Location = New System.Drawing.Point(58, 182)
-        Me.chkExcemptNo.Name = "chkExcemptNo"
-        Me.chkExcemptNo.Size = New System.Drawing.Size(142, 17)
-        Me.chkExcemptNo.TabIndex = 5
-        Me.chkExcemptNo.Text = "Exemption No. On File"
-        Me.chkExcemptNo.UseVisualStyleBackColor = True
+        Me.chkExemptNo.CheckAlign = System.Drawing.ContentAlignment.MiddleRight
+        Me.chkExemptNo.Location = New System.Drawing.Point(58, 182)
+        Me.chkExemptNo.Name = "chkExemptNo"
+        Me.chkExemptNo.Size = New System.Drawing.Size(142, 17)
+        Me.chkExemptNo.TabIndex = 5
+        Me.chkExemptNo.Text = "Exemption No. On File"
+        Me.chkExemptNo.UseVisualStyleBackColor = True
         '
         'chkHoldPayment
         '
@@ -801,7 +801,7 @@ Partial Class frmSupplierWizard
     Friend WithEvents cboAPDivision As System.Windows.Forms.ComboBox
     Friend WithEvents lblAPDivision As System.Windows.Forms.Label
     Friend WithEvents txtReference As System.Windows.Forms.TextBox
-    Friend WithEvents chkExcemptNo As System.Windows.Forms.CheckBox
+    Friend WithEvents chkExemptNo As System.Windows.Forms.CheckBox
     Friend WithEvents chkHoldPayment As System.Windows.Forms.CheckBox
     Friend WithEvents chkCreditCard As System.Windows.Forms.CheckBox
 

@@ -453,7 +453,7 @@ Public Class frmSupplierWizard
                                                                IIf(chkTemporary.Checked, "Y", "N"), _
                                                                IIf(chkCreditCard.Checked, "Y", "N"), _
                                                                IIf(chkHoldPayment.Checked, "Y", "N"), _
-                                                               IIf(chkExcemptNo.Checked, "Y", "N"), _
+                                                               IIf(chkExemptNo.Checked, "Y", "N"), _
                                                                myGeneralFunctions.ConcatValueLeft(cboTaxSchedule.Text, pcArrayKeyNameSep))
 
             End If
