@@ -34,7 +34,7 @@ Partial Public Class Functions
 
 
         Dim bVendor As Object
-        Dim bMASConnection As Boolean = False
+        Dim bObjectCreated As Boolean = False
 
         APVendorCreate = False
 
@@ -54,7 +54,7 @@ Partial Public Class Functions
                 bVendor = m_script.NewObject("AP_Vendor_bus", m_ss)
                 ' Set only once the business object exists, so the error and cleanup code
                 ' never touch bVendor when setup failed.
-                bMASConnection = True
+                bObjectCreated = True
             End If
 
             sCode = APVendorFormatAccountNo(sCode)
@@ -92,12 +92,12 @@ Partial Public Class Functions
 
         Catch ex As Exception
             Dim sMsg As String = "Fatal Error creating the A/P Vendor in Sage MAS."
-            If bMASConnection = True Then
+            If bObjectCreated = True Then
                 sMsg &= vbNewLine & vbNewLine & bVendor.sLastErrorNum & " - " & bVendor.sLastErrorMsg
             End If
             ErrorHandler(sMsg, ex)
         Finally
-            If (bMASConnection) Then
+            If (bObjectCreated) Then
                 ' The business object is dropped on success and on failure alike.
                 bVendor.DropObject()
             End If

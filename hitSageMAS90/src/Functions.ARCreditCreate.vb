@@ -47,7 +47,7 @@ Partial Public Class Functions
                                    Optional ByRef bUseSageProductTaxClass As Boolean = False) As Boolean
         ' This flag turns True only after NewObject returns. Catch and Finally check it before
         ' touching oAR, so a failure during setup never calls members on Nothing.
-        Dim bRunningInScript As Boolean = False
+        Dim bObjectCreated As Boolean = False
 
         Dim oAR As Object = Nothing
 
@@ -78,7 +78,7 @@ Partial Public Class Functions
                 '   *** At this point, the Sage Interface is positioned properly.
 
                 oAR = m_script.NewObject("AR_Invoice_bus", m_ss)                   'This is the ID string passed to the Sage Interface
-                bRunningInScript = True
+                bObjectCreated = True
             End If
 
             If nRet Then
@@ -322,12 +322,12 @@ Partial Public Class Functions
             Dim sErrString As String = "Fatal Error creating A/R Credit in Sage MAS."
             ' oAR is read only when it was created. Otherwise the report carries only the generic
             ' text.
-            If bRunningInScript Then sErrString &= ControlChars.CrLf & ControlChars.CrLf & oAR.sLastErrorNum & " - " & oAR.sLastErrorMsg
+            If bObjectCreated Then sErrString &= ControlChars.CrLf & ControlChars.CrLf & oAR.sLastErrorNum & " - " & oAR.sLastErrorMsg
             ErrorHandler(sErrString, ex)
 
         Finally
             ' Once the object exists, it is dropped on both success and failure.
-            If bRunningInScript Then oAR.DropObject()
+            If bObjectCreated Then oAR.DropObject()
 
             oAR = Nothing
 

@@ -11,7 +11,7 @@ Partial Public Class Functions
 
         Dim bus_object As Object
 
-        Dim bControl As Boolean = False
+        Dim bObjectCreated As Boolean = False
 
         ARCustomerCreate = False
 
@@ -34,7 +34,7 @@ Partial Public Class Functions
                 bus_object = m_script.NewObject("AR_Customer_bus", m_ss)
                 ' Marks that bus_object exists, so Catch and Finally touch it only when it was
                 ' created.
-                bControl = True
+                bObjectCreated = True
             End If
 
             sCode = ARCustomerFormatAccountNo(sCode)
@@ -87,14 +87,14 @@ Partial Public Class Functions
 
         Catch ex As Exception
             Dim sMsg As String = "Fatal Error creating the A/R Customer in Sage MAS."
-            If (bControl = True) Then
+            If (bObjectCreated = True) Then
                 sMsg &= vbNewLine & vbNewLine & bus_object.sLastErrorNum & " - " & bus_object.sLastErrorMsg
             End If
             ErrorHandler(sMsg, ex)
         Finally
             ' Finally also runs after Exit Function, so the object is dropped on success as
             ' well.
-            If (bControl = True) Then bus_object.DropObject()
+            If (bObjectCreated = True) Then bus_object.DropObject()
             bus_object = Nothing
         End Try
 

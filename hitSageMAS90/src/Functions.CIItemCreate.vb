@@ -11,7 +11,7 @@ Partial Public Class Functions
 
     Public Function CIItemCreate(ByRef sCode As String, ByRef sDesc As String, ByRef bUseInAR As Boolean, ByRef bUseInSO As Boolean, ByRef bUseInPO As Boolean, ByRef bUseInBM As Boolean, ByRef sSalesUOMCode As String, ByRef sPurchaseUOMCode As String, ByRef sStandardUOMCode As String, ByRef sProductLine As String, ByRef sProductType As String, Optional ByRef sUnitCost As Single = 0, Optional ByRef sUnitPrice As Single = 0, Optional ByRef sUnitRRP As Single = 0, Optional ByRef sVolume As Single = 0, Optional ByRef sSalesTaxClass As String = "", Optional ByRef sPurchaseTaxClass As String = "", Optional ByRef iValuation As Integer = 0, Optional ByRef sDefaultWarehouse As String = "", Optional ByRef sInventoryCycle As String = "", Optional ByRef sProcurementType As String = "", Optional ByRef sPriceCode As String = "", Optional ByRef sWarrantyCode As String = "", Optional ByRef sRestockingMethodCode As String = "", Optional ByRef bAllowReturns As Boolean = False, Optional ByRef bAllowBackOrders As Boolean = False, Optional ByRef bAllowTradeDiscount As Boolean = False, Optional ByRef bAllocateLandedCost As Boolean = False) As Object
         Dim oCIITem As Object = Nothing
-        Dim bTransaction As Boolean = False
+        Dim bObjectCreated As Boolean = False
         Dim bResult As Object = False
 
         Try
@@ -23,14 +23,14 @@ Partial Public Class Functions
             ' Set current session Date and System
             If iRet Then iRet = m_ss.nSetDate("C/I", m_moduleDate)
             If iRet Then iRet = m_ss.nSetModule("C/I")
-            ' If setting the date or module fails, no item object is created and bTransaction
+            ' If setting the date or module fails, no item object is created and bObjectCreated
             ' stays False, so the catch block does not read error details from Nothing.
             If iRet Then
                 ' Get current program Code for C/I Item Maintenance
                 iProgramNo = m_ss.nLookupTask("ci_ItemCode_ui")
                 m_ss.nSetProgram(iProgramNo)
                 oCIITem = m_script.NewObject("ci_ItemCode_bus", m_ss)
-                bTransaction = True
+                bObjectCreated = True
             End If
 
             If iRet Then iRet = oCIITem.nSetKey(sCode)
@@ -85,14 +85,14 @@ Partial Public Class Functions
 
         Catch ex As Exception
             Dim s As String = "Fatal Error creating C/I Item in Sage MAS."
-            If bTransaction Then
+            If bObjectCreated Then
                 s &= vbCrLf & vbCrLf & oCIITem.sLastErrorNum & " - " & oCIITem.sLastErrorMsg
             End If
             ErrorHandler(s, ex)
         Finally
             ' Releases the business object on success and failure alike, but only once it was
             ' created.
-            If bTransaction Then Call oCIITem.DropObject()
+            If bObjectCreated Then Call oCIITem.DropObject()
             oCIITem = Nothing
         End Try
 

@@ -24,7 +24,7 @@ Partial Public Class Functions
                                   Optional ByRef bUseSageProductTaxClass As Boolean = False, _
                                   Optional ByRef bUseSageCustomerTermsCode As Boolean = False) As Boolean
         Dim oSalesOrder As Object
-        Dim bTrans As Boolean = False
+        Dim bObjectCreated As Boolean = False
         Dim bRet As Boolean
         ' IIf evaluates both branches, so doc.ContactAddress must be non-null even when
         ' bOverrideTaxCode is False. This runs outside the Try, so an exception here reaches the
@@ -57,9 +57,9 @@ Partial Public Class Functions
                 nTaskID = m_ss.nLookupTask("SO_SalesOrder_ui")
                 m_ss.nSetProgram(nTaskID)
                 oSalesOrder = m_script.NewObject("SO_SalesOrder_bus", m_ss)
-                ' bTrans marks that oSalesOrder exists. Catch reads its last error and Finally
+                ' bObjectCreated marks that oSalesOrder exists. Catch reads its last error and Finally
                 ' drops it only when this is True.
-                bTrans = True
+                bObjectCreated = True
             End If
 
             'First get the next transaction number from Sage if not passed
@@ -348,11 +348,11 @@ Partial Public Class Functions
             bRet = True
         Catch ex As Exception
             Dim sErr As String = "Fatal Error creating S/O Quote in Sage MAS."
-            If bTrans Then sErr = sErr & vbNewLine & vbNewLine & oSalesOrder.sLastErrorNum & " - " & oSalesOrder.sLastErrorMsg
+            If bObjectCreated Then sErr = sErr & vbNewLine & vbNewLine & oSalesOrder.sLastErrorNum & " - " & oSalesOrder.sLastErrorMsg
             ErrorHandler(sErr, ex)
         Finally
             ' The business object is dropped on both success and failure.
-            If bTrans Then oSalesOrder.DropObject()
+            If bObjectCreated Then oSalesOrder.DropObject()
             oSalesOrder = Nothing
         End Try
         Return bRet

@@ -27,9 +27,9 @@ Partial Public Class Functions
                                        , Optional ByRef bUseSageProductTaxClass As Boolean = False, Optional ByRef bUseSageCustomerTermsCode As Boolean = False) As Boolean
         Const ThisMethod As String = "SOSalesOrderCreate" : SetLastError(0, "", ThisMethod)
         Dim oID As Object
-        ' bWasClosed is set only once the business object exists. Catch reads Sage's error details
+        ' bObjectCreated is set only once the business object exists. Catch reads Sage's error details
         ' only then, and Finally drops the object only then.
-        Dim bWasClosed As Boolean = False
+        Dim bObjectCreated As Boolean = False
         'Optional alternate tax code goes here
         Dim sTaxCode As String = CStr(IIf(bOverrideTaxCode, doc.ContactAddress.TaxCode, doc.DocTaxScheduleCode))
         Dim bRet As Boolean = False
@@ -58,7 +58,7 @@ Partial Public Class Functions
 
                 'Create new object using SageScript
                 oID = m_script.NewObject("SO_SalesOrder_bus", m_ss)
-                bWasClosed = True
+                bObjectCreated = True
             End If
 
             'Get next order number - can be overridden
@@ -359,11 +359,11 @@ Partial Public Class Functions
             sValue = "Fatal Error creating S/O Sales Order in Sage MAS."
             ' The Sage error number and message are added only when the object exists, because oID
             ' is Nothing otherwise.
-            If bWasClosed Then sValue &= vbNewLine & vbNewLine & oID.sLastErrorNum & " - " & oID.sLastErrorMsg
+            If bObjectCreated Then sValue &= vbNewLine & vbNewLine & oID.sLastErrorNum & " - " & oID.sLastErrorMsg
             ErrorHandler(sValue, ex)
         Finally
             ' The object is dropped only if it was created. oID is cleared in every case.
-            If bWasClosed Then oID.DropObject()
+            If bObjectCreated Then oID.DropObject()
             oID = Nothing
         End Try
 

@@ -18,7 +18,7 @@ Partial Public Class Functions
 		Dim sOutKeys As String
 		Dim sOutValues As String
 		Dim sFilter As String
-		Dim bDone As Boolean = False
+		Dim bObjectCreated As Boolean = False
         Dim bSuccess As Boolean = False
 
 		Try
@@ -35,7 +35,7 @@ Partial Public Class Functions
             oSSvc = m_script.NewObject("sy_SalesTaxCodeDetail_svc", m_ss)
             ' Set only after NewObject returns, so the Catch and Finally never touch oSSvc when
             ' creating the object threw.
-            bDone = True
+            bObjectCreated = True
             ' Any nonzero iRet counts as success; zero covers both an error and an empty result,
             ' which the caller cannot tell apart.
             iRet = oSSvc.nGetResultSets("TaxCode$", "TaxClass$", sOutKeys, sOutValues, sFilter, "", "")
@@ -57,7 +57,7 @@ Partial Public Class Functions
 
 		Catch ex As Exception
 			Dim sMsg As String = "Fatal Error getting S/Y Sales Tax information from Sage MAS."
-			If bDone Then
+			If bObjectCreated Then
 				' The service's own last error number and message are added only when the object
 				' exists.
 				sMsg = sMsg & ControlChars.NewLine & ControlChars.NewLine & _
@@ -65,7 +65,7 @@ Partial Public Class Functions
 			End If
 			ErrorHandler(sMsg, ex)
 		Finally
-			If bDone Then
+			If bObjectCreated Then
                 ' DropObject runs on both the success and the error path; the reference is cleared
                 ' afterwards either way.
                 oSSvc.DropObject()
@@ -89,7 +89,7 @@ Partial Public Class Functions
 		Dim outKeys As String()
 		Dim outVals As String()
 		Dim sRetVal As String = ""
-		Dim bDone As Boolean = False
+		Dim bObjectCreated As Boolean = False
 
 		Try
 
@@ -97,7 +97,7 @@ Partial Public Class Functions
 			sOutValues = ""
 
             oSSvc = m_script.NewObject("sy_SalesTaxCodeDetail_svc", m_ss)
-            bDone = True
+            bObjectCreated = True
             iRet = oSSvc.nGetResultSets("TaxCode$", "TaxClass$", sOutKeys, sOutValues, "TaxRate = " & sRate.ToString, "", "")
 
             If iRet Then
@@ -113,13 +113,13 @@ Partial Public Class Functions
 
         Catch ex As Exception
             Dim sMsg As String = "Fatal Error getting S/Y Sales Tax Code information from Sage MAS."
-            If bDone Then
+            If bObjectCreated Then
                 sMsg = sMsg & ControlChars.NewLine & ControlChars.NewLine & _
                         oSSvc.sLastErrorNum & " - " & oSSvc.sLastErrorMsg
             End If
             ErrorHandler(sMsg, ex)
         Finally
-            If bDone Then
+            If bObjectCreated Then
                 oSSvc.DropObject()
             End If
             oSSvc = Nothing
@@ -141,7 +141,7 @@ Partial Public Class Functions
 		Dim outKeys As String()
 		Dim outVals As String()
 		Dim sRetVal As String = ""
-		Dim bDone As Boolean = False
+		Dim bObjectCreated As Boolean = False
 
 		Try
 
@@ -149,7 +149,7 @@ Partial Public Class Functions
 			sOutValues = ""
 
             oSSvc = m_script.NewObject("ar_TermsCode_svc", m_ss)
-            bDone = True
+            bObjectCreated = True
             iRet = oSSvc.nGetResultSets("TermsCode$", "TermsCodeDesc$", sOutKeys, sOutValues, "TermsCodeDesc$ = """ & Replace(sName, """", """""") & """", "", "")
 
             If iRet Then
@@ -165,13 +165,13 @@ Partial Public Class Functions
 
 		Catch ex As Exception
 			Dim sMsg As String = "Fatal Error getting the A/R Terms Code from Sage MAS."
-			If bDone Then
+			If bObjectCreated Then
 				sMsg = sMsg & ControlChars.NewLine & ControlChars.NewLine & _
 				 		oSSvc.sLastErrorNum & " - " & oSSvc.sLastErrorMsg
 			End If
 			ErrorHandler(sMsg, ex)
 		Finally
-			If bDone Then
+			If bObjectCreated Then
 				oSSvc.DropObject()
 			End If
 			oSSvc = Nothing
@@ -191,7 +191,7 @@ Partial Public Class Functions
 		Dim sOutKeys As String
 		Dim sOutValues As String
 		Dim sFilter As String
-		Dim bDone As Boolean = False
+		Dim bObjectCreated As Boolean = False
         Dim bSuccess As Boolean = False
 
 		Try
@@ -212,7 +212,7 @@ Partial Public Class Functions
             End If
 
             oSSvc = m_script.NewObject("ar_TermsCode_svc", m_ss)
-            bDone = True
+            bObjectCreated = True
             iRet = oSSvc.nGetResultSets("TermsCode$", "TermsCodeDesc$", sOutKeys, sOutValues, sFilter, "", "")
 
             If iRet Then
@@ -227,13 +227,13 @@ Partial Public Class Functions
 
         Catch ex As Exception
             Dim sMsg As String = "Fatal Error getting A/R Terms Code information from Sage MAS."
-            If bDone Then
+            If bObjectCreated Then
                 sMsg = sMsg & ControlChars.NewLine & ControlChars.NewLine & _
                         oSSvc.sLastErrorNum & " - " & oSSvc.sLastErrorMsg
             End If
             ErrorHandler(sMsg, ex)
         Finally
-            If bDone Then
+            If bObjectCreated Then
                 oSSvc.DropObject()
             End If
             oSSvc = Nothing
@@ -253,7 +253,7 @@ Partial Public Class Functions
 		Dim sOutKeys As String
 		Dim sOutValues As String
 		Dim sFilter As String
-		Dim bDone As Boolean = False
+		Dim bObjectCreated As Boolean = False
         Dim bSuccess As Boolean = False
 
 		Try
@@ -274,7 +274,7 @@ Partial Public Class Functions
             End If
 
             oSSvc = m_script.NewObject("ap_TermsCode_svc", m_ss)
-            bDone = True
+            bObjectCreated = True
             iRet = oSSvc.nGetResultSets("TermsCode$", "TermsCodeDesc$", sOutKeys, sOutValues, sFilter, "", "")
 
             If iRet Then
@@ -289,13 +289,13 @@ Partial Public Class Functions
 
         Catch ex As Exception
             Dim sMsg As String = "Fatal Error getting A/P Terms Code information from Sage MAS."
-            If bDone Then
+            If bObjectCreated Then
                 sMsg = sMsg & ControlChars.NewLine & ControlChars.NewLine & _
                         oSSvc.sLastErrorNum & " - " & oSSvc.sLastErrorMsg
             End If
             ErrorHandler(sMsg, ex)
         Finally
-            If bDone Then
+            If bObjectCreated Then
                 oSSvc.DropObject()
             End If
             oSSvc = Nothing
@@ -315,7 +315,7 @@ Partial Public Class Functions
 		Dim sOutKeys As String
 		Dim sOutValues As String
 		Dim sFilter As String
-		Dim bDone As Boolean = False
+		Dim bObjectCreated As Boolean = False
         Dim bSuccess As Boolean = False
 
 		Try
@@ -336,7 +336,7 @@ Partial Public Class Functions
             End If
 
             oSSvc = m_script.NewObject("ar_Division_svc", m_ss)
-            bDone = True
+            bObjectCreated = True
             iRet = oSSvc.nGetResultSets("ARDivisionNo$", "ARDivisionDesc$", sOutKeys, sOutValues, sFilter, "", "")
 
             If iRet Then
@@ -351,13 +351,13 @@ Partial Public Class Functions
 
         Catch ex As Exception
             Dim sMsg As String = "Fatal Error getting A/R Division Code information from Sage MAS."
-            If bDone Then
+            If bObjectCreated Then
                 sMsg = sMsg & ControlChars.NewLine & ControlChars.NewLine & _
                         oSSvc.sLastErrorNum & " - " & oSSvc.sLastErrorMsg
             End If
             ErrorHandler(sMsg, ex)
         Finally
-            If bDone Then
+            If bObjectCreated Then
                 oSSvc.DropObject()
             End If
             oSSvc = Nothing

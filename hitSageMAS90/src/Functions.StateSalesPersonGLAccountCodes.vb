@@ -6,8 +6,8 @@ Partial Public Class Functions
     ''' reports records; otherwise both arrays keep what the caller passed in.
     ''' </summary>
     Public Function SYStateGetCodes(ByRef sKeys() As String, ByRef sNames() As String, Optional ByRef sFilterField As String = "StateName$", Optional ByVal sFilterValue As String = "") As Boolean
-        Dim oTmp As Object
-        Dim bOT As Boolean = False
+        Dim oService As Object
+        Dim bObjectCreated As Boolean = False
 
         SYStateGetCodes = False
 
@@ -32,12 +32,12 @@ Partial Public Class Functions
                 sFilter = sFilterField & " = """ & Replace(sFilterValue, """", """""") & """"
             End If
 
-            oTmp = m_script.NewObject("sy_State_svc", m_ss)
+            oService = m_script.NewObject("sy_State_svc", m_ss)
             ' Set only after the object exists, so Catch and Finally never read errors from, or
             ' drop, an object that was not created.
-            bOT = True
+            bObjectCreated = True
 
-            nSts = oTmp.nGetResultSets("StateCode$", "StateName$", sResultKey, sResultDesc, sFilter, "", "")
+            nSts = oService.nGetResultSets("StateCode$", "StateName$", sResultKey, sResultDesc, sFilter, "", "")
 
             If nSts <> 0 Then
                 ' Drops the first two characters and the last one, so a 12-character result keeps
@@ -55,18 +55,18 @@ Partial Public Class Functions
 
         Catch ex As Exception
             Dim sErr As String = "Fatal Error getting S/Y State Code information from Sage MAS."
-            If bOT Then
+            If bObjectCreated Then
                 ' The ERP's last error number and message are added only when the service object
                 ' was created.
-                sErr = sErr & vbCrLf & vbCrLf & oTmp.sLastErrorNum & " - " & oTmp.sLastErrorMsg
+                sErr = sErr & vbCrLf & vbCrLf & oService.sLastErrorNum & " - " & oService.sLastErrorMsg
             End If
             ErrorHandler(sErr, ex)
         Finally
-            If bOT Then
+            If bObjectCreated Then
                 ' Releases the service object on success and failure alike.
-                oTmp.DropObject()
+                oService.DropObject()
             End If
-            oTmp = Nothing
+            oService = Nothing
         End Try
 
     End Function
@@ -76,8 +76,8 @@ Partial Public Class Functions
     ''' names. The True/False and empty-filter rules match SYStateGetCodes.
     ''' </summary>
     Public Function ARSalesPersonGetCodes(ByRef sKeys() As String, ByRef sNames() As String, Optional ByRef sFilterField As String = "SalesPersonName$", Optional ByVal sFilterValue As String = "") As Boolean
-        Dim oTmp As Object
-        Dim bOT As Boolean = False
+        Dim oService As Object
+        Dim bObjectCreated As Boolean = False
 
         ARSalesPersonGetCodes = False
 
@@ -98,10 +98,10 @@ Partial Public Class Functions
                 sFilter = sFilterField & " = """ & Replace(sFilterValue, """", """""") & """"
             End If
 
-            oTmp = m_script.NewObject("ar_SalesPerson_svc", m_ss)
-            bOT = True
+            oService = m_script.NewObject("ar_SalesPerson_svc", m_ss)
+            bObjectCreated = True
 
-            nSts = oTmp.nGetResultSets("SalespersonDivisionNo$", "SalesPersonNo$", sResultKey, sResultDesc, sFilter, "", "")
+            nSts = oService.nGetResultSets("SalespersonDivisionNo$", "SalesPersonNo$", sResultKey, sResultDesc, sFilter, "", "")
 
             If nSts <> 0 Then
                 sResultKey = Mid(sResultKey, 3, Len(sResultKey) - 3)
@@ -115,15 +115,15 @@ Partial Public Class Functions
 
         Catch ex As Exception
             Dim sErr As String = "Fatal Error getting A/R Sales Person Code information from Sage MAS."
-            If bOT Then
-                sErr = sErr & vbCrLf & vbCrLf & oTmp.sLastErrorNum & " - " & oTmp.sLastErrorMsg
+            If bObjectCreated Then
+                sErr = sErr & vbCrLf & vbCrLf & oService.sLastErrorNum & " - " & oService.sLastErrorMsg
             End If
             ErrorHandler(sErr, ex)
         Finally
-            If bOT Then
-                oTmp.DropObject()
+            If bObjectCreated Then
+                oService.DropObject()
             End If
-            oTmp = Nothing
+            oService = Nothing
         End Try
 
     End Function
@@ -133,9 +133,9 @@ Partial Public Class Functions
     ''' "" when nothing matches or an error occurs.
     ''' </summary>
     Public Function ARSalesPersonGetCode(ByRef sDivision As String, ByRef sName As String) As String
-        Dim oTmp As Object
+        Dim oService As Object
         ARSalesPersonGetCode = ""
-        Dim bOT As Boolean = False
+        Dim bObjectCreated As Boolean = False
 
         Try
             Dim nSts As Integer
@@ -143,12 +143,12 @@ Partial Public Class Functions
             Dim sResultKey As String = ""
             Dim sResultDesc As String = ""
 
-            oTmp = m_script.NewObject("ar_SalesPerson_svc", m_ss)
-            bOT = True
+            oService = m_script.NewObject("ar_SalesPerson_svc", m_ss)
+            bObjectCreated = True
 
             ' Both values are quote-doubled so each stays inside its own literal in the AND
             ' filter.
-            nSts = oTmp.nGetResultSets("SalespersonDivisionNo$", "SalesPersonNo$", sResultKey, sResultDesc, "SalespersonDivisionNo$ = """ & Replace(sDivision, """", """""") & """ AND SalesPersonName$ = """ & Replace(sName, """", """""") & """", "", "")
+            nSts = oService.nGetResultSets("SalespersonDivisionNo$", "SalesPersonNo$", sResultKey, sResultDesc, "SalespersonDivisionNo$ = """ & Replace(sDivision, """", """""") & """ AND SalesPersonName$ = """ & Replace(sName, """", """""") & """", "", "")
 
             If nSts <> 0 Then
                 sResultKey = Mid(sResultKey, 3, Len(sResultKey) - 3)
@@ -162,15 +162,15 @@ Partial Public Class Functions
 
         Catch ex As Exception
             Dim sErr As String = "Fatal Error getting A/R Sales Person Code information from Sage MAS."
-            If bOT Then
-                sErr = sErr & vbCrLf & vbCrLf & oTmp.sLastErrorNum & " - " & oTmp.sLastErrorMsg
+            If bObjectCreated Then
+                sErr = sErr & vbCrLf & vbCrLf & oService.sLastErrorNum & " - " & oService.sLastErrorMsg
             End If
             ErrorHandler(sErr, ex)
         Finally
-            If bOT Then
-                oTmp.DropObject()
+            If bObjectCreated Then
+                oService.DropObject()
             End If
-            oTmp = Nothing
+            oService = Nothing
         End Try
 
     End Function
@@ -179,8 +179,8 @@ Partial Public Class Functions
     ''' Keys are account numbers and names are account descriptions.
     ''' </summary>
     Public Function GLAccountGetCodes(ByRef sKeys() As String, ByRef sNames() As String, Optional ByRef sFilterField As String = "AccountDesc$", Optional ByVal sFilterValue As String = "") As Boolean
-        Dim oTmp As Object
-        Dim bOT As Boolean = False
+        Dim oService As Object
+        Dim bObjectCreated As Boolean = False
 
         GLAccountGetCodes = False
 
@@ -200,10 +200,10 @@ Partial Public Class Functions
                 sFilter = sFilterField & " = """ & Replace(sFilterValue, """", """""") & """"
             End If
 
-            oTmp = m_script.NewObject("gl_Account_svc", m_ss)
-            bOT = True
+            oService = m_script.NewObject("gl_Account_svc", m_ss)
+            bObjectCreated = True
 
-            nSts = oTmp.nGetResultSets("Account$", "AccountDesc$", sResultKey, sResultDesc, sFilter, "", "")
+            nSts = oService.nGetResultSets("Account$", "AccountDesc$", sResultKey, sResultDesc, sFilter, "", "")
 
             If nSts <> 0 Then
                 sResultKey = Mid(sResultKey, 3, Len(sResultKey) - 3)
@@ -217,15 +217,15 @@ Partial Public Class Functions
 
         Catch ex As Exception
             Dim sErr As String = "Fatal Error getting G/L Account Code information from Sage MAS."
-            If bOT Then
-                sErr = sErr & vbCrLf & vbCrLf & oTmp.sLastErrorNum & " - " & oTmp.sLastErrorMsg
+            If bObjectCreated Then
+                sErr = sErr & vbCrLf & vbCrLf & oService.sLastErrorNum & " - " & oService.sLastErrorMsg
             End If
             ErrorHandler(sErr, ex)
         Finally
-            If bOT Then
-                oTmp.DropObject()
+            If bObjectCreated Then
+                oService.DropObject()
             End If
-            oTmp = Nothing
+            oService = Nothing
         End Try
 
     End Function
@@ -235,9 +235,9 @@ Partial Public Class Functions
     ''' nothing matches or an error occurs.
     ''' </summary>
     Public Function GLAccountGetCode(ByRef sAccount As String) As String
-        Dim oTmp As Object
+        Dim oService As Object
         GLAccountGetCode = ""
-        Dim bOT As Boolean = False
+        Dim bObjectCreated As Boolean = False
 
         Try
             Dim nSts As Integer
@@ -245,10 +245,10 @@ Partial Public Class Functions
             Dim sResultKey As String = ""
             Dim sResultDesc As String = ""
 
-            oTmp = m_script.NewObject("gl_Account_svc", m_ss)
-            bOT = True
+            oService = m_script.NewObject("gl_Account_svc", m_ss)
+            bObjectCreated = True
 
-            nSts = oTmp.nGetResultSets("AccountKey$", "Account$", sResultKey, sResultDesc, "Account$ = """ & Replace(sAccount, """", """""") & """", "", "")
+            nSts = oService.nGetResultSets("AccountKey$", "Account$", sResultKey, sResultDesc, "Account$ = """ & Replace(sAccount, """", """""") & """", "", "")
 
             If nSts <> 0 Then
                 sResultKey = Mid(sResultKey, 3, Len(sResultKey) - 3)
@@ -263,15 +263,15 @@ Partial Public Class Functions
 
         Catch ex As Exception
             Dim sErr As String = "Fatal Error getting G/L Account Code information from Sage MAS."
-            If bOT Then
-                sErr = sErr & vbCrLf & vbCrLf & oTmp.sLastErrorNum & " - " & oTmp.sLastErrorMsg
+            If bObjectCreated Then
+                sErr = sErr & vbCrLf & vbCrLf & oService.sLastErrorNum & " - " & oService.sLastErrorMsg
             End If
             ErrorHandler(sErr, ex)
         Finally
-            If bOT Then
-                oTmp.DropObject()
+            If bObjectCreated Then
+                oService.DropObject()
             End If
-            oTmp = Nothing
+            oService = Nothing
         End Try
 
     End Function
