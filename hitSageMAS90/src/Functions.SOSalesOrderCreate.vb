@@ -26,14 +26,14 @@ Partial Public Class Functions
                                        , Optional ByRef sFirstLineCommentText As String = "" _
                                        , Optional ByRef bUseSageProductTaxClass As Boolean = False, Optional ByRef bUseSageCustomerTermsCode As Boolean = False) As Boolean
         Const ThisMethod As String = "SOSalesOrderCreate" : SetLastError(0, "", ThisMethod)
-        Dim oID As Object
+        Dim oSalesOrder As Object
         ' bObjectCreated is set only once the business object exists. Catch reads Sage's error details
         ' only then, and Finally drops the object only then.
         Dim bObjectCreated As Boolean = False
         'Optional alternate tax code goes here
         Dim sTaxCode As String = CStr(IIf(bOverrideTaxCode, doc.ContactAddress.TaxCode, doc.DocTaxScheduleCode))
         Dim bRet As Boolean = False
-        Dim sValue As String
+        Dim sMsg As String
         Try
             ' iRet starts at -1 so the first call in the chain runs. Every Sage call returns 0 on
             ' failure and nonzero on success. Each later step is guarded by iRet <> 0, so after
@@ -41,10 +41,10 @@ Partial Public Class Functions
             Dim iRet As Integer = -1, i As Integer
             Dim bInclude As Boolean = False
             Dim j, iTask As Integer
-            Dim lDecimals As Single
+            Dim fTotalDiscount As Single
 
-            Dim f, g As Single
-            Dim sTemp As String
+            Dim fUnitCost, fUnitPrice As Single
+            Dim sTaxClass As String
 
             'Set module and date
             If iRet <> 0 Then iRet = m_ss.nSetDate("S/O", m_moduleDate)
@@ -57,7 +57,7 @@ Partial Public Class Functions
                 m_ss.nSetProgram(iTask)
 
                 'Create new object using SageScript
-                oID = m_script.NewObject("SO_SalesOrder_bus", m_ss)
+                oSalesOrder = m_script.NewObject("SO_SalesOrder_bus", m_ss)
                 bObjectCreated = True
             End If
 
@@ -65,19 +65,19 @@ Partial Public Class Functions
             If iRet <> 0 And String.IsNullOrEmpty(sDocNo) Then
                 ' sDocNo is ByRef. The generated number goes back to the caller and is also the
                 ' key for both writes.
-                iRet = oID.nGetNextSalesOrderNo(sDocNo)
+                iRet = oSalesOrder.nGetNextSalesOrderNo(sDocNo)
             End If
             'Return document number to document object
             doc.SageSalesDocNo = sDocNo
 
             'Set order number - includes leading zeros
-            If iRet <> 0 Then iRet = oID.nSetKey(sDocNo)
+            If iRet <> 0 Then iRet = oSalesOrder.nSetKey(sDocNo)
 
             'Order type
-            If iRet <> 0 Then iRet = oID.nSetValue("OrderType$", "S")
+            If iRet <> 0 Then iRet = oSalesOrder.nSetValue("OrderType$", "S")
             'The S/O requires the Sage Division and Customer codes to create the order. If there is no customer record, don't try and create one here. The customer will need to be manually created.
-            If iRet <> 0 Then iRet = oID.nSetValue("ARDivisionNo$", doc.ContactAddress.CompanyDivision)
-            If iRet <> 0 Then iRet = oID.nSetValue("CustomerNo$", doc.ContactAddress.CompanyAccount)
+            If iRet <> 0 Then iRet = oSalesOrder.nSetValue("ARDivisionNo$", doc.ContactAddress.CompanyDivision)
+            If iRet <> 0 Then iRet = oSalesOrder.nSetValue("CustomerNo$", doc.ContactAddress.CompanyAccount)
 
             'Custom field overrides, not part of the post document SQL transaction
             If (doc.NumOverridesSales > 0) Then
@@ -88,7 +88,7 @@ Partial Public Class Functions
                 For i = doc.OverrideFieldsSales.GetLowerBound(0) To doc.OverrideFieldsSales.GetUpperBound(0)
                     If doc.OverridePresSales(i) = True Then
                         If Not String.IsNullOrEmpty(doc.OverrideFieldsSales(i)) Then
-                            If iRet <> 0 Then iRet = oID.nSetValue(doc.OverrideFieldsSales(i), Left(doc.OverrideValuesSales(i), 30))
+                            If iRet <> 0 Then iRet = oSalesOrder.nSetValue(doc.OverrideFieldsSales(i), Left(doc.OverrideValuesSales(i), 30))
                         End If
                     End If
                 Next
@@ -96,64 +96,64 @@ Partial Public Class Functions
 
             ' Left returns "" for a Nothing field, so missing document values send empty strings
             ' instead of failing. The lengths here match the field sizes used in this method.
-            If iRet <> 0 Then iRet = oID.nSetValue("CustomerPONo$", Left(doc.CustomerPO, 15))
+            If iRet <> 0 Then iRet = oSalesOrder.nSetValue("CustomerPONo$", Left(doc.CustomerPO, 15))
 
-            If iRet <> 0 Then iRet = oID.nSetValue("OrderDate$", m_ss.sGetFormattedDate(doc.DocumentDate))
+            If iRet <> 0 Then iRet = oSalesOrder.nSetValue("OrderDate$", m_ss.sGetFormattedDate(doc.DocumentDate))
 
             ' The ship expire date is set only when a due date exists.
-            If iRet <> 0 And Not String.IsNullOrEmpty(doc.DueDate) Then iRet = oID.nSetValue("ShipExpireDate$", m_ss.sGetFormattedDate(doc.DueDate))
+            If iRet <> 0 And Not String.IsNullOrEmpty(doc.DueDate) Then iRet = oSalesOrder.nSetValue("ShipExpireDate$", m_ss.sGetFormattedDate(doc.DueDate))
 
             'Billing address
             If Not doc.ContactAddress.AddressFromSage Then
-                If iRet <> 0 Then iRet = oID.nSetValue("BillToName$", Left(doc.ContactAddress.CompanyName, 30))
-                If iRet <> 0 Then iRet = oID.nSetValue("BillToAddress1$", Left(doc.ContactAddress.Address1, 30))
-                If iRet <> 0 Then iRet = oID.nSetValue("BillToAddress2$", Left(doc.ContactAddress.Address2, 30))
-                If iRet <> 0 Then iRet = oID.nSetValue("BillToAddress3$", Left(doc.ContactAddress.Address3, 30))
-                If iRet <> 0 Then iRet = oID.nSetValue("BillToCity$", Left(doc.ContactAddress.Address4, 20))
-                If iRet <> 0 Then iRet = oID.nSetValue("BillToState$", doc.ContactAddress.Address5)
-                If iRet <> 0 Then iRet = oID.nSetValue("BillToZipCode$", doc.ContactAddress.Postcode)
-                If iRet <> 0 Then iRet = oID.nSetValue("BillToCountryCode$", doc.ContactAddress.CountryCode)
+                If iRet <> 0 Then iRet = oSalesOrder.nSetValue("BillToName$", Left(doc.ContactAddress.CompanyName, 30))
+                If iRet <> 0 Then iRet = oSalesOrder.nSetValue("BillToAddress1$", Left(doc.ContactAddress.Address1, 30))
+                If iRet <> 0 Then iRet = oSalesOrder.nSetValue("BillToAddress2$", Left(doc.ContactAddress.Address2, 30))
+                If iRet <> 0 Then iRet = oSalesOrder.nSetValue("BillToAddress3$", Left(doc.ContactAddress.Address3, 30))
+                If iRet <> 0 Then iRet = oSalesOrder.nSetValue("BillToCity$", Left(doc.ContactAddress.Address4, 20))
+                If iRet <> 0 Then iRet = oSalesOrder.nSetValue("BillToState$", doc.ContactAddress.Address5)
+                If iRet <> 0 Then iRet = oSalesOrder.nSetValue("BillToZipCode$", doc.ContactAddress.Postcode)
+                If iRet <> 0 Then iRet = oSalesOrder.nSetValue("BillToCountryCode$", doc.ContactAddress.CountryCode)
             End If
 
             'Shipping address
             If Not doc.ContactDelAddress.AddressFromSage Then
-                If iRet <> 0 Then iRet = oID.nSetValue("ShipToName$", Left(doc.ContactDelAddress.CompanyName, 30))
-                If iRet <> 0 Then iRet = oID.nSetValue("ShipToAddress1$", Left(doc.ContactDelAddress.Address1, 30))
-                If iRet <> 0 Then iRet = oID.nSetValue("ShipToAddress2$", Left(doc.ContactDelAddress.Address2, 30))
-                If iRet <> 0 Then iRet = oID.nSetValue("ShipToAddress3$", Left(doc.ContactDelAddress.Address3, 30))
-                If iRet <> 0 Then iRet = oID.nSetValue("ShipToCity$", Left(doc.ContactDelAddress.Address4, 20))
-                If iRet <> 0 Then iRet = oID.nSetValue("ShipToState$", doc.ContactDelAddress.Address5)
-                If iRet <> 0 Then iRet = oID.nSetValue("ShipToZipCode$", doc.ContactDelAddress.Postcode)
-                If iRet <> 0 Then iRet = oID.nSetValue("ShipToCountryCode$", doc.ContactDelAddress.CountryCode)
+                If iRet <> 0 Then iRet = oSalesOrder.nSetValue("ShipToName$", Left(doc.ContactDelAddress.CompanyName, 30))
+                If iRet <> 0 Then iRet = oSalesOrder.nSetValue("ShipToAddress1$", Left(doc.ContactDelAddress.Address1, 30))
+                If iRet <> 0 Then iRet = oSalesOrder.nSetValue("ShipToAddress2$", Left(doc.ContactDelAddress.Address2, 30))
+                If iRet <> 0 Then iRet = oSalesOrder.nSetValue("ShipToAddress3$", Left(doc.ContactDelAddress.Address3, 30))
+                If iRet <> 0 Then iRet = oSalesOrder.nSetValue("ShipToCity$", Left(doc.ContactDelAddress.Address4, 20))
+                If iRet <> 0 Then iRet = oSalesOrder.nSetValue("ShipToState$", doc.ContactDelAddress.Address5)
+                If iRet <> 0 Then iRet = oSalesOrder.nSetValue("ShipToZipCode$", doc.ContactDelAddress.Postcode)
+                If iRet <> 0 Then iRet = oSalesOrder.nSetValue("ShipToCountryCode$", doc.ContactDelAddress.CountryCode)
             End If
 
 
-            If iRet <> 0 Then iRet = oID.nSetValue("FOB$", Left(doc.FOB, 15))
+            If iRet <> 0 Then iRet = oSalesOrder.nSetValue("FOB$", Left(doc.FOB, 15))
             If Not bUseSageCustomerTermsCode Then
                 ' The terms code is sent only when one is given and Sage customer terms are not
                 ' requested.
-                If iRet <> 0 And Not String.IsNullOrEmpty(doc.TermsCodeSales) Then iRet = oID.nSetValue("TermsCode$", doc.TermsCodeSales)
+                If iRet <> 0 And Not String.IsNullOrEmpty(doc.TermsCodeSales) Then iRet = oSalesOrder.nSetValue("TermsCode$", doc.TermsCodeSales)
             End If
-            If iRet <> 0 Then iRet = oID.nSetValue("Comment$", Left(doc.SalesNotes01, 30))
+            If iRet <> 0 Then iRet = oSalesOrder.nSetValue("Comment$", Left(doc.SalesNotes01, 30))
             ' The extension is added only when present, for example "0123456789" with "45" gives
             ' "0123456789 x45". The result is then cut to 17 characters.
-            If iRet <> 0 Then iRet = oID.nSetValue("FaxNo$", Left(doc.ContactAddress.Fax & IIf(String.IsNullOrEmpty(doc.ContactAddress.FaxExt), "", " x" & doc.ContactAddress.FaxExt), 17))
-            If iRet <> 0 Then iRet = oID.nSetValue("ConfirmTo$", Left(doc.ContactAddress.FullName, 30))
-            If iRet <> 0 Then iRet = oID.nSetValue("EmailAddress$", Left(doc.ContactAddress.Email, 50))
+            If iRet <> 0 Then iRet = oSalesOrder.nSetValue("FaxNo$", Left(doc.ContactAddress.Fax & IIf(String.IsNullOrEmpty(doc.ContactAddress.FaxExt), "", " x" & doc.ContactAddress.FaxExt), 17))
+            If iRet <> 0 Then iRet = oSalesOrder.nSetValue("ConfirmTo$", Left(doc.ContactAddress.FullName, 30))
+            If iRet <> 0 Then iRet = oSalesOrder.nSetValue("EmailAddress$", Left(doc.ContactAddress.Email, 50))
             ' The salesperson fields are left unset when the document has no value.
-            If iRet <> 0 And Not String.IsNullOrEmpty(doc.SoldByDivision) Then iRet = oID.nSetValue("SalespersonDivisionNo$", doc.SoldByDivision)
-            If iRet <> 0 And Not String.IsNullOrEmpty(doc.SoldByCode) Then iRet = oID.nSetValue("SalespersonNo$", doc.SoldByCode)
+            If iRet <> 0 And Not String.IsNullOrEmpty(doc.SoldByDivision) Then iRet = oSalesOrder.nSetValue("SalespersonDivisionNo$", doc.SoldByDivision)
+            If iRet <> 0 And Not String.IsNullOrEmpty(doc.SoldByCode) Then iRet = oSalesOrder.nSetValue("SalespersonNo$", doc.SoldByCode)
 
-            If iRet <> 0 Then iRet = oID.nSetValue("TaxSchedule$", sTaxCode)
+            If iRet <> 0 Then iRet = oSalesOrder.nSetValue("TaxSchedule$", sTaxCode)
 
             'Add comment line at start if needed
             If iRet <> 0 And bFirstLineComment Then
                 ' The optional first comment line is added before the loop so it becomes the first
                 ' line of the order.
-                oID.oLines.nAddLine()
-                If iRet <> 0 Then iRet = oID.oLines.nSetValue("ItemCode$", sFirstLineCommentCode)
-                If iRet <> 0 Then iRet = oID.oLines.nSetValue("CommentText$", Left(sFirstLineCommentText, 2048))
-                If iRet <> 0 Then iRet = oID.oLines.nWrite()
+                oSalesOrder.oLines.nAddLine()
+                If iRet <> 0 Then iRet = oSalesOrder.oLines.nSetValue("ItemCode$", sFirstLineCommentCode)
+                If iRet <> 0 Then iRet = oSalesOrder.oLines.nSetValue("CommentText$", Left(sFirstLineCommentText, 2048))
+                If iRet <> 0 Then iRet = oSalesOrder.oLines.nWrite()
             End If
             'Lines
             If iRet <> 0 Then
@@ -178,34 +178,34 @@ Partial Public Class Functions
 
                             If bInclude Then
 
-                                oID.oLines.nAddLine()
-                                If iRet <> 0 Then iRet = oID.oLines.nSetValue("ItemCode$", doc.LineItems(i).Code)
-                                If iRet <> 0 Then iRet = oID.oLines.nSetValue("QuantityOrdered", doc.LineItems(i).Quantity)
-                                If iRet <> 0 Then iRet = oID.oLines.nSetValue("ItemCodeDesc$", Left(doc.LineItems(i).ShortNameSales, 30))
-                                If iRet <> 0 Then iRet = oID.oLines.nSetValue("CommentText$", Left(doc.LineItems(i).LongNameSales, 2048))
+                                oSalesOrder.oLines.nAddLine()
+                                If iRet <> 0 Then iRet = oSalesOrder.oLines.nSetValue("ItemCode$", doc.LineItems(i).Code)
+                                If iRet <> 0 Then iRet = oSalesOrder.oLines.nSetValue("QuantityOrdered", doc.LineItems(i).Quantity)
+                                If iRet <> 0 Then iRet = oSalesOrder.oLines.nSetValue("ItemCodeDesc$", Left(doc.LineItems(i).ShortNameSales, 30))
+                                If iRet <> 0 Then iRet = oSalesOrder.oLines.nSetValue("CommentText$", Left(doc.LineItems(i).LongNameSales, 2048))
                                 If Not bUseSageProductTaxClass Then
                                     ' The alternate tax code is chosen by bUseAlternateCost, not
                                     ' by bUseAlternatePrice.
-                                    sTemp = CStr(IIf(bUseAlternateCost, doc.LineItems(i).AlternateSalesTaxCode, doc.LineItems(i).TaxCode))
-                                    If iRet <> 0 Then iRet = oID.oLines.nSetValue("TaxClass$", sTemp)
+                                    sTaxClass = CStr(IIf(bUseAlternateCost, doc.LineItems(i).AlternateSalesTaxCode, doc.LineItems(i).TaxCode))
+                                    If iRet <> 0 Then iRet = oSalesOrder.oLines.nSetValue("TaxClass$", sTaxClass)
                                 End If
 
                                 ' These flags are set before UnitCost and UnitPrice so the
                                 ' supplied values are used for the line.
-                                If iRet <> 0 Then iRet = oID.oLines.nSetValue("PriceOverridden$", "Y")
-                                If iRet <> 0 Then iRet = oID.oLines.nSetValue("CostOverridden$", "Y")
-                                If iRet <> 0 Then iRet = oID.oLines.nSetValue("Discount$", "Y")
+                                If iRet <> 0 Then iRet = oSalesOrder.oLines.nSetValue("PriceOverridden$", "Y")
+                                If iRet <> 0 Then iRet = oSalesOrder.oLines.nSetValue("CostOverridden$", "Y")
+                                If iRet <> 0 Then iRet = oSalesOrder.oLines.nSetValue("Discount$", "Y")
                                 If iRet <> 0 Then
-                                    f = IIf(bUseAlternateCost, doc.LineItems(i).AlternateUnitCost, doc.LineItems(i).UnitCost)
-                                    g = IIf(bUseAlternatePrice, doc.LineItems(i).AlternateUnitPrice, doc.LineItems(i).UnitPrice)
+                                    fUnitCost = IIf(bUseAlternateCost, doc.LineItems(i).AlternateUnitCost, doc.LineItems(i).UnitCost)
+                                    fUnitPrice = IIf(bUseAlternatePrice, doc.LineItems(i).AlternateUnitPrice, doc.LineItems(i).UnitPrice)
                                     ' For credit notes both cost and price are negated, for
                                     ' example 12.5 becomes -12.5.
                                     If bChangeSign Then
-                                        f = -f
-                                        g = -g
+                                        fUnitCost = -fUnitCost
+                                        fUnitPrice = -fUnitPrice
                                     End If
-                                    iRet = oID.oLines.nSetValue("UnitCost", f)
-                                    If iRet <> 0 Then iRet = oID.oLines.nSetValue("UnitPrice", g)
+                                    iRet = oSalesOrder.oLines.nSetValue("UnitCost", fUnitCost)
+                                    If iRet <> 0 Then iRet = oSalesOrder.oLines.nSetValue("UnitPrice", fUnitPrice)
                                 End If
                                 ' Line overrides come after all fixed fields, so an override that
                                 ' names UnitPrice, TaxClass or another field replaces the value
@@ -216,14 +216,14 @@ Partial Public Class Functions
                                     For j = doc.LineItems(i).OverrideFieldsSales.GetLowerBound(0) To doc.LineItems(i).OverrideFieldsSales.GetUpperBound(0)
                                         If Not String.IsNullOrEmpty(doc.LineItems(i).OverrideFieldsSales(j)) Then
                                             If String.Compare(Right(doc.LineItems(i).OverrideFieldsSales(j), 1), "$", True) = 0 Then
-                                                If iRet <> 0 Then iRet = oID.oLines.nSetValue(doc.LineItems(i).OverrideFieldsSales(j), doc.LineItems(i).OverrideValuesSales(j))
+                                                If iRet <> 0 Then iRet = oSalesOrder.oLines.nSetValue(doc.LineItems(i).OverrideFieldsSales(j), doc.LineItems(i).OverrideValuesSales(j))
                                             Else
-                                                If iRet <> 0 Then iRet = oID.oLines.nSetValue(doc.LineItems(i).OverrideFieldsSales(j), CSng(doc.LineItems(i).OverrideValuesSales(j)))
+                                                If iRet <> 0 Then iRet = oSalesOrder.oLines.nSetValue(doc.LineItems(i).OverrideFieldsSales(j), CSng(doc.LineItems(i).OverrideValuesSales(j)))
                                             End If
                                         End If
                                     Next
                                 End If
-                                If iRet <> 0 Then iRet = oID.oLines.nWrite
+                                If iRet <> 0 Then iRet = oSalesOrder.oLines.nWrite
 
                                 ' After the first write, only fields starting with "UDF_" are set
                                 ' a second time, and the line is written again. The second write
@@ -233,68 +233,68 @@ Partial Public Class Functions
                                         If Not String.IsNullOrEmpty(doc.LineItems(i).OverrideFieldsSales(j)) Then
                                             If String.Compare(Left(doc.LineItems(i).OverrideFieldsSales(j), 4), "UDF_", True) = 0 Then
                                                 If String.Compare(Right(doc.LineItems(i).OverrideFieldsSales(j), 1), "$", True) = 0 Then
-                                                    If iRet <> 0 Then iRet = oID.oLines.nSetValue(doc.LineItems(i).OverrideFieldsSales(j), doc.LineItems(i).OverrideValuesSales(j))
+                                                    If iRet <> 0 Then iRet = oSalesOrder.oLines.nSetValue(doc.LineItems(i).OverrideFieldsSales(j), doc.LineItems(i).OverrideValuesSales(j))
                                                 Else
-                                                    If iRet <> 0 Then iRet = oID.oLines.nSetValue(doc.LineItems(i).OverrideFieldsSales(j), CSng(doc.LineItems(i).OverrideValuesSales(j)))
+                                                    If iRet <> 0 Then iRet = oSalesOrder.oLines.nSetValue(doc.LineItems(i).OverrideFieldsSales(j), CSng(doc.LineItems(i).OverrideValuesSales(j)))
                                                 End If
                                             End If
                                         End If
                                     Next
-                                    If iRet <> 0 Then iRet = oID.oLines.nWrite
+                                    If iRet <> 0 Then iRet = oSalesOrder.oLines.nWrite
                                 End If
 
                             End If
 
                         Case hitLineType.Comment
                             If bTransferComments Then
-                                oID.oLines.nAddLine()
+                                oSalesOrder.oLines.nAddLine()
                                 ' Item code "/C" marks a comment line. Only ShortNameSales is sent
                                 ' as the text.
-                                If iRet <> 0 Then iRet = oID.oLines.nSetValue("ItemCode$", "/C")
-                                If iRet <> 0 Then iRet = oID.oLines.nSetValue("CommentText$", Left(doc.LineItems(i).ShortNameSales, 2048)) 'will truncate long comments line by line
-                                If iRet <> 0 Then iRet = oID.oLines.nWrite()
+                                If iRet <> 0 Then iRet = oSalesOrder.oLines.nSetValue("ItemCode$", "/C")
+                                If iRet <> 0 Then iRet = oSalesOrder.oLines.nSetValue("CommentText$", Left(doc.LineItems(i).ShortNameSales, 2048)) 'will truncate long comments line by line
+                                If iRet <> 0 Then iRet = oSalesOrder.oLines.nWrite()
                             End If
 
                         Case hitLineType.PercentCharge
                             'charge line - only allow if not using a summary tax amount (otherwise the TAX table will be out of balance) or if the line is not taxable
                             If Not doc.LineItems(i).Taxable Or Not bUseSummaryCharge Then
                                 'Charge
-                                oID.oLines.nAddLine()
-                                If iRet <> 0 Then iRet = oID.oLines.nSetValue("ItemCode$", doc.LineItems(i).Code)
-                                If iRet <> 0 Then iRet = oID.oLines.nSetValue("SalesAcctKey$", doc.LineItems(i).SalesNominalCode)
-                                If iRet <> 0 Then iRet = oID.oLines.nSetValue("ItemCodeDesc$", Left(doc.LineItems(i).ShortNameSales, 30))
-                                If iRet <> 0 Then iRet = oID.oLines.nSetValue("CommentText$", Left(doc.LineItems(i).LongNameSales, 2048))
+                                oSalesOrder.oLines.nAddLine()
+                                If iRet <> 0 Then iRet = oSalesOrder.oLines.nSetValue("ItemCode$", doc.LineItems(i).Code)
+                                If iRet <> 0 Then iRet = oSalesOrder.oLines.nSetValue("SalesAcctKey$", doc.LineItems(i).SalesNominalCode)
+                                If iRet <> 0 Then iRet = oSalesOrder.oLines.nSetValue("ItemCodeDesc$", Left(doc.LineItems(i).ShortNameSales, 30))
+                                If iRet <> 0 Then iRet = oSalesOrder.oLines.nSetValue("CommentText$", Left(doc.LineItems(i).LongNameSales, 2048))
                                 If Not bUseSageProductTaxClass Then
-                                    If iRet <> 0 Then iRet = oID.oLines.nSetValue("TaxClass$", doc.LineItems(i).TaxCode)
+                                    If iRet <> 0 Then iRet = oSalesOrder.oLines.nSetValue("TaxClass$", doc.LineItems(i).TaxCode)
                                 End If
                                 If bChangeSign Then
                                     ' Charges and discounts send ExtensionAmt directly, with no
                                     ' quantity or unit price. The amount is negated for credit
                                     ' notes.
-                                    If iRet <> 0 Then iRet = oID.oLines.nSetValue("ExtensionAmt", -CDbl(doc.LineItems(i).TotalPrice))
+                                    If iRet <> 0 Then iRet = oSalesOrder.oLines.nSetValue("ExtensionAmt", -CDbl(doc.LineItems(i).TotalPrice))
                                 Else
-                                    If iRet <> 0 Then iRet = oID.oLines.nSetValue("ExtensionAmt", CDbl(doc.LineItems(i).TotalPrice))
+                                    If iRet <> 0 Then iRet = oSalesOrder.oLines.nSetValue("ExtensionAmt", CDbl(doc.LineItems(i).TotalPrice))
                                 End If
-                                If iRet <> 0 Then iRet = oID.oLines.nWrite()
+                                If iRet <> 0 Then iRet = oSalesOrder.oLines.nWrite()
                             End If
 
                         Case hitLineType.PercentDiscount
                             'Discount
                             If Not doc.LineItems(i).Taxable Or Not bUseSummaryDiscount Then
-                                oID.oLines.nAddLine()
-                                If iRet <> 0 Then iRet = oID.oLines.nSetValue("ItemCode$", doc.LineItems(i).Code)
-                                If iRet <> 0 Then iRet = oID.oLines.nSetValue("SalesAcctKey$", doc.LineItems(i).SalesNominalCode)
-                                If iRet <> 0 Then iRet = oID.oLines.nSetValue("ItemCodeDesc$", Left(doc.LineItems(i).ShortNameSales, 30))
-                                If iRet <> 0 Then iRet = oID.oLines.nSetValue("CommentText$", Left(doc.LineItems(i).LongNameSales, 2048))
+                                oSalesOrder.oLines.nAddLine()
+                                If iRet <> 0 Then iRet = oSalesOrder.oLines.nSetValue("ItemCode$", doc.LineItems(i).Code)
+                                If iRet <> 0 Then iRet = oSalesOrder.oLines.nSetValue("SalesAcctKey$", doc.LineItems(i).SalesNominalCode)
+                                If iRet <> 0 Then iRet = oSalesOrder.oLines.nSetValue("ItemCodeDesc$", Left(doc.LineItems(i).ShortNameSales, 30))
+                                If iRet <> 0 Then iRet = oSalesOrder.oLines.nSetValue("CommentText$", Left(doc.LineItems(i).LongNameSales, 2048))
                                 If Not bUseSageProductTaxClass Then
-                                    If iRet <> 0 Then iRet = oID.oLines.nSetValue("TaxClass$", doc.LineItems(i).TaxCode)
+                                    If iRet <> 0 Then iRet = oSalesOrder.oLines.nSetValue("TaxClass$", doc.LineItems(i).TaxCode)
                                 End If
                                 If bChangeSign Then
-                                    If iRet <> 0 Then iRet = oID.oLines.nSetValue("ExtensionAmt", -CDbl(doc.LineItems(i).TotalPrice))
+                                    If iRet <> 0 Then iRet = oSalesOrder.oLines.nSetValue("ExtensionAmt", -CDbl(doc.LineItems(i).TotalPrice))
                                 Else
-                                    If iRet <> 0 Then iRet = oID.oLines.nSetValue("ExtensionAmt", CDbl(doc.LineItems(i).TotalPrice))
+                                    If iRet <> 0 Then iRet = oSalesOrder.oLines.nSetValue("ExtensionAmt", CDbl(doc.LineItems(i).TotalPrice))
                                 End If
-                                If iRet <> 0 Then iRet = oID.oLines.nWrite()
+                                If iRet <> 0 Then iRet = oSalesOrder.oLines.nWrite()
                             End If
 
                     End Select
@@ -306,24 +306,24 @@ Partial Public Class Functions
             End If
 
             'Line disc overrides this one. doc class logic determines how these discounts get used
-            lDecimals = 0
+            fTotalDiscount = 0
             ' Without bChangeSign, summary charges reduce the header discount and summary
             ' discounts increase it. A credit note reverses both signs.
             If bChangeSign Then
-                If bUseSummaryCharge Then lDecimals += doc.NetChargeT
-                If bUseSummaryDiscount Then lDecimals -= doc.NetDiscountT
+                If bUseSummaryCharge Then fTotalDiscount += doc.NetChargeT
+                If bUseSummaryDiscount Then fTotalDiscount -= doc.NetDiscountT
             Else
-                If bUseSummaryCharge Then lDecimals -= doc.NetChargeT
-                If bUseSummaryDiscount Then lDecimals += doc.NetDiscountT
+                If bUseSummaryCharge Then fTotalDiscount -= doc.NetChargeT
+                If bUseSummaryDiscount Then fTotalDiscount += doc.NetDiscountT
             End If
             ' The header discount rate is taken from the summary amount against the pre-discount
-            ' total. For example, NetPrice 90 and lDecimals 10 give 10 / (90 + 10) * 100 = 10
+            ' total. For example, NetPrice 90 and fTotalDiscount 10 give 10 / (90 + 10) * 100 = 10
             ' percent. This step is skipped when NetPrice is 0, but DiscountAmt is still set.
-            If iRet <> 0 And doc.NetPrice <> 0 Then iRet = oID.nSetValue("DiscountRate", lDecimals / (doc.NetPrice + lDecimals) * 100)
-            If iRet <> 0 Then iRet = oID.nSetValue("DiscountAmt", lDecimals)
+            If iRet <> 0 And doc.NetPrice <> 0 Then iRet = oSalesOrder.nSetValue("DiscountRate", fTotalDiscount / (doc.NetPrice + fTotalDiscount) * 100)
+            If iRet <> 0 Then iRet = oSalesOrder.nSetValue("DiscountAmt", fTotalDiscount)
 
-            If iRet <> 0 And Not String.IsNullOrEmpty(doc.ShipViaCode) Then iRet = oID.nSetValue("ShipVia$", doc.ShipViaCode)
-            If iRet <> 0 Then iRet = oID.nSetValue("FreightAmt", doc.CarriageSales)
+            If iRet <> 0 And Not String.IsNullOrEmpty(doc.ShipViaCode) Then iRet = oSalesOrder.nSetValue("ShipVia$", doc.ShipViaCode)
+            If iRet <> 0 Then iRet = oSalesOrder.nSetValue("FreightAmt", doc.CarriageSales)
 
             ' These overrides are applied last, just before the write, so they replace anything
             ' set earlier in this method.
@@ -331,7 +331,7 @@ Partial Public Class Functions
                 For i = doc.OverrideFieldsSales.GetLowerBound(0) To doc.OverrideFieldsSales.GetUpperBound(0)
                     If doc.OverridePresSales(i) = False Then
                         If Not String.IsNullOrEmpty(doc.OverrideFieldsSales(i)) Then
-                            If iRet <> 0 Then iRet = oID.nSetValue(doc.OverrideFieldsSales(i), Left(doc.OverrideValuesSales(i), 30))
+                            If iRet <> 0 Then iRet = oSalesOrder.nSetValue(doc.OverrideFieldsSales(i), Left(doc.OverrideValuesSales(i), 30))
                         End If
                     End If
                 Next
@@ -340,14 +340,14 @@ Partial Public Class Functions
             ' The order is written, reloaded by the same sDocNo, and given FreightAmt and
             ' DiscountAmt again before a second write. The second nSetKey needs sDocNo to still
             ' hold the number used by the first write.
-            If iRet <> 0 Then iRet = oID.nWrite
+            If iRet <> 0 Then iRet = oSalesOrder.nWrite
 
-            If iRet <> 0 Then iRet = oID.nSetKey(sDocNo)
+            If iRet <> 0 Then iRet = oSalesOrder.nSetKey(sDocNo)
             'Re-issue other tables
-            If iRet <> 0 Then iRet = oID.nSetValue("FreightAmt", doc.CarriageSales)
-            If iRet <> 0 Then iRet = oID.nSetValue("DiscountAmt", lDecimals)
+            If iRet <> 0 Then iRet = oSalesOrder.nSetValue("FreightAmt", doc.CarriageSales)
+            If iRet <> 0 Then iRet = oSalesOrder.nSetValue("DiscountAmt", fTotalDiscount)
 
-            If iRet <> 0 Then iRet = oID.nWrite
+            If iRet <> 0 Then iRet = oSalesOrder.nWrite
 
             ' A failure anywhere is turned into an exception so Catch reports it with Sage's own
             ' error details. The method then returns False rather than throwing.
@@ -356,15 +356,15 @@ Partial Public Class Functions
             bRet = True
 
         Catch ex As Exception
-            sValue = "Fatal Error creating S/O Sales Order in Sage MAS."
-            ' The Sage error number and message are added only when the object exists, because oID
+            sMsg = "Fatal Error creating S/O Sales Order in Sage MAS."
+            ' The Sage error number and message are added only when the object exists, because oSalesOrder
             ' is Nothing otherwise.
-            If bObjectCreated Then sValue &= vbNewLine & vbNewLine & oID.sLastErrorNum & " - " & oID.sLastErrorMsg
-            ErrorHandler(sValue, ex)
+            If bObjectCreated Then sMsg &= vbNewLine & vbNewLine & oSalesOrder.sLastErrorNum & " - " & oSalesOrder.sLastErrorMsg
+            ErrorHandler(sMsg, ex)
         Finally
-            ' The object is dropped only if it was created. oID is cleared in every case.
-            If bObjectCreated Then oID.DropObject()
-            oID = Nothing
+            ' The object is dropped only if it was created. oSalesOrder is cleared in every case.
+            If bObjectCreated Then oSalesOrder.DropObject()
+            oSalesOrder = Nothing
         End Try
 
         Return bRet
