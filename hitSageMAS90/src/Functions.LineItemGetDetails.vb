@@ -11,13 +11,13 @@ Partial Public Class Functions
         Dim bReturn As Boolean
         Dim bDefCodeFound As Boolean
         Dim i As Integer
-        Dim iProductLines As Integer
-        Dim iCount As Integer
+        Dim iRet As Integer
+        Dim iErrorCount As Integer
         Dim sUseIn As String
-        Dim sUseInPO As String
+        Dim sValue As String
         Dim sItemCode As String
-        Dim bCheckSync As Boolean
-        Dim bCheckPO As Boolean
+        Dim bFound As Boolean
+        Dim bUsable As Boolean
         Dim bPurchasable As Boolean
         Dim sMsg As String
         Dim bSubVisible As Boolean
@@ -31,12 +31,12 @@ Partial Public Class Functions
         bSubVisible = frm.GetSubProcessVisible
 
         Try
-            iProductLines = -1
-            iCount = 0
+            iRet = -1
+            iErrorCount = 0
             ' The module name has its slashes removed to form the field name, e.g. "S/O" gives
             ' "UseInSO$".
             sUseIn = "UseIn" & Replace(sSalesModule, "/", "") & "$"
-            sUseInPO = ""
+            sValue = ""
             bDefCodeFound = False
 
             ' Empty field names fall back to the standard cost and price fields.
@@ -52,8 +52,8 @@ Partial Public Class Functions
             End With
 
             For i = 0 To doc.NumLineItems - 1
-                bCheckSync = False
-                bCheckPO = False
+                bFound = False
+                bUsable = False
                 bPurchasable = False
 
                 ' The tax code is set for every line type, before any catalog lookup.
@@ -69,7 +69,7 @@ Partial Public Class Functions
 
                     If doc.LineItems(i).Code = "" Then
 
-                        If bBlankAllowed Then bCheckSync = True
+                        If bBlankAllowed Then bFound = True
 
                     Else
 
@@ -78,80 +78,80 @@ Partial Public Class Functions
                         ' Lookup order is: code as given, then alias, then upper case, then
                         ' without spaces. Each step runs only if the one before found nothing, and
                         ' a nonzero nFind result means found.
-                        iProductLines = objItem.nFind(doc.LineItems(i).Code)
-                        bCheckSync = iProductLines <> 0
+                        iRet = objItem.nFind(doc.LineItems(i).Code)
+                        bFound = iRet <> 0
                         sItemCode = ""
                         ' An alias hit becomes the code for the later upper-case and no-space
                         ' attempts.
-                        If bCheckSync = False And bSearchAlias Then sItemCode = Me.IMAliasItemGetItemCode(doc.LineItems(i).Code, "AliasItemNo$")
+                        If bFound = False And bSearchAlias Then sItemCode = Me.IMAliasItemGetItemCode(doc.LineItems(i).Code, "AliasItemNo$")
 
                         If String.IsNullOrEmpty(sItemCode) Then sItemCode = doc.LineItems(i).Code
 
-                        If bCheckSync = False Then
+                        If bFound = False Then
                             sItemCode = sItemCode.ToUpper
-                            iProductLines = objItem.nFind(sItemCode)
-                            bCheckSync = iProductLines <> 0
+                            iRet = objItem.nFind(sItemCode)
+                            bFound = iRet <> 0
                         End If
 
-                        If bCheckSync = False And bRemoveSpaces Then
+                        If bFound = False And bRemoveSpaces Then
                             sItemCode = Replace(sItemCode, " ", "")
-                            iProductLines = objItem.nFind(sItemCode)
-                            bCheckSync = iProductLines <> 0
+                            iRet = objItem.nFind(sItemCode)
+                            bFound = iRet <> 0
                         End If
 
-                        iProductLines = objItem.nGetValue(sUseIn, sUseInPO)
-                        If iProductLines <> 0 Then bCheckPO = sUseInPO = "Y"
+                        iRet = objItem.nGetValue(sUseIn, sValue)
+                        If iRet <> 0 Then bUsable = sValue = "Y"
 
-                        If bCheckPO = False Then
-                            iProductLines = objItem.nGetValue(sUseIn, sUseInPO)
+                        If bUsable = False Then
+                            iRet = objItem.nGetValue(sUseIn, sValue)
                         End If
-                        If iProductLines <> 0 Then bCheckPO = sUseInPO = "Y"
+                        If iRet <> 0 Then bUsable = sValue = "Y"
 
-                        iProductLines = objItem.nGetValue("UseInPO$", sUseInPO)
-                        If iProductLines <> 0 Then
-                            bPurchasable = sUseInPO = "Y"
+                        iRet = objItem.nGetValue("UseInPO$", sValue)
+                        If iRet <> 0 Then
+                            bPurchasable = sValue = "Y"
                         End If
 
                         ' Auto-create runs only when the item is not usable in this module. A
                         ' missing product line or type on the line falls back to the defaults, and
                         ' the type is cut to LenIMProductTypeCode characters. Cost and price are
                         ' passed only when their flags are set, otherwise 0.
-                        If bCheckPO = False And bAutoCreate Then
+                        If bUsable = False And bAutoCreate Then
                             sProductLine = doc.LineItems(i).ProductLine
                             sProductType = doc.LineItems(i).ProductType
 
                             If String.IsNullOrEmpty(sProductLine) Then sProductLine = sProductLineDefault
                             If String.IsNullOrEmpty(sProductType) Then sProductType = sProductTypeDefault
 
-                            bCheckPO = Me.CIItemCreate(doc.LineItems(i).Code, doc.LineItems(i).ShortNameSales, False, True, True, True, "", "", "", sProductLine, Left(sProductType, LenIMProductTypeCode), IIf(bUseCostForCreate, doc.LineItems(i).UnitCost, 0), IIf(bUseSellingForCreate, doc.LineItems(i).UnitPrice, 0), 0, 0, "", "", 0, "", "", "", "", "", "", False, False, False, False)
+                            bUsable = Me.CIItemCreate(doc.LineItems(i).Code, doc.LineItems(i).ShortNameSales, False, True, True, True, "", "", "", sProductLine, Left(sProductType, LenIMProductTypeCode), IIf(bUseCostForCreate, doc.LineItems(i).UnitCost, 0), IIf(bUseSellingForCreate, doc.LineItems(i).UnitPrice, 0), 0, 0, "", "", 0, "", "", "", "", "", "", False, False, False, False)
                             ' A newly created item counts as purchasable too.
-                            bPurchasable = bCheckPO
+                            bPurchasable = bUsable
                         End If
 
-                        If bCheckPO = False And bNotExistingAllowed Then
+                        If bUsable = False And bNotExistingAllowed Then
                             ' Both default codes are checked only once per call. If either is
                             ' missing, the exception ends the whole run and the function returns
                             ' False.
                             If bDefCodeFound = False Then
-                                iProductLines = objItem.nFind(sDefCodeTax)
-                                bCheckPO = iProductLines <> 0
-                                If bCheckPO Then
-                                    iProductLines = objItem.nFind(sDefCodeNonTax)
+                                iRet = objItem.nFind(sDefCodeTax)
+                                bUsable = iRet <> 0
+                                If bUsable Then
+                                    iRet = objItem.nFind(sDefCodeNonTax)
                                 Else
                                     Throw New System.ApplicationException("Default Product Code '" & sDefCodeTax & "' could not be found in Sage MAS.")
 
                                 End If
-                                bCheckPO = iProductLines <> 0
-                                If bCheckPO Then
+                                bUsable = iRet <> 0
+                                If bUsable Then
                                     bDefCodeFound = True
                                 Else
                                     Throw New System.ApplicationException("Default Product Code '" & sDefCodeNonTax & "' could not be found in Sage MAS.")
 
                                 End If
                             End If
-                            bCheckPO = bDefCodeFound
+                            bUsable = bDefCodeFound
 
-                            ' The line keeps bCheckSync False, so no alternate costs, prices or
+                            ' The line keeps bFound False, so no alternate costs, prices or
                             ' tax classes are read for a substituted code.
                             If doc.LineItems(i).Taxable Then
                                 doc.LineItems(i).Code = sDefCodeTax
@@ -160,23 +160,23 @@ Partial Public Class Functions
                             End If
                         End If
 
-                        If bCheckSync Then
+                        If bFound Then
                             ' The field is read a second time when the first read returns an empty
                             ' value. The line is set only when a value comes back.
-                            iProductLines = objItem.nGetValue(sAltUnitCost, sUseInPO)
-                            If iProductLines <> 0 Then
-                                If sUseInPO = "" Then objItem.nGetValue(sAltUnitCost, sUseInPO)
-                                If sUseInPO <> "" Then doc.LineItems(i).AlternateUnitCost = sUseInPO
+                            iRet = objItem.nGetValue(sAltUnitCost, sValue)
+                            If iRet <> 0 Then
+                                If sValue = "" Then objItem.nGetValue(sAltUnitCost, sValue)
+                                If sValue <> "" Then doc.LineItems(i).AlternateUnitCost = sValue
                             End If
-                            iProductLines = objItem.nGetValue(sAltUnitPrice, sUseInPO)
-                            If iProductLines <> 0 Then
-                                If sUseInPO = "" Then objItem.nGetValue(sAltUnitPrice, sUseInPO)
-                                If sUseInPO <> "" Then doc.LineItems(i).AlternateUnitPrice = sUseInPO
+                            iRet = objItem.nGetValue(sAltUnitPrice, sValue)
+                            If iRet <> 0 Then
+                                If sValue = "" Then objItem.nGetValue(sAltUnitPrice, sValue)
+                                If sValue <> "" Then doc.LineItems(i).AlternateUnitPrice = sValue
                             End If
-                            iProductLines = objItem.nGetValue("TaxClass$", sUseInPO)
-                            If iProductLines <> 0 Then doc.LineItems(i).AlternateSalesTaxCode = sUseInPO
-                            iProductLines = objItem.nGetValue("PurchasesTaxClass$", sUseInPO)
-                            If iProductLines <> 0 Then doc.LineItems(i).AlternatePurchaseTaxCode = sUseInPO
+                            iRet = objItem.nGetValue("TaxClass$", sValue)
+                            If iRet <> 0 Then doc.LineItems(i).AlternateSalesTaxCode = sValue
+                            iRet = objItem.nGetValue("PurchasesTaxClass$", sValue)
+                            If iRet <> 0 Then doc.LineItems(i).AlternatePurchaseTaxCode = sValue
                         End If
 
                     End If
@@ -187,42 +187,42 @@ Partial Public Class Functions
                     ' line.
                     objItem = m_script.NewObject("ci_itemcode_svc", m_ss)
                     bCreated = True
-                    iProductLines = objItem.nFind(doc.LineItems(i).Code)
-                    bCheckSync = iProductLines <> 0
+                    iRet = objItem.nFind(doc.LineItems(i).Code)
+                    bFound = iRet <> 0
 
-                    If bCheckSync = False Then
+                    If bFound = False Then
                         doc.LineItems(i).Code = doc.LineItems(i).Code.ToUpper
-                        iProductLines = objItem.nFind(doc.LineItems(i).Code)
-                        bCheckSync = iProductLines <> 0
+                        iRet = objItem.nFind(doc.LineItems(i).Code)
+                        bFound = iRet <> 0
                     End If
 
-                    iProductLines = objItem.nGetValue(sUseIn, sUseInPO)
-                    If iProductLines <> 0 Then bCheckPO = sUseInPO = "Y"
+                    iRet = objItem.nGetValue(sUseIn, sValue)
+                    If iRet <> 0 Then bUsable = sValue = "Y"
 
-                    If bCheckPO = False Then
-                        iProductLines = objItem.nGetValue(sUseIn, sUseInPO)
+                    If bUsable = False Then
+                        iRet = objItem.nGetValue(sUseIn, sValue)
                     End If
-                    If iProductLines <> 0 Then bCheckPO = sUseInPO = "Y"
+                    If iRet <> 0 Then bUsable = sValue = "Y"
 
-                    iProductLines = objItem.nGetValue("UseInPO$", sUseInPO)
+                    iRet = objItem.nGetValue("UseInPO$", sValue)
 
-                    If iProductLines <> 0 Then
-                        bPurchasable = sUseInPO = "Y"
+                    If iRet <> 0 Then
+                        bPurchasable = sValue = "Y"
                     End If
 
 
                 Else
                     ' Lines that are neither product, discount nor other are never flagged.
-                    bCheckSync = True
-                    bCheckPO = True
+                    bFound = True
+                    bUsable = True
                     bPurchasable = True
                 End If
 
                 ' And binds tighter than Or. A line is flagged when it is not usable in the
                 ' module, or when it is not purchasable and purchase checking is on.
-                If bCheckPO = False Or bPurchasable = False And bCheckPurchase Then
+                If bUsable = False Or bPurchasable = False And bCheckPurchase Then
                     doc.LineItems(i).LineError = True
-                    iCount = iCount + 1
+                    iErrorCount = iErrorCount + 1
                 End If
 
                 If bCreated Then objItem.DropObject()
@@ -233,7 +233,7 @@ Partial Public Class Functions
             Next
 
             ' True only when no line was flagged.
-            bReturn = iCount = 0
+            bReturn = iErrorCount = 0
         Catch exx As Exception
             sMsg = "Fatal Error getting the Product Line Item information from Sage MAS."
 
