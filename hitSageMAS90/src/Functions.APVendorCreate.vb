@@ -33,7 +33,7 @@ Partial Public Class Functions
                                    Optional ByRef sTaxScheduleCode As String = "") As Boolean
 
 
-        Dim bVendor As Object
+        Dim oVendor As Object
         Dim bObjectCreated As Boolean = False
 
         APVendorCreate = False
@@ -51,9 +51,9 @@ Partial Public Class Functions
                 m_ss.nSetProgram(nCreateVendorTask) 'AP_Vendor_ui
 
                 'build the vendor object
-                bVendor = m_script.NewObject("AP_Vendor_bus", m_ss)
+                oVendor = m_script.NewObject("AP_Vendor_bus", m_ss)
                 ' Set only once the business object exists, so the error and cleanup code
-                ' never touch bVendor when setup failed.
+                ' never touch oVendor when setup failed.
                 bObjectCreated = True
             End If
 
@@ -62,28 +62,28 @@ Partial Public Class Functions
             ' ByVal, so the caller's value stays unchanged.
             sCode = sAPDivision & sCode
 
-            If retVal <> 0 Then retVal = bVendor.nSetKey(sCode)
+            If retVal <> 0 Then retVal = oVendor.nSetKey(sCode)
             ' Left cuts values to the field width and leaves shorter ones as they are.
-            If retVal <> 0 Then retVal = bVendor.nSetValue("VendorName$", Left(sName, 30))
+            If retVal <> 0 Then retVal = oVendor.nSetValue("VendorName$", Left(sName, 30))
             ' Empty optional values are skipped, so those fields keep the object's defaults.
-            If Not retVal = 0 And Not String.IsNullOrEmpty(sAddress1) Then retVal = bVendor.nSetValue("AddressLine1$", Left(sAddress1, 30))
-            If Not retVal = 0 And Not String.IsNullOrEmpty(sAddress2) Then retVal = bVendor.nSetValue("AddressLine2$", Left(sAddress2, 30))
-            If Not retVal = 0 And Not String.IsNullOrEmpty(sAddress3) Then retVal = bVendor.nSetValue("AddressLine3$", Left(sAddress3, 30))
-            If Not retVal = 0 And Not String.IsNullOrEmpty(sCity) Then retVal = bVendor.nSetValue("City$", Left(sCity, 20))
-            If Not retVal = 0 And Not String.IsNullOrEmpty(sStateCode) Then retVal = bVendor.nSetValue("State$", sStateCode)
-            If Not retVal = 0 And Not String.IsNullOrEmpty(sZipcode) Then retVal = bVendor.nSetValue("ZipCode$", sZipcode)
-            If Not retVal = 0 And Not String.IsNullOrEmpty(sCountryCode) Then retVal = bVendor.nSetValue("CountryCode$", sCountryCode)
-            If Not retVal = 0 And Not String.IsNullOrEmpty(sTelephoneNo) Then retVal = bVendor.nSetValue("TelephoneNo$", Left(sTelephoneNo, 17))
-            If Not retVal = 0 And Not String.IsNullOrEmpty(sFaxNo) Then retVal = bVendor.nSetValue("FaxNo$", Left(sFaxNo, 17))
-            If Not retVal = 0 And Not String.IsNullOrEmpty(sEmailAddress) Then retVal = bVendor.nSetValue("EmailAddress$", Left(sEmailAddress, 50))
-            If Not retVal = 0 And Not String.IsNullOrEmpty(sURLAddress) Then retVal = bVendor.nSetValue("URLAddress$", Left(sURLAddress, 50))
-            If Not retVal = 0 And Not String.IsNullOrEmpty(sTermsCode) Then retVal = bVendor.nSetValue("TermsCode$", sTermsCode)
-            If Not retVal = 0 And Not String.IsNullOrEmpty(sTempVendor) Then retVal = bVendor.nSetValue("TemporaryVendor$", sTempVendor)
-            If Not retVal = 0 And Not String.IsNullOrEmpty(sCCVendor) Then retVal = bVendor.nSetValue("CreditCardVendor$", sCCVendor)
-            If Not retVal = 0 And Not String.IsNullOrEmpty(sHoldPayment) Then retVal = bVendor.nSetValue("HoldPayment$", sHoldPayment)
-            If Not retVal = 0 And Not String.IsNullOrEmpty(sExcemptNo) Then retVal = bVendor.nSetValue("ExemptionNoOnFile$", sExcemptNo)
-            If Not retVal = 0 And Not String.IsNullOrEmpty(sTaxScheduleCode) Then retVal = bVendor.nSetValue("TaxSchedule$", sTaxScheduleCode)
-            If retVal <> 0 Then retVal = bVendor.nWrite()
+            If Not retVal = 0 And Not String.IsNullOrEmpty(sAddress1) Then retVal = oVendor.nSetValue("AddressLine1$", Left(sAddress1, 30))
+            If Not retVal = 0 And Not String.IsNullOrEmpty(sAddress2) Then retVal = oVendor.nSetValue("AddressLine2$", Left(sAddress2, 30))
+            If Not retVal = 0 And Not String.IsNullOrEmpty(sAddress3) Then retVal = oVendor.nSetValue("AddressLine3$", Left(sAddress3, 30))
+            If Not retVal = 0 And Not String.IsNullOrEmpty(sCity) Then retVal = oVendor.nSetValue("City$", Left(sCity, 20))
+            If Not retVal = 0 And Not String.IsNullOrEmpty(sStateCode) Then retVal = oVendor.nSetValue("State$", sStateCode)
+            If Not retVal = 0 And Not String.IsNullOrEmpty(sZipcode) Then retVal = oVendor.nSetValue("ZipCode$", sZipcode)
+            If Not retVal = 0 And Not String.IsNullOrEmpty(sCountryCode) Then retVal = oVendor.nSetValue("CountryCode$", sCountryCode)
+            If Not retVal = 0 And Not String.IsNullOrEmpty(sTelephoneNo) Then retVal = oVendor.nSetValue("TelephoneNo$", Left(sTelephoneNo, 17))
+            If Not retVal = 0 And Not String.IsNullOrEmpty(sFaxNo) Then retVal = oVendor.nSetValue("FaxNo$", Left(sFaxNo, 17))
+            If Not retVal = 0 And Not String.IsNullOrEmpty(sEmailAddress) Then retVal = oVendor.nSetValue("EmailAddress$", Left(sEmailAddress, 50))
+            If Not retVal = 0 And Not String.IsNullOrEmpty(sURLAddress) Then retVal = oVendor.nSetValue("URLAddress$", Left(sURLAddress, 50))
+            If Not retVal = 0 And Not String.IsNullOrEmpty(sTermsCode) Then retVal = oVendor.nSetValue("TermsCode$", sTermsCode)
+            If Not retVal = 0 And Not String.IsNullOrEmpty(sTempVendor) Then retVal = oVendor.nSetValue("TemporaryVendor$", sTempVendor)
+            If Not retVal = 0 And Not String.IsNullOrEmpty(sCCVendor) Then retVal = oVendor.nSetValue("CreditCardVendor$", sCCVendor)
+            If Not retVal = 0 And Not String.IsNullOrEmpty(sHoldPayment) Then retVal = oVendor.nSetValue("HoldPayment$", sHoldPayment)
+            If Not retVal = 0 And Not String.IsNullOrEmpty(sExcemptNo) Then retVal = oVendor.nSetValue("ExemptionNoOnFile$", sExcemptNo)
+            If Not retVal = 0 And Not String.IsNullOrEmpty(sTaxScheduleCode) Then retVal = oVendor.nSetValue("TaxSchedule$", sTaxScheduleCode)
+            If retVal <> 0 Then retVal = oVendor.nWrite()
             ' Any zero, from setup, a field or the write, ends here; the catch then adds
             ' Sage's own error text.
             If retVal = 0 Then Throw New ApplicationException("An error occurred creating the A/P Vendor in Sage MAS.")
@@ -93,15 +93,15 @@ Partial Public Class Functions
         Catch ex As Exception
             Dim sMsg As String = "Fatal Error creating the A/P Vendor in Sage MAS."
             If bObjectCreated = True Then
-                sMsg &= vbNewLine & vbNewLine & bVendor.sLastErrorNum & " - " & bVendor.sLastErrorMsg
+                sMsg &= vbNewLine & vbNewLine & oVendor.sLastErrorNum & " - " & oVendor.sLastErrorMsg
             End If
             ErrorHandler(sMsg, ex)
         Finally
             If (bObjectCreated) Then
                 ' The business object is dropped on success and on failure alike.
-                bVendor.DropObject()
+                oVendor.DropObject()
             End If
-            bVendor = Nothing
+            oVendor = Nothing
         End Try
 
     End Function

@@ -36,7 +36,7 @@ Partial Public Class Functions
 
             Dim sngNetCost As Single
 
-            Dim bvAnyLinesToTransfer As Boolean
+            Dim bvTransferLine As Boolean
 
             Dim lLine As Integer
             Dim lLineToUse As Integer
@@ -45,11 +45,10 @@ Partial Public Class Functions
             Dim lProgram As Integer
 
             Dim sngFreightAmt As Single
-            Dim bvHaveLineBeenAdded As Boolean
 
             Dim o As Integer
 
-            bvAnyLinesToTransfer = True
+            bvTransferLine = True
             lLineToUse = -1
             sngFreightAmt = 0
 
@@ -57,7 +56,6 @@ Partial Public Class Functions
             ' later step runs only while the last status is nonzero, so the first zero skips
             ' all remaining calls and ends in the throw at the end.
             lRtnStatus = -1
-            bvHaveLineBeenAdded = False
 
             ' The first item line for sVendor supplies the header division, account and
             ' supplier address. lLineToUse stays -1 when none matches.
@@ -259,36 +257,36 @@ Partial Public Class Functions
                     Select Case doc.LineItems(lLine).LineType
                         Case Document.hitLineType.ProductService
                             ' test this line against criteria to check if we should transfer it
-                            bvAnyLinesToTransfer = True
+                            bvTransferLine = True
                             If doc.LineItems(lLine).Exclude And bStopExcludeLines Then
-                                bvAnyLinesToTransfer = False
+                                bvTransferLine = False
                             End If
 
                             If doc.LineItems(lLine).DontPrint And bStopDontPrintLines Then
-                                bvAnyLinesToTransfer = False
+                                bvTransferLine = False
                             End If
 
                             If doc.LineItems(lLine).Quantity = 0 And Not bTransferZeroQuantity Then
-                                bvAnyLinesToTransfer = False
+                                bvTransferLine = False
                             End If
 
                             If Not bUseAlternateCost And doc.LineItems(lLine).NetCost = 0 And Not bTransferZeroPrice Then
-                                bvAnyLinesToTransfer = False
+                                bvTransferLine = False
                             End If
 
                             If bUseAlternateCost And doc.LineItems(lLine).AlternateUnitCost = 0 And Not bTransferZeroPrice Then
-                                bvAnyLinesToTransfer = False
+                                bvTransferLine = False
                             End If
 
                             ' This supplier match ignores case. The search for lLineToUse uses
                             ' =, so Option Compare governs case there.
                             If String.Compare(doc.LineItems(lLine).VendorName, sVendor, True) <> 0 Then
-                                bvAnyLinesToTransfer = False
+                                bvTransferLine = False
                             End If
 
                             ' Each transferred line's ShippingCost is added to the freight
                             ' total written to FreightAmt on the header.
-                            If bvAnyLinesToTransfer Then
+                            If bvTransferLine Then
                                 objPurchaseOrder.oLines().nAddLine()
 
                                 If lRtnStatus Then

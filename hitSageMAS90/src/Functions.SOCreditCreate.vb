@@ -23,7 +23,7 @@ Partial Public Class Functions
         Dim objARCreditMemoBus As Object
         Dim bObjectCreated As Boolean = False
         Dim bSuccess As Boolean
-        Dim sTaxClass As String = IIf(bOverrideTaxCode, doc.ContactAddress.TaxCode, doc.DocTaxScheduleCode)
+        Dim sTaxScheduleCode As String = IIf(bOverrideTaxCode, doc.ContactAddress.TaxCode, doc.DocTaxScheduleCode)
 
         bSuccess = False
         Try
@@ -115,7 +115,7 @@ Partial Public Class Functions
             If (iAPI <> 0) And (Not String.IsNullOrEmpty(doc.SoldByCode)) Then iAPI = objARCreditMemoBus.nSetValue("SalespersonNo$", doc.SoldByCode)
 
             'The tax schedule is always transferred, even when blank, so that a non-taxable document does not go out as taxable
-            If iAPI Then iAPI = objARCreditMemoBus.nSetValue("TaxSchedule$", sTaxClass)
+            If iAPI Then iAPI = objARCreditMemoBus.nSetValue("TaxSchedule$", sTaxScheduleCode)
             If (iAPI <> 0) And (Not String.IsNullOrEmpty(doc.DueDate)) Then iAPI = objARCreditMemoBus.nSetValue("InvoiceDueDate$", m_ss.sGetFormattedDate(CStr(doc.DueDate)))
 
             ' Added before the item loop so it becomes the first line. The result of nAddLine is
