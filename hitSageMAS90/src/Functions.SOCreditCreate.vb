@@ -68,7 +68,7 @@ Partial Public Class Functions
                 ' Unflagged entries are written after the totals. Values are cut to 30 characters.
                 For i = doc.OverrideFieldsSales.GetLowerBound(0) To doc.OverrideFieldsSales.GetUpperBound(0)
                     If (doc.OverridePresSales(i)) AndAlso (Not String.IsNullOrEmpty(doc.OverrideFieldsSales(i))) Then
-                        If iAPI Then iAPI = objARCreditMemoBus.nSetValue(doc.OverrideFieldsSales(i), Left(CStr(doc.OverrideValuesSales(i)), 30))
+                        If iAPI Then iAPI = objARCreditMemoBus.nSetValue(doc.OverrideFieldsSales(i), Left(doc.OverrideValuesSales(i), 30))
                     End If
                 Next
             End If
@@ -306,7 +306,7 @@ Partial Public Class Functions
                 ' standard header field of the same name. Values are cut to 30 characters.
                 For i = doc.OverrideFieldsSales.GetLowerBound(0) To doc.OverrideFieldsSales.GetUpperBound(0)
                     If Not doc.OverridePresSales(i) Then
-                        If (Not String.IsNullOrEmpty(doc.OverrideFieldsSales(i))) AndAlso (iAPI) Then iAPI = objARCreditMemoBus.nSetValue(doc.OverrideFieldsSales(i), Left(CStr(doc.OverrideValuesSales(i)), 30))
+                        If (Not String.IsNullOrEmpty(doc.OverrideFieldsSales(i))) AndAlso (iAPI) Then iAPI = objARCreditMemoBus.nSetValue(doc.OverrideFieldsSales(i), Left(doc.OverrideValuesSales(i), 30))
                     End If
                 Next
             End If

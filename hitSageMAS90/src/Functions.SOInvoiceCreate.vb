@@ -157,7 +157,7 @@ Partial Public Class Functions
 
 			' Example: Fax "0123456789" with FaxExt "12" gives "0123456789 x12". The result is
 			' cut to 17 characters.
-			If lRetCode Then lRetCode = oBus.nSetValue("FaxNo$", Left(CStr(doc.ContactAddress.Fax) & CStr(IIf(String.IsNullOrEmpty(doc.ContactAddress.FaxExt), "", " x" & doc.ContactAddress.FaxExt)), 17))
+			If lRetCode Then lRetCode = oBus.nSetValue("FaxNo$", Left(doc.ContactAddress.Fax & CStr(IIf(String.IsNullOrEmpty(doc.ContactAddress.FaxExt), "", " x" & doc.ContactAddress.FaxExt)), 17))
 
 			If lRetCode Then lRetCode = oBus.nSetValue("ConfirmTo$", Left(doc.ContactAddress.FullName, 30))
 

@@ -297,11 +297,11 @@ Partial Public Class Functions
             ' one. bChangeSign reverses both. For example, NetChargeT 20 and NetDiscountT 50
             ' without a sign change give 50 - 20 = 30.
             If bChangeSign Then
-                If bUseSummaryCharge Then sngDiscount = sngDiscount + CSng(doc.NetChargeT)
-                If bUseSummaryDiscount Then sngDiscount = sngDiscount - CSng(doc.NetDiscountT)
+                If bUseSummaryCharge Then sngDiscount = sngDiscount + doc.NetChargeT
+                If bUseSummaryDiscount Then sngDiscount = sngDiscount - doc.NetDiscountT
             Else
-                If bUseSummaryCharge Then sngDiscount = sngDiscount - CSng(doc.NetChargeT)
-                If bUseSummaryDiscount Then sngDiscount = sngDiscount + CSng(doc.NetDiscountT)
+                If bUseSummaryCharge Then sngDiscount = sngDiscount - doc.NetChargeT
+                If bUseSummaryDiscount Then sngDiscount = sngDiscount + doc.NetDiscountT
             End If
 
             If nError And doc.NetPrice <> 0 Then

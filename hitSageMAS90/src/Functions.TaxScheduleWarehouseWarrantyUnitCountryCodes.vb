@@ -34,7 +34,6 @@ Partial Public Class Functions
         Dim sKey As String
         Dim sName As String
         Dim sFilter As String
-        Dim vRecordCount As Object
 
         Try
 
@@ -64,7 +63,7 @@ Partial Public Class Functions
 
             ' sKey and sName are passed by reference and filled with one delimited string each. An
             ' empty sFilter returns every record.
-            vRecordCount = oService.nGetResultSets("TaxSchedule$" _
+            i = oService.nGetResultSets("TaxSchedule$" _
                                         , "TaxScheduleDesc$" _
                                         , sKey _
                                         , sName _
@@ -72,8 +71,6 @@ Partial Public Class Functions
                                         , "" _
                                         , "")
 
-            ' The count comes back as an Object and is converted to Integer here.
-            i = vRecordCount
             ' When no records match, sKeys and sNames are left as the caller passed them and the
             ' result is False. Callers must check the return value before reading the arrays.
             If i <> 0 Then
@@ -138,7 +135,6 @@ Partial Public Class Functions
         Dim sKey As String
         Dim sName As String
         Dim sFilter As String
-        Dim vRecordCount As Object
 
         Try
 
@@ -159,7 +155,7 @@ Partial Public Class Functions
             oService = m_script.NewObject("im_Warehouse_svc", m_ss)
             bStarted = True
 
-            vRecordCount = oService.nGetResultSets("WarehouseCode$" _
+            i = oService.nGetResultSets("WarehouseCode$" _
                                         , "WarehouseDesc$" _
                                         , sKey _
                                         , sName _
@@ -167,7 +163,6 @@ Partial Public Class Functions
                                         , "" _
                                         , "")
 
-            i = vRecordCount
             If i <> 0 Then
                 sKey = Mid$(sKey, 3, Len(sKey) - 3)
                 sName = Mid$(sName, 3, Len(sName) - 3)
@@ -221,7 +216,6 @@ Partial Public Class Functions
         Dim sKey As String
         Dim sName As String
         Dim sFilter As String
-        Dim vRecordCount As Object
 
         Try
 
@@ -241,7 +235,7 @@ Partial Public Class Functions
             oService = m_script.NewObject("im_WarrantyCode_svc", m_ss)
             bStarted = True
 
-            vRecordCount = oService.nGetResultSets("WarrantyCode$" _
+            i = oService.nGetResultSets("WarrantyCode$" _
                                         , "WarrantyCodeDesc$" _
                                         , sKey _
                                         , sName _
@@ -249,7 +243,6 @@ Partial Public Class Functions
                                         , "" _
                                         , "")
 
-            i = vRecordCount
             If i <> 0 Then
                 sKey = Mid$(sKey, 3, Len(sKey) - 3)
                 sName = Mid$(sName, 3, Len(sName) - 3)
@@ -302,7 +295,6 @@ Partial Public Class Functions
         Dim sKey As String
         Dim sName As String
         Dim sFilter As String
-        Dim vRecordCount As Object
 
         Try
 
@@ -320,7 +312,7 @@ Partial Public Class Functions
             bStarted = True
 
             ' The key and name columns are the same field, so sNames repeats sKeys.
-            vRecordCount = oService.nGetResultSets("UnitOfMeasure$" _
+            i = oService.nGetResultSets("UnitOfMeasure$" _
                                         , "UnitOfMeasure$" _
                                         , sKey _
                                         , sName _
@@ -328,7 +320,6 @@ Partial Public Class Functions
                                         , "" _
                                         , "")
 
-            i = vRecordCount
             If i <> 0 Then
                 sKey = Mid$(sKey, 3, Len(sKey) - 3)
                 sName = Mid$(sName, 3, Len(sName) - 3)
@@ -381,7 +372,6 @@ Partial Public Class Functions
         Dim sKey As String
         Dim sName As String
         Dim sFilter As String
-        Dim vRecordCount As Object
 
         Try
 
@@ -402,7 +392,7 @@ Partial Public Class Functions
             oService = m_script.NewObject("sy_Country_svc", m_ss)
             bStarted = True
 
-            vRecordCount = oService.nGetResultSets("CountryCode$" _
+            i = oService.nGetResultSets("CountryCode$" _
                                         , "CountryName$" _
                                         , sKey _
                                         , sName _
@@ -410,7 +400,6 @@ Partial Public Class Functions
                                         , "" _
                                         , "")
 
-            i = vRecordCount
             If i <> 0 Then
                 sKey = Mid$(sKey, 3, Len(sKey) - 3)
                 sName = Mid$(sName, 3, Len(sName) - 3)
