@@ -97,8 +97,8 @@ Partial Public Class Functions
         Dim sERR_DESC As String
         Dim oEX As Exception
 
-        Dim sKEY_FLD_VALS As String = ""
-        Dim sNAME_FLD_VALS As String = ""
+        Dim sDIVISION_FLD_VALS As String = ""
+        Dim sVENDOR_FLD_VALS As String = ""
 
         Dim asKey1 As String()
         Dim asKey2 As String()
@@ -133,20 +133,20 @@ Partial Public Class Functions
             bOBJ_CREATED = True
 
             'Get the result sets for the first key field
-            lFUNCRET = venOBJ.nGetResultSets("APDivisionNo$", "VendorNo$", sKEY_FLD_VALS, sNAME_FLD_VALS, _
+            lFUNCRET = venOBJ.nGetResultSets("APDivisionNo$", "VendorNo$", sDIVISION_FLD_VALS, sVENDOR_FLD_VALS, _
                 sFILTER_STRING, "", "")
 
             ' On a zero result sKeys and sNames are left as passed in and False is returned.
             If lFUNCRET Then
                 'Strip the leading and trailing characters from the returned key fields
-                sKEY_FLD_VALS = Mid(sKEY_FLD_VALS, 3, Len(sKEY_FLD_VALS) - 3)
-                sNAME_FLD_VALS = Mid(sNAME_FLD_VALS, 3, Len(sNAME_FLD_VALS) - 3)
+                sDIVISION_FLD_VALS = Mid(sDIVISION_FLD_VALS, 3, Len(sDIVISION_FLD_VALS) - 3)
+                sVENDOR_FLD_VALS = Mid(sVENDOR_FLD_VALS, 3, Len(sVENDOR_FLD_VALS) - 3)
 
                 'Separate the string into a string array incrementally
-                asKey1 = sKEY_FLD_VALS.Split(pcSep)
+                asKey1 = sDIVISION_FLD_VALS.Split(pcSep)
 
                 'Store in string array variable
-                asKey2 = sNAME_FLD_VALS.Split(pcSep)
+                asKey2 = sVENDOR_FLD_VALS.Split(pcSep)
 
                 'Redimension sKeys and sNames to contain the total number of entries
                 'This array will be used to store the entity type's key fields

@@ -36,7 +36,7 @@ Partial Public Class Functions
             Dim nError As Integer
             Dim sngCost As Single
             Dim sngPrice As Single
-            Dim bResult As Boolean
+            Dim bTransferLine As Boolean
             Dim nCtr As Integer
             Dim nCtr2 As Integer
             Dim nTaskID As Integer
@@ -46,7 +46,7 @@ Partial Public Class Functions
             nError = -1
             ' nError follows the Sage convention where nonzero means success. Each step runs only
             ' while it is still nonzero, so the first failing call skips everything after it.
-            bResult = False
+            bTransferLine = False
 
             'Set module to S/O
             If nError Then nError = m_ss.nSetDate("S/O", m_moduleDate)
@@ -158,16 +158,16 @@ Partial Public Class Functions
                     Select Case doc.LineItems(nCtr).LineType
                         Case hitLineType.ProductService
                             'Standard item
-                            bResult = True
+                            bTransferLine = True
                             ' A standard item is transferred only when every filter passes. The
                             ' zero-price test uses NetPrice, or AlternateUnitPrice when
                             ' bUseAlternatePrice is set.
-                            If doc.LineItems(nCtr).Exclude And bStopExcludeLines Then bResult = False
-                            If doc.LineItems(nCtr).DontPrint And bStopDontPrintLines Then bResult = False
-                            If (doc.LineItems(nCtr).Quantity = 0 And Not bTransferZeroQuantity) Then bResult = False
-                            If Not bUseAlternatePrice And (doc.LineItems(nCtr).NetPrice = 0 And Not bTransferZeroPrice) Then bResult = False
-                            If bUseAlternatePrice And (doc.LineItems(nCtr).AlternateUnitPrice = 0 And Not bTransferZeroPrice) Then bResult = False
-                            If bResult Then
+                            If doc.LineItems(nCtr).Exclude And bStopExcludeLines Then bTransferLine = False
+                            If doc.LineItems(nCtr).DontPrint And bStopDontPrintLines Then bTransferLine = False
+                            If (doc.LineItems(nCtr).Quantity = 0 And Not bTransferZeroQuantity) Then bTransferLine = False
+                            If Not bUseAlternatePrice And (doc.LineItems(nCtr).NetPrice = 0 And Not bTransferZeroPrice) Then bTransferLine = False
+                            If bUseAlternatePrice And (doc.LineItems(nCtr).AlternateUnitPrice = 0 And Not bTransferZeroPrice) Then bTransferLine = False
+                            If bTransferLine Then
                                 oSalesOrder.oLines.nAddLine()
                                 If nError Then nError = oSalesOrder.oLines.nSetValue("ItemCode$", doc.LineItems(nCtr).Code)
                                 If nError Then nError = oSalesOrder.oLines.nSetValue("QuantityOrdered", doc.LineItems(nCtr).Quantity)

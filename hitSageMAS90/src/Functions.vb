@@ -158,7 +158,7 @@ Partial Public Class Functions
 
   Public Function ARCustomerGetAccounts(ByRef sKeys As String(), ByRef sNames As String(), Optional ByRef sFilterField As String = "CustomerName$", Optional ByVal sFilterValue As String = "") As Boolean
 
-		Dim ss As Object = Nothing
+		Dim oCustomerSvc As Object = Nothing
 		Dim iReturn As Integer
 		Dim iStart As Integer
 		Dim sDivision As String = ""
@@ -200,8 +200,8 @@ Partial Public Class Functions
 
 			' bObjCreated becomes True only after NewObject returns. The Finally block then drops
 			' only an object that exists.
-			ss = m_script.NewObject("ar_customer_svc", m_ss) :
-				bObjCreated = True : iReturn = ss.nGetResultSets(
+			oCustomerSvc = m_script.NewObject("ar_customer_svc", m_ss) :
+				bObjCreated = True : iReturn = oCustomerSvc.nGetResultSets(
 													"ARDivisionNo$", "CustomerNo$",
 													sDivision, sEndCustomer, sCriteria, "", "")
 
@@ -226,9 +226,9 @@ Partial Public Class Functions
 
 					' Once a find or read fails, the later entries are skipped and keep an empty
 					' name, and the function returns False.
-					If iReturn Then iReturn = ss.nFind(sKeys(iStart))
+					If iReturn Then iReturn = oCustomerSvc.nFind(sKeys(iStart))
 
-					If iReturn Then iReturn = ss.nGetValue("CustomerName$", sNames(iStart))
+					If iReturn Then iReturn = oCustomerSvc.nGetValue("CustomerName$", sNames(iStart))
 
 				Next iStart
 			End If
@@ -239,14 +239,14 @@ Partial Public Class Functions
 		Catch ex As Exception
 			Dim sUserMessage As String = "Fatal Error getting A/R Customer Account information from Sage MAS."
 			If bObjCreated = True Then
-				sUserMessage &= vbNewLine & vbNewLine & ss.sLastErrorNum & " - " & ss.sLastErrorMsg
+				sUserMessage &= vbNewLine & vbNewLine & oCustomerSvc.sLastErrorNum & " - " & oCustomerSvc.sLastErrorMsg
 			End If
 			ErrorHandler(sUserMessage, ex)
 		Finally
 			If bObjCreated = True Then
-				ss.DropObject()
+				oCustomerSvc.DropObject()
 			End If
-			ss = Nothing
+			oCustomerSvc = Nothing
 		End Try
 		Return bReturn
 	End Function
