@@ -1,6 +1,3 @@
-Imports hit.Shared.BaseObjects
-Imports hit.CRM.BaseObjects
-
 Partial Public Class Functions
     Inherits Connection
 

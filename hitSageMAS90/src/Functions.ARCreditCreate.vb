@@ -1,5 +1,4 @@
 Imports hit.Document
-Imports hit.Shared.Shared
 Imports hit.CRM
 
 Partial Public Class Functions

@@ -1,5 +1,4 @@
 Imports System, System.Runtime.InteropServices
-Imports hit.Shared.Functions, hit.CRM.Common, hit.Accounting.Common, hit.TimeSheet.Common, hit.Document.Shared
 Partial Public Class Functions
     Inherits Connection
 
