@@ -10,780 +10,560 @@ Public Class Database
     'DOCUMENT TABLE FIELDS
     Public ReadOnly Property DataSourceField_ID() As String
         Get
-            Dim s As String = My.Settings.QWDSField_ID
-
-            Return s
+            Return My.Settings.QWDSField_ID
         End Get
     End Property
     Public ReadOnly Property DataSourceField_Alias() As String
         Get
-            Dim s As String = My.Settings.QWDSField_Alias
-
-            Return s
+            Return My.Settings.QWDSField_Alias
         End Get
     End Property
     Public ReadOnly Property DataSourceField_TableName() As String
         Get
-            Dim s As String = My.Settings.QWDSField_TableName
-
-            Return s
+            Return My.Settings.QWDSField_TableName
         End Get
     End Property
 
     'PRODUCT TABLE FIELDS
     Public ReadOnly Property ProductField_ID() As String
         Get
-            Dim s As String = My.Settings.QWProdField_ID
-
-            Return s
+            Return My.Settings.QWProdField_ID
         End Get
     End Property
     Public ReadOnly Property ProductField_ProductID() As String
         Get
-            Dim s As String = My.Settings.QWProdField_ProductID
-
-            Return s
+            Return My.Settings.QWProdField_ProductID
         End Get
     End Property
     Public ReadOnly Property ProductField_ProductCode() As String
         Get
-            Dim s As String = My.Settings.QWProdField_ManufacturerPartNumber
-
-            Return s
+            Return My.Settings.QWProdField_ManufacturerPartNumber
         End Get
     End Property
     Public ReadOnly Property ProductField_ManufacturerPartNumber() As String
         Get
-            Dim s As String = My.Settings.QWProdField_ManufacturerPartNumber
-
-            Return s
+            Return My.Settings.QWProdField_ManufacturerPartNumber
         End Get
     End Property
     Public ReadOnly Property ProductField_VendorPartNumber() As String
         Get
-            Dim s As String = My.Settings.QWProdField_VendorPartNumber
-
-            Return s
+            Return My.Settings.QWProdField_VendorPartNumber
         End Get
     End Property
     Public ReadOnly Property ProductField_InternalPartNumber() As String
         Get
-            Dim s As String = My.Settings.QWProdField_InternalPartNumber
-
-            Return s
+            Return My.Settings.QWProdField_InternalPartNumber
         End Get
     End Property
     Public ReadOnly Property ProductField_Description() As String
         Get
-            Dim s As String = My.Settings.QWProdField_Description
-
-            Return s
+            Return My.Settings.QWProdField_Description
         End Get
     End Property
     Public ReadOnly Property ProductField_Notes() As String
         Get
-            Dim s As String = My.Settings.QWProdField_Notes
-
-            Return s
+            Return My.Settings.QWProdField_Notes
         End Get
     End Property
     Public ReadOnly Property ProductField_ItemType() As String
         Get
-            Dim s As String = My.Settings.QWProdField_ItemType
-
-            Return s
+            Return My.Settings.QWProdField_ItemType
         End Get
     End Property
     Public ReadOnly Property ProductField_Manufacturer() As String
         Get
-            Dim s As String = My.Settings.QWProdField_Manufacturer
-
-            Return s
+            Return My.Settings.QWProdField_Manufacturer
         End Get
     End Property
     Public ReadOnly Property ProductField_Vendor() As String
         Get
-            Dim s As String = My.Settings.QWProdField_Vendor
-
-            Return s
+            Return My.Settings.QWProdField_Vendor
         End Get
     End Property
     Public ReadOnly Property ProductField_Category() As String
         Get
-            Dim s As String = My.Settings.QWProdField_Category
-
-            Return s
+            Return My.Settings.QWProdField_Category
         End Get
     End Property
     Public ReadOnly Property ProductField_AlternateCurrency() As String
         Get
-            Dim s As String = My.Settings.QWProdField_AlternateCurrency
-
-            Return s
+            Return My.Settings.QWProdField_AlternateCurrency
         End Get
     End Property
     Public ReadOnly Property ProductField_AlternateCurrencySep1() As String
         Get
-            Dim s As String = Chr(My.Settings.QWProdField_AlternateCurrencySep1)
-
-            Return s
+            Return Chr(My.Settings.QWProdField_AlternateCurrencySep1)
         End Get
     End Property
     Public ReadOnly Property ProductField_AlternateCurrencySep2() As String
         Get
-            Dim s As String = Chr(My.Settings.QWProdField_AlternateCurrencySep2)
-
-            Return s
+            Return Chr(My.Settings.QWProdField_AlternateCurrencySep2)
         End Get
     End Property
     Public ReadOnly Property ProductField_AlternateCurrencySep3() As String
         Get
-            Dim s As String = Chr(My.Settings.QWProdField_AlternateCurrencySep3)
-
-            Return s
+            Return Chr(My.Settings.QWProdField_AlternateCurrencySep3)
         End Get
     End Property
     Public ReadOnly Property ProductField_AlternateCost() As String
         Get
-            Dim s As String = My.Settings.QWProdField_AlternateCost
-
-            Return s
+            Return My.Settings.QWProdField_AlternateCost
         End Get
     End Property
     Public ReadOnly Property ProductField_AlternatePrice() As String
         Get
-            Dim s As String = My.Settings.QWProdField_AlternatePrice
-
-            Return s
+            Return My.Settings.QWProdField_AlternatePrice
         End Get
     End Property
     Public ReadOnly Property ProductField_AlternateList() As String
         Get
-            Dim s As String = My.Settings.QWProdField_AlternateList
-
-            Return s
+            Return My.Settings.QWProdField_AlternateList
         End Get
     End Property
     Public ReadOnly Property ProductField_Cost() As String
         Get
-            Dim s As String = My.Settings.QWProdField_UnitCost
-
-            Return s
+            Return My.Settings.QWProdField_UnitCost
         End Get
     End Property
     Public ReadOnly Property ProductField_Price() As String
         Get
-            Dim s As String = My.Settings.QWProdField_UnitPrice
-
-            Return s
+            Return My.Settings.QWProdField_UnitPrice
         End Get
     End Property
     Public ReadOnly Property ProductField_PriceModifier() As String
         Get
-            Dim s As String = My.Settings.QWProdField_PriceModifier
-
-            Return s
+            Return My.Settings.QWProdField_PriceModifier
         End Get
     End Property
     Public ReadOnly Property ProductField_List() As String
         Get
-            Dim s As String = My.Settings.QWProdField_UnitList
-
-            Return s
+            Return My.Settings.QWProdField_UnitList
         End Get
     End Property
     Public ReadOnly Property ProductField_CustomNumber01() As String
         Get
-            Dim s As String = My.Settings.QWProdField_CustomNumber01
-
-            Return s
+            Return My.Settings.QWProdField_CustomNumber01
         End Get
     End Property
     Public ReadOnly Property ProductField_CustomNumber02() As String
         Get
-            Dim s As String = My.Settings.QWProdField_CustomNumber02
-
-            Return s
+            Return My.Settings.QWProdField_CustomNumber02
         End Get
     End Property
     Public ReadOnly Property ProductField_CustomNumber03() As String
         Get
-            Dim s As String = My.Settings.QWProdField_CustomNumber03
-
-            Return s
+            Return My.Settings.QWProdField_CustomNumber03
         End Get
     End Property
     Public ReadOnly Property ProductField_CustomNumber04() As String
         Get
-            Dim s As String = My.Settings.QWProdField_CustomNumber04
-
-            Return s
+            Return My.Settings.QWProdField_CustomNumber04
         End Get
     End Property
     Public ReadOnly Property ProductField_CustomNumber05() As String
         Get
-            Dim s As String = My.Settings.QWProdField_CustomNumber05
-
-            Return s
+            Return My.Settings.QWProdField_CustomNumber05
         End Get
     End Property
     Public ReadOnly Property ProductField_CustomText01() As String
         Get
-            Dim s As String = My.Settings.QWProdField_CustomText01
-
-            Return s
+            Return My.Settings.QWProdField_CustomText01
         End Get
     End Property
     Public ReadOnly Property ProductField_CustomText02() As String
         Get
-            Dim s As String = My.Settings.QWProdField_CustomText02
-
-            Return s
+            Return My.Settings.QWProdField_CustomText02
         End Get
     End Property
     Public ReadOnly Property ProductField_CustomText03() As String
         Get
-            Dim s As String = My.Settings.QWProdField_CustomText03
-
-            Return s
+            Return My.Settings.QWProdField_CustomText03
         End Get
     End Property
     Public ReadOnly Property ProductField_CustomText04() As String
         Get
-            Dim s As String = My.Settings.QWProdField_CustomText04
-
-            Return s
+            Return My.Settings.QWProdField_CustomText04
         End Get
     End Property
     Public ReadOnly Property ProductField_CustomText05() As String
         Get
-            Dim s As String = My.Settings.QWProdField_CustomText05
-
-            Return s
+            Return My.Settings.QWProdField_CustomText05
         End Get
     End Property
     Public ReadOnly Property ProductField_CustomText06() As String
         Get
-            Dim s As String = My.Settings.QWProdField_CustomText06
-
-            Return s
+            Return My.Settings.QWProdField_CustomText06
         End Get
     End Property
     Public ReadOnly Property ProductField_CustomText07() As String
         Get
-            Dim s As String = My.Settings.QWProdField_CustomText07
-
-            Return s
+            Return My.Settings.QWProdField_CustomText07
         End Get
     End Property
     Public ReadOnly Property ProductField_CustomText08() As String
         Get
-            Dim s As String = My.Settings.QWProdField_CustomText08
-
-            Return s
+            Return My.Settings.QWProdField_CustomText08
         End Get
     End Property
     Public ReadOnly Property ProductField_CustomText09() As String
         Get
-            Dim s As String = My.Settings.QWProdField_CustomText09
-
-            Return s
+            Return My.Settings.QWProdField_CustomText09
         End Get
     End Property
     Public ReadOnly Property ProductField_CustomText10() As String
         Get
-            Dim s As String = My.Settings.QWProdField_CustomText10
-
-            Return s
+            Return My.Settings.QWProdField_CustomText10
         End Get
     End Property
     Public ReadOnly Property ProductField_CustomDate01() As String
         Get
-            Dim s As String = My.Settings.QWProdField_CustomDate01
-
-            Return s
+            Return My.Settings.QWProdField_CustomDate01
         End Get
     End Property
     Public ReadOnly Property ProductField_CustomDate02() As String
         Get
-            Dim s As String = My.Settings.QWProdField_CustomDate02
-
-            Return s
+            Return My.Settings.QWProdField_CustomDate02
         End Get
     End Property
     Public ReadOnly Property ProductField_CustomMemo01() As String
         Get
-            Dim s As String = My.Settings.QWProdField_CustomMemo01
-
-            Return s
+            Return My.Settings.QWProdField_CustomMemo01
         End Get
     End Property
     Public ReadOnly Property ProductField_CustomMemo02() As String
         Get
-            Dim s As String = My.Settings.QWProdField_CustomMemo02
-
-            Return s
+            Return My.Settings.QWProdField_CustomMemo02
         End Get
     End Property
 
     'DOCUMENT ITEM FIELDS
     Public ReadOnly Property DocumentItemsField_ID() As String
         Get
-            Dim s As String = My.Settings.QWDIField_ID
-
-            Return s
+            Return My.Settings.QWDIField_ID
         End Get
     End Property
     Public ReadOnly Property DocumentItemsField_Code() As String
         Get
-            Dim s As String = My.Settings.QWDIField_ProductCode
-
-            Return s
+            Return My.Settings.QWDIField_ProductCode
         End Get
     End Property
     Public ReadOnly Property DocumentItemsField_ManufacturerPartNumber() As String
         Get
-            Dim s As String = My.Settings.QWDIField_ProductCode
-
-            Return s
+            Return My.Settings.QWDIField_ProductCode
         End Get
     End Property
     Public ReadOnly Property DocumentItemsField_VendorPartNumber() As String
         Get
-            Dim s As String = My.Settings.QWDIField_VendorPartNumber
-
-            Return s
+            Return My.Settings.QWDIField_VendorPartNumber
         End Get
     End Property
     Public ReadOnly Property DocumentItemsField_InternalPartNumber() As String
         Get
-            Dim s As String = My.Settings.QWDIField_InternalPartNumber
-
-            Return s
+            Return My.Settings.QWDIField_InternalPartNumber
         End Get
     End Property
     Public ReadOnly Property DocumentItemsField_Quantity() As String
         Get
-            Dim s As String = My.Settings.QWDIField_Quantity
-
-            Return s
+            Return My.Settings.QWDIField_Quantity
         End Get
     End Property
     Public ReadOnly Property DocumentItemsField_Cost() As String
         Get
-            Dim s As String = My.Settings.QWDIField_UnitCost
-
-            Return s
+            Return My.Settings.QWDIField_UnitCost
         End Get
     End Property
     Public ReadOnly Property DocumentItemsField_Price() As String
         Get
-            Dim s As String = My.Settings.QWDIField_UnitPrice
-
-            Return s
+            Return My.Settings.QWDIField_UnitPrice
         End Get
     End Property
     Public ReadOnly Property DocumentItemsField_PriceModifier() As String
         Get
-            Dim s As String = My.Settings.QWDIField_PriceModifier
-
-            Return s
+            Return My.Settings.QWDIField_PriceModifier
         End Get
     End Property
     Public ReadOnly Property DocumentItemsField_List() As String
         Get
-            Dim s As String = My.Settings.QWDIField_UnitList
-
-            Return s
+            Return My.Settings.QWDIField_UnitList
         End Get
     End Property
     Public ReadOnly Property DocumentItemsField_AlternateCost() As String
         Get
-            Dim s As String = My.Settings.QWDIField_AlternateUnitCost
-
-            Return s
+            Return My.Settings.QWDIField_AlternateUnitCost
         End Get
     End Property
     Public ReadOnly Property DocumentItemsField_AlternatePrice() As String
         Get
-            Dim s As String = My.Settings.QWDIField_AlternateUnitPrice
-
-            Return s
+            Return My.Settings.QWDIField_AlternateUnitPrice
         End Get
     End Property
     Public ReadOnly Property DocumentItemsField_AlternateList() As String
         Get
-            Dim s As String = My.Settings.QWDIField_AlternateUnitList
-
-            Return s
+            Return My.Settings.QWDIField_AlternateUnitList
         End Get
     End Property
     Public ReadOnly Property DocumentItemsField_ExtendedCost() As String
         Get
-            Dim s As String = My.Settings.QWDIField_ExtendedCost
-
-            Return s
+            Return My.Settings.QWDIField_ExtendedCost
         End Get
     End Property
     Public ReadOnly Property DocumentItemsField_ExtendedPrice() As String
         Get
-            Dim s As String = My.Settings.QWDIField_ExtendedPrice
-
-            Return s
+            Return My.Settings.QWDIField_ExtendedPrice
         End Get
     End Property
     Public ReadOnly Property DocumentItemsField_ExtendedList() As String
         Get
-            Dim s As String = My.Settings.QWDIField_ExtendedList
-
-            Return s
+            Return My.Settings.QWDIField_ExtendedList
         End Get
     End Property
     Public ReadOnly Property DocumentItemsField_AlternateExtendedCost() As String
         Get
-            Dim s As String = My.Settings.QWDIField_AlternateExtendedCost
-
-            Return s
+            Return My.Settings.QWDIField_AlternateExtendedCost
         End Get
     End Property
     Public ReadOnly Property DocumentItemsField_AlternateExtendedPrice() As String
         Get
-            Dim s As String = My.Settings.QWDIField_AlternateExtendedPrice
-
-            Return s
+            Return My.Settings.QWDIField_AlternateExtendedPrice
         End Get
     End Property
     Public ReadOnly Property DocumentItemsField_AlternateExtendedList() As String
         Get
-            Dim s As String = My.Settings.QWDIField_AlternateExtendedList
-
-            Return s
+            Return My.Settings.QWDIField_AlternateExtendedList
         End Get
     End Property
     Public ReadOnly Property DocumentItemsField_ItemType() As String
         Get
-            Dim s As String = My.Settings.QWDIField_ItemType
-
-            Return s
+            Return My.Settings.QWDIField_ItemType
         End Get
     End Property
     Public ReadOnly Property DocumentItemsField_Manufacturer() As String
         Get
-            Dim s As String = My.Settings.QWDIField_Manufacturer
-
-            Return s
+            Return My.Settings.QWDIField_Manufacturer
         End Get
     End Property
     Public ReadOnly Property DocumentItemsField_Vendor() As String
         Get
-            Dim s As String = My.Settings.QWDIField_Vendor
-
-            Return s
+            Return My.Settings.QWDIField_Vendor
         End Get
     End Property
     Public ReadOnly Property DocumentItemsField_Category() As String
         Get
-            Dim s As String = My.Settings.QWDIField_Category
-
-            Return s
+            Return My.Settings.QWDIField_Category
         End Get
     End Property
     Public ReadOnly Property DocumentItemsField_CustomNumber01() As String
         Get
-            Dim s As String = My.Settings.QWDIField_CustomNumber01
-
-            Return s
+            Return My.Settings.QWDIField_CustomNumber01
         End Get
     End Property
     Public ReadOnly Property DocumentItemsField_CustomNumber02() As String
         Get
-            Dim s As String = My.Settings.QWDIField_CustomNumber02
-
-            Return s
+            Return My.Settings.QWDIField_CustomNumber02
         End Get
     End Property
     Public ReadOnly Property DocumentItemsField_CustomNumber03() As String
         Get
-            Dim s As String = My.Settings.QWDIField_CustomNumber03
-
-            Return s
+            Return My.Settings.QWDIField_CustomNumber03
         End Get
     End Property
     Public ReadOnly Property DocumentItemsField_CustomNumber04() As String
         Get
-            Dim s As String = My.Settings.QWDIField_CustomNumber04
-
-            Return s
+            Return My.Settings.QWDIField_CustomNumber04
         End Get
     End Property
     Public ReadOnly Property DocumentItemsField_CustomNumber05() As String
         Get
-            Dim s As String = My.Settings.QWDIField_CustomNumber05
-
-            Return s
+            Return My.Settings.QWDIField_CustomNumber05
         End Get
     End Property
     Public ReadOnly Property DocumentItemsField_CustomText01() As String
         Get
-            Dim s As String = My.Settings.QWDIField_CustomText01
-
-            Return s
+            Return My.Settings.QWDIField_CustomText01
         End Get
     End Property
     Public ReadOnly Property DocumentItemsField_CustomText02() As String
         Get
-            Dim s As String = My.Settings.QWDIField_CustomText02
-
-            Return s
+            Return My.Settings.QWDIField_CustomText02
         End Get
     End Property
     Public ReadOnly Property DocumentItemsField_CustomText03() As String
         Get
-            Dim s As String = My.Settings.QWDIField_CustomText03
-
-            Return s
+            Return My.Settings.QWDIField_CustomText03
         End Get
     End Property
     Public ReadOnly Property DocumentItemsField_CustomText04() As String
         Get
-            Dim s As String = My.Settings.QWDIField_CustomText04
-
-            Return s
+            Return My.Settings.QWDIField_CustomText04
         End Get
     End Property
     Public ReadOnly Property DocumentItemsField_CustomText05() As String
         Get
-            Dim s As String = My.Settings.QWDIField_CustomText05
-
-            Return s
+            Return My.Settings.QWDIField_CustomText05
         End Get
     End Property
     Public ReadOnly Property DocumentItemsField_CustomText06() As String
         Get
-            Dim s As String = My.Settings.QWDIField_CustomText06
-
-            Return s
+            Return My.Settings.QWDIField_CustomText06
         End Get
     End Property
     Public ReadOnly Property DocumentItemsField_CustomText07() As String
         Get
-            Dim s As String = My.Settings.QWDIField_CustomText07
-
-            Return s
+            Return My.Settings.QWDIField_CustomText07
         End Get
     End Property
     Public ReadOnly Property DocumentItemsField_CustomText08() As String
         Get
-            Dim s As String = My.Settings.QWDIField_CustomText08
-
-            Return s
+            Return My.Settings.QWDIField_CustomText08
         End Get
     End Property
     Public ReadOnly Property DocumentItemsField_CustomText09() As String
         Get
-            Dim s As String = My.Settings.QWDIField_CustomText09
-
-            Return s
+            Return My.Settings.QWDIField_CustomText09
         End Get
     End Property
     Public ReadOnly Property DocumentItemsField_CustomText10() As String
         Get
-            Dim s As String = My.Settings.QWDIField_CustomText10
-
-            Return s
+            Return My.Settings.QWDIField_CustomText10
         End Get
     End Property
     Public ReadOnly Property DocumentItemsField_CustomText11() As String
         Get
-            Dim s As String = My.Settings.QWDIField_CustomText11
-
-            Return s
+            Return My.Settings.QWDIField_CustomText11
         End Get
     End Property
     Public ReadOnly Property DocumentItemsField_CustomText12() As String
         Get
-            Dim s As String = My.Settings.QWDIField_CustomText12
-
-            Return s
+            Return My.Settings.QWDIField_CustomText12
         End Get
     End Property
     Public ReadOnly Property DocumentItemsField_CustomText13() As String
         Get
-            Dim s As String = My.Settings.QWDIField_CustomText13
-
-            Return s
+            Return My.Settings.QWDIField_CustomText13
         End Get
     End Property
     Public ReadOnly Property DocumentItemsField_CustomText14() As String
         Get
-            Dim s As String = My.Settings.QWDIField_CustomText14
-
-            Return s
+            Return My.Settings.QWDIField_CustomText14
         End Get
     End Property
     Public ReadOnly Property DocumentItemsField_CustomText15() As String
         Get
-            Dim s As String = My.Settings.QWDIField_CustomText15
-
-            Return s
+            Return My.Settings.QWDIField_CustomText15
         End Get
     End Property
     Public ReadOnly Property DocumentItemsField_CustomText16() As String
         Get
-            Dim s As String = My.Settings.QWDIField_CustomText16
-
-            Return s
+            Return My.Settings.QWDIField_CustomText16
         End Get
     End Property
     Public ReadOnly Property DocumentItemsField_CustomText17() As String
         Get
-            Dim s As String = My.Settings.QWDIField_CustomText17
-
-            Return s
+            Return My.Settings.QWDIField_CustomText17
         End Get
     End Property
     Public ReadOnly Property DocumentItemsField_CustomText18() As String
         Get
-            Dim s As String = My.Settings.QWDIField_CustomText18
-
-            Return s
+            Return My.Settings.QWDIField_CustomText18
         End Get
     End Property
     Public ReadOnly Property DocumentItemsField_CustomText19() As String
         Get
-            Dim s As String = My.Settings.QWDIField_CustomText19
-
-            Return s
+            Return My.Settings.QWDIField_CustomText19
         End Get
     End Property
     Public ReadOnly Property DocumentItemsField_CustomText20() As String
         Get
-            Dim s As String = My.Settings.QWDIField_CustomText20
-
-            Return s
+            Return My.Settings.QWDIField_CustomText20
         End Get
     End Property
     Public ReadOnly Property DocumentItemsField_CustomDate01() As String
         Get
-            Dim s As String = My.Settings.QWDIField_CustomDate01
-
-            Return s
+            Return My.Settings.QWDIField_CustomDate01
         End Get
     End Property
     Public ReadOnly Property DocumentItemsField_CustomDate02() As String
         Get
-            Dim s As String = My.Settings.QWDIField_CustomDate02
-
-            Return s
+            Return My.Settings.QWDIField_CustomDate02
         End Get
     End Property
     Public ReadOnly Property DocumentItemsField_CustomMemo01() As String
         Get
-            Dim s As String = My.Settings.QWDIField_CustomMemo01
-
-            Return s
+            Return My.Settings.QWDIField_CustomMemo01
         End Get
     End Property
     Public ReadOnly Property DocumentItemsField_CustomMemo02() As String
         Get
-            Dim s As String = My.Settings.QWDIField_CustomMemo02
-
-            Return s
+            Return My.Settings.QWDIField_CustomMemo02
         End Get
     End Property
 
     'EXCHANGE RATES FIELDS
     Public ReadOnly Property ExchangeRatesField_CurrencyCode() As String
         Get
-            Dim s As String = My.Settings.QWXRField_CurrencyCode
-
-            Return s
+            Return My.Settings.QWXRField_CurrencyCode
         End Get
     End Property
     Public ReadOnly Property ExchangeRatesField_CurrencyCodeLen() As String
         Get
-            Dim s As String = My.Settings.QWXRField_CurrencyCodeLen
-
-            Return s
+            Return My.Settings.QWXRField_CurrencyCodeLen
         End Get
     End Property
     Public ReadOnly Property ExchangeRatesField_ConvertFromRate() As String
         Get
-            Dim s As String = My.Settings.QWXRField_ConvertFromRate
-
-            Return s
+            Return My.Settings.QWXRField_ConvertFromRate
         End Get
     End Property
     Public ReadOnly Property ExchangeRatesField_ConvertToRate() As String
         Get
-            Dim s As String = My.Settings.QWXRField_ConvertToRate
-
-            Return s
+            Return My.Settings.QWXRField_ConvertToRate
         End Get
     End Property
     Public ReadOnly Property ExchangeRatesField_CurrencySymbol() As String
         Get
-            Dim s As String = My.Settings.QWXRField_CurrencySymbol
-
-            Return s
+            Return My.Settings.QWXRField_CurrencySymbol
         End Get
     End Property
     Public ReadOnly Property ExchangeRatesField_CurrencySymbolLen() As String
         Get
-            Dim s As String = My.Settings.QWXRField_CurrencySymbolLen
-
-            Return s
+            Return My.Settings.QWXRField_CurrencySymbolLen
         End Get
     End Property
     Public ReadOnly Property ExchangeRatesField_Description() As String
         Get
-            Dim s As String = My.Settings.QWXRField_Description
-
-            Return s
+            Return My.Settings.QWXRField_Description
         End Get
     End Property
     Public ReadOnly Property ExchangeRatesField_DescriptionLen() As String
         Get
-            Dim s As String = My.Settings.QWXRField_DescriptionLen
-
-            Return s
+            Return My.Settings.QWXRField_DescriptionLen
         End Get
     End Property
     Public ReadOnly Property ExchangeRatesField_LastUpdated() As String
         Get
-            Dim s As String = My.Settings.QWXRField_LastUpdated
-
-            Return s
+            Return My.Settings.QWXRField_LastUpdated
         End Get
     End Property
 
     'BUNDLE HEADER FIELDS
     Public ReadOnly Property BundleHeadersField_ID() As String
         Get
-            Dim s As String = My.Settings.QWBHField_ID
-
-            Return s
+            Return My.Settings.QWBHField_ID
         End Get
     End Property
     Public ReadOnly Property BundleHeadersField_Code() As String
         Get
-            Dim s As String = My.Settings.QWBHField_Code
-
-            Return s
+            Return My.Settings.QWBHField_Code
         End Get
     End Property
     Public ReadOnly Property BundleHeadersField_Notes() As String
         Get
-            Dim s As String = My.Settings.QWBHField_Notes
-
-            Return s
+            Return My.Settings.QWBHField_Notes
         End Get
     End Property
     Public ReadOnly Property BundleHeadersField_Description() As String
         Get
-            Dim s As String = My.Settings.QWBHField_Description
-
-            Return s
+            Return My.Settings.QWBHField_Description
         End Get
     End Property
 
