@@ -4,13 +4,13 @@ Imports hit.CRM
 Partial Public Class Functions
     Inherits Connection
 
-#Region " PUBLIC PROPERTIES IN FUNCTIONS.VB "
+#Region " PUBLIC PROPERTIES "
 
 #End Region
 
-#Region " SAGE MAS90 PUBLIC FUNCTION DECLARATIONS IN FUNCTIONS.VB "
+#Region " SAGE MAS90 PUBLIC FUNCTION DECLARATIONS "
 
-#Region " SALES ORDER FUNCTIONS IN FUNCTIONS.VB "
+#Region " SALES ORDER FUNCTIONS "
     ''' <summary>
     ''' Builds a sales-order credit memo from doc and returns True only if every business object
     ''' call succeeds. If sDocNo is empty, the next invoice number is fetched and passed back
