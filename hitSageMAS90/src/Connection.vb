@@ -206,17 +206,17 @@ Public Class Connection
             nErr = m_ss.nLogon()
 
             'SetUser
-            If nErr = 0 Then
+            If nErr = pcPVXFailure Then
                 nErr = m_ss.nSetUser(m_username, m_password)
             End If
 
             'SetCompany
-            If nErr <> 0 Then
+            If nErr <> pcPVXFailure Then
                 nErr = m_ss.nSetCompany(m_company)
             End If
 
             'set module object
-            If (nErr <> 0) Then
+            If (nErr <> pcPVXFailure) Then
                 m_companyConnected = True
             End If
 

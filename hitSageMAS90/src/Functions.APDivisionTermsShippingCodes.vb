@@ -57,7 +57,7 @@ Partial Public Class Functions
             iResultSet = oAPDivision.nGetResultSets("APDivisionNo$", "APDivisionDesc$", sAPDivisionNos, sAPDivisionDescs, sFilterPhrase, "", "")
 
             'Parse the code and description
-            If iResultSet <> 0 Then
+            If iResultSet <> pcPVXFailure Then
                 ' Drop the first two characters and the last one before splitting. A 10-character
                 ' string keeps characters 3 to 9, which is 7 characters. A string shorter than 3
                 ' characters makes Mid throw, and the Catch below handles it.
@@ -118,7 +118,7 @@ Partial Public Class Functions
             iResultSet = oAPTerms.nGetResultSets("TermsCode$", "TermsCodeDesc$", sAPTermsCodes, sAPTermsCodeDescs, "TermsCodeDesc$ = """ & Replace(sName, """", """""") & """", "", "")
 
             'Parse the code and description
-            If iResultSet <> 0 Then
+            If iResultSet <> pcPVXFailure Then
                 ' Same trimming as the list methods: drop the first two characters and the last
                 ' one.
                 sAPTermsCodes = Microsoft.VisualBasic.Mid(sAPTermsCodes, 3, Len(sAPTermsCodes) - 3)
@@ -194,7 +194,7 @@ Partial Public Class Functions
             iResultSet = oSOShippingRate.nGetResultSets("ShippingCode$", "ShippingCodeDesc$", sSOShippingRateCodes, sSOShippingRateCodeDescs, sFilterPhrase, "", "")
 
             'Parse the code and description
-            If iResultSet <> 0 Then
+            If iResultSet <> pcPVXFailure Then
                 sSOShippingRateCodes = Microsoft.VisualBasic.Mid(sSOShippingRateCodes, 3, Len(sSOShippingRateCodes) - 3)
                 sSOShippingRateCodeDescs = Microsoft.VisualBasic.Mid(sSOShippingRateCodeDescs, 3, Len(sSOShippingRateCodeDescs) - 3)
                 sKeys = sSOShippingRateCodes.Split(pcSep)
@@ -253,7 +253,7 @@ Partial Public Class Functions
             iResultSet = oSOShippingRate.nGetResultSets("ShippingCode$", "ShippingCodeDesc$", sSOShippingRateCodes, sSOShippingRateCodeDescs, sField & " = """ & Replace(sName, """", """""") & """", "", "")
 
             'Parse the code and description
-            If iResultSet <> 0 Then
+            If iResultSet <> pcPVXFailure Then
                 sSOShippingRateCodes = Microsoft.VisualBasic.Mid(sSOShippingRateCodes, 3, Len(sSOShippingRateCodes) - 3)
                 sSOShippingRateCodeDescs = Microsoft.VisualBasic.Mid(sSOShippingRateCodeDescs, 3, Len(sSOShippingRateCodeDescs) - 3)
                 sKeys = sSOShippingRateCodes.Split(pcSep)

@@ -43,9 +43,9 @@ Partial Public Class Functions
             ' begin; the first zero skips every later step and leads to the throw below.
             Dim retVal As Integer = -1
 
-            If retVal <> 0 Then retVal = m_ss.nSetDate("A/P", m_moduleDate)
-            If retVal <> 0 Then retVal = m_ss.nSetModule("A/P")
-            If retVal <> 0 Then
+            If retVal <> pcPVXFailure Then retVal = m_ss.nSetDate("A/P", m_moduleDate)
+            If retVal <> pcPVXFailure Then retVal = m_ss.nSetModule("A/P")
+            If retVal <> pcPVXFailure Then
                 'lookup and set this task
                 Dim nCreateVendorTask As Integer = m_ss.nLookupTask("AP_Vendor_ui")
                 m_ss.nSetProgram(nCreateVendorTask) 'AP_Vendor_ui
@@ -62,31 +62,31 @@ Partial Public Class Functions
             ' ByVal, so the caller's value stays unchanged.
             sCode = sAPDivision & sCode
 
-            If retVal <> 0 Then retVal = oVendor.nSetKey(sCode)
+            If retVal <> pcPVXFailure Then retVal = oVendor.nSetKey(sCode)
             ' Left cuts values to the field width and leaves shorter ones as they are.
-            If retVal <> 0 Then retVal = oVendor.nSetValue("VendorName$", Left(sName, 30))
+            If retVal <> pcPVXFailure Then retVal = oVendor.nSetValue("VendorName$", Left(sName, 30))
             ' Empty optional values are skipped, so those fields keep the object's defaults.
-            If Not retVal = 0 And Not String.IsNullOrEmpty(sAddress1) Then retVal = oVendor.nSetValue("AddressLine1$", Left(sAddress1, 30))
-            If Not retVal = 0 And Not String.IsNullOrEmpty(sAddress2) Then retVal = oVendor.nSetValue("AddressLine2$", Left(sAddress2, 30))
-            If Not retVal = 0 And Not String.IsNullOrEmpty(sAddress3) Then retVal = oVendor.nSetValue("AddressLine3$", Left(sAddress3, 30))
-            If Not retVal = 0 And Not String.IsNullOrEmpty(sCity) Then retVal = oVendor.nSetValue("City$", Left(sCity, 20))
-            If Not retVal = 0 And Not String.IsNullOrEmpty(sStateCode) Then retVal = oVendor.nSetValue("State$", sStateCode)
-            If Not retVal = 0 And Not String.IsNullOrEmpty(sZipcode) Then retVal = oVendor.nSetValue("ZipCode$", sZipcode)
-            If Not retVal = 0 And Not String.IsNullOrEmpty(sCountryCode) Then retVal = oVendor.nSetValue("CountryCode$", sCountryCode)
-            If Not retVal = 0 And Not String.IsNullOrEmpty(sTelephoneNo) Then retVal = oVendor.nSetValue("TelephoneNo$", Left(sTelephoneNo, 17))
-            If Not retVal = 0 And Not String.IsNullOrEmpty(sFaxNo) Then retVal = oVendor.nSetValue("FaxNo$", Left(sFaxNo, 17))
-            If Not retVal = 0 And Not String.IsNullOrEmpty(sEmailAddress) Then retVal = oVendor.nSetValue("EmailAddress$", Left(sEmailAddress, 50))
-            If Not retVal = 0 And Not String.IsNullOrEmpty(sURLAddress) Then retVal = oVendor.nSetValue("URLAddress$", Left(sURLAddress, 50))
-            If Not retVal = 0 And Not String.IsNullOrEmpty(sTermsCode) Then retVal = oVendor.nSetValue("TermsCode$", sTermsCode)
-            If Not retVal = 0 And Not String.IsNullOrEmpty(sTempVendor) Then retVal = oVendor.nSetValue("TemporaryVendor$", sTempVendor)
-            If Not retVal = 0 And Not String.IsNullOrEmpty(sCCVendor) Then retVal = oVendor.nSetValue("CreditCardVendor$", sCCVendor)
-            If Not retVal = 0 And Not String.IsNullOrEmpty(sHoldPayment) Then retVal = oVendor.nSetValue("HoldPayment$", sHoldPayment)
-            If Not retVal = 0 And Not String.IsNullOrEmpty(sExcemptNo) Then retVal = oVendor.nSetValue("ExemptionNoOnFile$", sExcemptNo)
-            If Not retVal = 0 And Not String.IsNullOrEmpty(sTaxScheduleCode) Then retVal = oVendor.nSetValue("TaxSchedule$", sTaxScheduleCode)
-            If retVal <> 0 Then retVal = oVendor.nWrite()
+            If Not retVal = pcPVXFailure And Not String.IsNullOrEmpty(sAddress1) Then retVal = oVendor.nSetValue("AddressLine1$", Left(sAddress1, 30))
+            If Not retVal = pcPVXFailure And Not String.IsNullOrEmpty(sAddress2) Then retVal = oVendor.nSetValue("AddressLine2$", Left(sAddress2, 30))
+            If Not retVal = pcPVXFailure And Not String.IsNullOrEmpty(sAddress3) Then retVal = oVendor.nSetValue("AddressLine3$", Left(sAddress3, 30))
+            If Not retVal = pcPVXFailure And Not String.IsNullOrEmpty(sCity) Then retVal = oVendor.nSetValue("City$", Left(sCity, 20))
+            If Not retVal = pcPVXFailure And Not String.IsNullOrEmpty(sStateCode) Then retVal = oVendor.nSetValue("State$", sStateCode)
+            If Not retVal = pcPVXFailure And Not String.IsNullOrEmpty(sZipcode) Then retVal = oVendor.nSetValue("ZipCode$", sZipcode)
+            If Not retVal = pcPVXFailure And Not String.IsNullOrEmpty(sCountryCode) Then retVal = oVendor.nSetValue("CountryCode$", sCountryCode)
+            If Not retVal = pcPVXFailure And Not String.IsNullOrEmpty(sTelephoneNo) Then retVal = oVendor.nSetValue("TelephoneNo$", Left(sTelephoneNo, 17))
+            If Not retVal = pcPVXFailure And Not String.IsNullOrEmpty(sFaxNo) Then retVal = oVendor.nSetValue("FaxNo$", Left(sFaxNo, 17))
+            If Not retVal = pcPVXFailure And Not String.IsNullOrEmpty(sEmailAddress) Then retVal = oVendor.nSetValue("EmailAddress$", Left(sEmailAddress, 50))
+            If Not retVal = pcPVXFailure And Not String.IsNullOrEmpty(sURLAddress) Then retVal = oVendor.nSetValue("URLAddress$", Left(sURLAddress, 50))
+            If Not retVal = pcPVXFailure And Not String.IsNullOrEmpty(sTermsCode) Then retVal = oVendor.nSetValue("TermsCode$", sTermsCode)
+            If Not retVal = pcPVXFailure And Not String.IsNullOrEmpty(sTempVendor) Then retVal = oVendor.nSetValue("TemporaryVendor$", sTempVendor)
+            If Not retVal = pcPVXFailure And Not String.IsNullOrEmpty(sCCVendor) Then retVal = oVendor.nSetValue("CreditCardVendor$", sCCVendor)
+            If Not retVal = pcPVXFailure And Not String.IsNullOrEmpty(sHoldPayment) Then retVal = oVendor.nSetValue("HoldPayment$", sHoldPayment)
+            If Not retVal = pcPVXFailure And Not String.IsNullOrEmpty(sExcemptNo) Then retVal = oVendor.nSetValue("ExemptionNoOnFile$", sExcemptNo)
+            If Not retVal = pcPVXFailure And Not String.IsNullOrEmpty(sTaxScheduleCode) Then retVal = oVendor.nSetValue("TaxSchedule$", sTaxScheduleCode)
+            If retVal <> pcPVXFailure Then retVal = oVendor.nWrite()
             ' Any zero, from setup, a field or the write, ends here; the catch then adds
             ' Sage's own error text.
-            If retVal = 0 Then Throw New ApplicationException("An error occurred creating the A/P Vendor in Sage MAS.")
+            If retVal = pcPVXFailure Then Throw New ApplicationException("An error occurred creating the A/P Vendor in Sage MAS.")
 
             APVendorCreate = True
 

@@ -284,7 +284,7 @@ Partial Public Class Functions
                     ' The loop stops at the first failed line, and no further lines are added. The
                     ' header write is then skipped, and the zero status becomes an exception
                     ' below.
-                    If nRet = 0 Then Exit For
+                    If nRet = pcPVXFailure Then Exit For
                 Next
             End If
 
@@ -311,7 +311,7 @@ Partial Public Class Functions
 
             ' A zero status is turned into an exception, so Catch can report the last error number
             ' and message from the business object.
-            If nRet = 0 Then
+            If nRet = pcPVXFailure Then
                 Throw New ApplicationException("An error occurred creating the A/R Credit document in Sage MAS.")
             Else
                 ARCreditCreate = True

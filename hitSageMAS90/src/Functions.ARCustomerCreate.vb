@@ -22,10 +22,10 @@ Partial Public Class Functions
             Dim nResult As Integer = -1
             Dim nTaskID As Integer
 
-            If (nResult <> 0) Then nResult = m_ss.nSetDate("A/R", m_moduleDate)
-            If (nResult <> 0) Then nResult = m_ss.nSetModule("A/R")
+            If (nResult <> pcPVXFailure) Then nResult = m_ss.nSetDate("A/R", m_moduleDate)
+            If (nResult <> pcPVXFailure) Then nResult = m_ss.nSetModule("A/R")
 
-            If (nResult <> 0) Then
+            If (nResult <> pcPVXFailure) Then
                 'Look up the Business Object
                 nTaskID = m_ss.nLookupTask("AR_Customer_ui")
                 m_ss.nSetProgram(nTaskID)
@@ -43,42 +43,42 @@ Partial Public Class Functions
             sCode = sARDivision & sCode
 
             'Set keys
-            If (nResult <> 0) Then nResult = bus_object.nSetKey(sCode)
+            If (nResult <> pcPVXFailure) Then nResult = bus_object.nSetKey(sCode)
 
             'Set the values
-            If (nResult <> 0) Then nResult = bus_object.nSetValue("CustomerName$", Left(sName, 30))
-            If (nResult <> 0) Then nResult = bus_object.nSetValue("SalespersonDivisionNo$", sSalespersonDivision)
-            If (nResult <> 0) Then nResult = bus_object.nSetValue("SalespersonNo$", sSalesPersonNo)
+            If (nResult <> pcPVXFailure) Then nResult = bus_object.nSetValue("CustomerName$", Left(sName, 30))
+            If (nResult <> pcPVXFailure) Then nResult = bus_object.nSetValue("SalespersonDivisionNo$", sSalespersonDivision)
+            If (nResult <> pcPVXFailure) Then nResult = bus_object.nSetValue("SalespersonNo$", sSalesPersonNo)
 
             ' Optional fields are set only when non-empty. Empty or Nothing leaves the
             ' business object's own value in place.
-            If (nResult <> 0) And (Not String.IsNullOrEmpty(sAddress1)) Then nResult = bus_object.nSetValue("AddressLine1$", Left(sAddress1, 30))
-            If (nResult <> 0) And (Not String.IsNullOrEmpty(sAddress2)) Then nResult = bus_object.nSetValue("AddressLine2$", Left(sAddress2, 30))
-            If (nResult <> 0) And (Not String.IsNullOrEmpty(sAddress3)) Then nResult = bus_object.nSetValue("AddressLine3$", Left(sAddress3, 30))
-            If (nResult <> 0) And (Not String.IsNullOrEmpty(sCity)) Then nResult = bus_object.nSetValue("City$", Left(sCity, 20))
-            If (nResult <> 0) And (Not String.IsNullOrEmpty(sStateCode)) Then nResult = bus_object.nSetValue("State$", sStateCode)
-            If (nResult <> 0) And (Not String.IsNullOrEmpty(sZipcode)) Then nResult = bus_object.nSetValue("ZipCode$", sZipcode)
-            If (nResult <> 0) And (Not String.IsNullOrEmpty(sCountryCode)) Then nResult = bus_object.nSetValue("CountryCode$", sCountryCode)
-            If (nResult <> 0) And (Not String.IsNullOrEmpty(sTelephoneNo)) Then nResult = bus_object.nSetValue("TelephoneNo$", Left(sTelephoneNo, 17))
-            If (nResult <> 0) And (Not String.IsNullOrEmpty(sFaxNo)) Then nResult = bus_object.nSetValue("FaxNo$", sFaxNo)
-            If (nResult <> 0) And (Not String.IsNullOrEmpty(sEmailAddress)) Then nResult = bus_object.nSetValue("EmailAddress$", Left(sEmailAddress, 50))
-            If (nResult <> 0) And (Not String.IsNullOrEmpty(sURLAddress)) Then nResult = bus_object.nSetValue("URLAddress$", Left(sURLAddress, 50))
+            If (nResult <> pcPVXFailure) And (Not String.IsNullOrEmpty(sAddress1)) Then nResult = bus_object.nSetValue("AddressLine1$", Left(sAddress1, 30))
+            If (nResult <> pcPVXFailure) And (Not String.IsNullOrEmpty(sAddress2)) Then nResult = bus_object.nSetValue("AddressLine2$", Left(sAddress2, 30))
+            If (nResult <> pcPVXFailure) And (Not String.IsNullOrEmpty(sAddress3)) Then nResult = bus_object.nSetValue("AddressLine3$", Left(sAddress3, 30))
+            If (nResult <> pcPVXFailure) And (Not String.IsNullOrEmpty(sCity)) Then nResult = bus_object.nSetValue("City$", Left(sCity, 20))
+            If (nResult <> pcPVXFailure) And (Not String.IsNullOrEmpty(sStateCode)) Then nResult = bus_object.nSetValue("State$", sStateCode)
+            If (nResult <> pcPVXFailure) And (Not String.IsNullOrEmpty(sZipcode)) Then nResult = bus_object.nSetValue("ZipCode$", sZipcode)
+            If (nResult <> pcPVXFailure) And (Not String.IsNullOrEmpty(sCountryCode)) Then nResult = bus_object.nSetValue("CountryCode$", sCountryCode)
+            If (nResult <> pcPVXFailure) And (Not String.IsNullOrEmpty(sTelephoneNo)) Then nResult = bus_object.nSetValue("TelephoneNo$", Left(sTelephoneNo, 17))
+            If (nResult <> pcPVXFailure) And (Not String.IsNullOrEmpty(sFaxNo)) Then nResult = bus_object.nSetValue("FaxNo$", sFaxNo)
+            If (nResult <> pcPVXFailure) And (Not String.IsNullOrEmpty(sEmailAddress)) Then nResult = bus_object.nSetValue("EmailAddress$", Left(sEmailAddress, 50))
+            If (nResult <> pcPVXFailure) And (Not String.IsNullOrEmpty(sURLAddress)) Then nResult = bus_object.nSetValue("URLAddress$", Left(sURLAddress, 50))
 
-            If (nResult <> 0) And (Not String.IsNullOrEmpty(sTermsCode)) Then nResult = bus_object.nSetValue("TermsCode$", sTermsCode)
-            If (nResult <> 0) And (Not String.IsNullOrEmpty(sShipCode)) Then nResult = bus_object.nSetValue("ShipMethod$", sShipCode)
-            If (nResult <> 0) And (Not String.IsNullOrEmpty(sSalesTaxScheduleCode)) Then nResult = bus_object.nSetValue("TaxSchedule$", sSalesTaxScheduleCode)
+            If (nResult <> pcPVXFailure) And (Not String.IsNullOrEmpty(sTermsCode)) Then nResult = bus_object.nSetValue("TermsCode$", sTermsCode)
+            If (nResult <> pcPVXFailure) And (Not String.IsNullOrEmpty(sShipCode)) Then nResult = bus_object.nSetValue("ShipMethod$", sShipCode)
+            If (nResult <> pcPVXFailure) And (Not String.IsNullOrEmpty(sSalesTaxScheduleCode)) Then nResult = bus_object.nSetValue("TaxSchedule$", sSalesTaxScheduleCode)
 
             ' CStr of a Single is never empty, so the credit limit is always sent, including
             ' 0.
-            If (nResult <> 0) And (Not String.IsNullOrEmpty(CStr(sCreditLimit))) Then nResult = bus_object.nSetValue("CreditLimit", sCreditLimit)
-            If (nResult <> 0) And (Not String.IsNullOrEmpty(sCreditHold)) Then nResult = bus_object.nSetValue("CreditHold$", sCreditHold)
+            If (nResult <> pcPVXFailure) And (Not String.IsNullOrEmpty(CStr(sCreditLimit))) Then nResult = bus_object.nSetValue("CreditLimit", sCreditLimit)
+            If (nResult <> pcPVXFailure) And (Not String.IsNullOrEmpty(sCreditHold)) Then nResult = bus_object.nSetValue("CreditHold$", sCreditHold)
 
             'Write the record
-            If (nResult <> 0) Then nResult = bus_object.nWrite()
+            If (nResult <> pcPVXFailure) Then nResult = bus_object.nWrite()
 
             ' A zero from any step ends up here. Throwing sends it through the same Catch
             ' message and ErrorHandler path.
-            If (nResult = 0) Then
+            If (nResult = pcPVXFailure) Then
                 Throw New System.ApplicationException("An error occurred creating the A/R Customer in Sage MAS.")
             End If
 

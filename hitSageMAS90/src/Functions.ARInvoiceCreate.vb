@@ -31,20 +31,20 @@ Partial Public Class Functions
             nRet = m_ss.nSetDate("A/R", m_moduleDate)
 
             ' set module
-            If nRet <> 0 Then
+            If nRet <> pcPVXFailure Then
                 ' The session date, module and program are set in this order before the
                 ' business object is created.
                 nRet = m_ss.nSetModule("A/R")
             End If
 
             ' set program
-            If nRet <> 0 Then
+            If nRet <> pcPVXFailure Then
                 nAttrib = m_ss.nLookupTask("AR_Invoice_ui")
                 nRet = m_ss.nSetProgram(nAttrib)
             End If
 
             ' start script
-            If nRet <> 0 Then
+            If nRet <> pcPVXFailure Then
                 oAR_Ic_Transaction_Entry_bus = m_script.NewObject("AR_Invoice_bus", m_ss)
                 ' This flag is set only after NewObject returns, so the Catch and Finally
                 ' blocks touch the object only if it exists.
@@ -52,7 +52,7 @@ Partial Public Class Functions
             End If
 
             ' find a batch 
-            If (nRet <> 0) Then
+            If (nRet <> pcPVXFailure) Then
                 If (String.IsNullOrEmpty(sBatchNo)) Then
                     ' sBatchNo is ByRef and receives the new batch number, so the caller can
                     ' reuse it. The description uses today's date in the current culture's
@@ -64,7 +64,7 @@ Partial Public Class Functions
             End If
 
             ' find first new InvoiceNo
-            If ((nRet <> 0) And String.IsNullOrEmpty(sDocNo)) Then
+            If ((nRet <> pcPVXFailure) And String.IsNullOrEmpty(sDocNo)) Then
                 nRet = oAR_Ic_Transaction_Entry_bus.nGetNextInvoiceNo(sDocNo)
                 ' Only a generated number is copied to the document, and it is copied before
                 ' the suffix is added. A number passed in by the caller is never written back
@@ -75,20 +75,20 @@ Partial Public Class Functions
             ' earlier step failed. Because sDocNo is ByRef, the caller gets the suffixed key
             ' back: "0001234" becomes "0001234IN".
             sDocNo = sDocNo & "IN"
-            If (nRet <> 0) Then
+            If (nRet <> pcPVXFailure) Then
                 nRet = oAR_Ic_Transaction_Entry_bus.nSetKey(sDocNo)
             End If
 
             ' Invoice Date 
-            If nRet <> 0 Then
+            If nRet <> pcPVXFailure Then
                 nRet = oAR_Ic_Transaction_Entry_bus.nSetValue("InvoiceDate$", m_ss.sGetFormattedDate(doc.DocumentDate))
             End If
 
             ' Customer account
-            If nRet <> 0 Then
+            If nRet <> pcPVXFailure Then
                 nRet = oAR_Ic_Transaction_Entry_bus.nSetValue("ARDivisionNo$", doc.ContactAddress.CompanyDivision)
             End If
-            If nRet <> 0 Then
+            If nRet <> pcPVXFailure Then
                 nRet = oAR_Ic_Transaction_Entry_bus.nSetValue("CustomerNo$", doc.ContactAddress.CompanyAccount)
             End If
 
@@ -101,7 +101,7 @@ Partial Public Class Functions
                 For nLine = doc.OverrideFieldsSales.GetLowerBound(0) To doc.OverrideFieldsSales.GetUpperBound(0)
                     If doc.OverridePresSales(nLine) Then
                         If (Not String.IsNullOrEmpty(doc.OverrideFieldsSales(nLine))) Then
-                            If (nRet <> 0) Then
+                            If (nRet <> pcPVXFailure) Then
                                 nRet = oAR_Ic_Transaction_Entry_bus.nSetValue(doc.OverrideFieldsSales(nLine), Left(doc.OverrideValuesSales(nLine), 30))
                             End If
                         End If
@@ -110,36 +110,36 @@ Partial Public Class Functions
             End If
 
             '  SoldTo name
-            If nRet <> 0 Then
+            If nRet <> pcPVXFailure Then
                 nRet = oAR_Ic_Transaction_Entry_bus.nSetValue("SoldTo$", Left(doc.ContactAddress.CompanyName, 30))
             End If
-            If nRet <> 0 Then
+            If nRet <> pcPVXFailure Then
                 nRet = oAR_Ic_Transaction_Entry_bus.nSetValue("CustomerPONo$", Left(doc.CustomerPO, 15))
             End If
 
             ' header - Terms
-            If ((nRet <> 0) And (Not String.IsNullOrEmpty(doc.TermsCodeSales))) Then
+            If ((nRet <> pcPVXFailure) And (Not String.IsNullOrEmpty(doc.TermsCodeSales))) Then
                 nRet = oAR_Ic_Transaction_Entry_bus.nSetValue("TermsCode$", doc.TermsCodeSales)
             End If
 
 
             ' header - Salesperson
-            If ((nRet <> 0) And (Not String.IsNullOrEmpty(doc.SoldByDivision))) Then
+            If ((nRet <> pcPVXFailure) And (Not String.IsNullOrEmpty(doc.SoldByDivision))) Then
                 nRet = oAR_Ic_Transaction_Entry_bus.nSetValue("SalespersonDivisionNo$", doc.SoldByDivision)
             End If
 
             ' detail
-            If ((nRet <> 0) And (Not String.IsNullOrEmpty(doc.SoldByCode))) Then
+            If ((nRet <> pcPVXFailure) And (Not String.IsNullOrEmpty(doc.SoldByCode))) Then
                 nRet = oAR_Ic_Transaction_Entry_bus.nSetValue("SalespersonNo$", doc.SoldByCode)
             End If
 
             '   Order notes
-            If nRet <> 0 Then
+            If nRet <> pcPVXFailure Then
                 nRet = oAR_Ic_Transaction_Entry_bus.nSetValue("Comment$", Left(doc.SalesNotes01, 30))
             End If
 
             '   Fax
-            If nRet <> 0 Then
+            If nRet <> pcPVXFailure Then
                 ' The extension is added only when present, and the result is cut to 17
                 ' characters. For example, Fax "555-0100" with FaxExt "12" becomes "555-0100
                 ' x12".
@@ -148,33 +148,33 @@ Partial Public Class Functions
 
 
             ' header - SalesTax
-            If nRet <> 0 Then
+            If nRet <> pcPVXFailure Then
                 nRet = oAR_Ic_Transaction_Entry_bus.nSetValue("TaxSchedule$", strEntityAddressTaxSchedule)
             End If
 
 
             ' detail date
-            If ((nRet <> 0) And (Not String.IsNullOrEmpty(doc.DueDate))) Then
+            If ((nRet <> pcPVXFailure) And (Not String.IsNullOrEmpty(doc.DueDate))) Then
                 ' The due date is left unset when DueDate is empty.
                 nRet = oAR_Ic_Transaction_Entry_bus.nSetValue("InvoiceDueDate$", m_ss.sGetFormattedDate(doc.DueDate))
             End If
 
             ' first line comment
-            If ((nRet <> 0) And bFirstLineComment) Then
+            If ((nRet <> pcPVXFailure) And bFirstLineComment) Then
                 nRet = oAR_Ic_Transaction_Entry_bus.oLines.nAddLine()
-                If nRet <> 0 Then
+                If nRet <> pcPVXFailure Then
                     nRet = oAR_Ic_Transaction_Entry_bus.oLines.nSetValue("ItemCode$", sFirstLineCommentCode)
                 End If
-                If nRet <> 0 Then
+                If nRet <> pcPVXFailure Then
                     nRet = oAR_Ic_Transaction_Entry_bus.oLines.nSetValue("CommentText$", Left(sFirstLineCommentText, 2048))
                 End If
-                If nRet <> 0 Then
+                If nRet <> pcPVXFailure Then
                     nRet = oAR_Ic_Transaction_Entry_bus.oLines.nWrite
                 End If
             End If
 
             ' now add line items
-            If nRet <> 0 Then
+            If nRet <> pcPVXFailure Then
                 ' Lines go out in document order. The first zero return ends the loop.
                 For nLine = 0 To doc.NumLineItems - 1
                     bOutput = False
@@ -204,20 +204,20 @@ Partial Public Class Functions
                             End If
                             If bOutput Then
                                 nRet = oAR_Ic_Transaction_Entry_bus.oLines.nAddLine()
-                                If (nRet <> 0) Then
+                                If (nRet <> pcPVXFailure) Then
                                     nRet = oAR_Ic_Transaction_Entry_bus.oLines.nSetValue("ItemCode$", doc.LineItems(nLine).Code)
                                 End If
-                                If nRet <> 0 Then
+                                If nRet <> pcPVXFailure Then
                                     nRet = oAR_Ic_Transaction_Entry_bus.oLines.nSetValue("ItemType$", "5")
                                 End If
-                                If nRet <> 0 Then
+                                If nRet <> pcPVXFailure Then
                                     nRet = oAR_Ic_Transaction_Entry_bus.oLines.nSetValue("ItemCodeDesc$", Left(doc.LineItems(nLine).ShortNameSales, 30))
                                 End If
-                                If nRet <> 0 Then
+                                If nRet <> pcPVXFailure Then
                                     ' Quantity is sent as Single.
                                     nRet = oAR_Ic_Transaction_Entry_bus.oLines.nSetValue("Quantity", CSng(doc.LineItems(nLine).Quantity))
                                 End If
-                                If nRet <> 0 Then
+                                If nRet <> pcPVXFailure Then
                                     nRet = oAR_Ic_Transaction_Entry_bus.oLines.nSetValue("CommentText$", Left(doc.LineItems(nLine).LongNameSales, 2048))
                                 End If
                                 If Not bUseSageProductTaxClass Then
@@ -225,11 +225,11 @@ Partial Public Class Functions
                                     ' When bUseSageProductTaxClass is set, no TaxClass$ is
                                     ' sent.
                                     Dim lineTaxCode As String = IIf(bUseAlternateCost, doc.LineItems(nLine).AlternateSalesTaxCode, doc.LineItems(nLine).TaxCode)
-                                    If nRet <> 0 Then
+                                    If nRet <> pcPVXFailure Then
                                         nRet = oAR_Ic_Transaction_Entry_bus.oLines.nSetValue("TaxClass$", lineTaxCode)
                                     End If
                                 End If
-                                If nRet <> 0 Then
+                                If nRet <> pcPVXFailure Then
                                     ' set up monetary values
                                     fLineUnitCost = CSng(IIf(bUseAlternateCost, doc.LineItems(nLine).AlternateUnitCost, doc.LineItems(nLine).UnitCost))
                                     fLineUnitPrice = CSng(IIf(bUseAlternatePrice, doc.LineItems(nLine).AlternateUnitPrice, doc.LineItems(nLine).UnitPrice))
@@ -239,7 +239,7 @@ Partial Public Class Functions
                                     End If
                                     nRet = oAR_Ic_Transaction_Entry_bus.oLines.nSetValue("Cost", fLineUnitCost)
 
-                                    If nRet <> 0 Then nRet = oAR_Ic_Transaction_Entry_bus.oLines.nSetValue("Price", fLineUnitPrice)
+                                    If nRet <> pcPVXFailure Then nRet = oAR_Ic_Transaction_Entry_bus.oLines.nSetValue("Price", fLineUnitPrice)
 
                                 End If
 
@@ -252,18 +252,18 @@ Partial Public Class Functions
                                     For nAttrib = doc.LineItems(nLine).OverrideFieldsSales.GetLowerBound(0) To doc.LineItems(nLine).OverrideFieldsSales.GetUpperBound(0)
                                         If Not String.IsNullOrEmpty(doc.LineItems(nLine).OverrideFieldsSales(nAttrib)) Then
                                             If String.Compare(Right(doc.LineItems(nLine).OverrideFieldsSales(nAttrib), 1), "$", True) = 0 Then
-                                                If nRet <> 0 Then
+                                                If nRet <> pcPVXFailure Then
                                                     nRet = oAR_Ic_Transaction_Entry_bus.oLines.nSetValue(doc.LineItems(nLine).OverrideFieldsSales(nAttrib), doc.LineItems(nLine).OverrideValuesSales(nAttrib))
                                                 End If
                                             Else
-                                                If nRet <> 0 Then
+                                                If nRet <> pcPVXFailure Then
                                                     nRet = oAR_Ic_Transaction_Entry_bus.oLines.nSetValue(doc.LineItems(nLine).OverrideFieldsSales(nAttrib), CSng(doc.LineItems(nLine).OverrideValuesSales(nAttrib)))
                                                 End If
                                             End If
                                         End If
                                     Next
                                 End If
-                                If nRet <> 0 Then
+                                If nRet <> pcPVXFailure Then
                                     ' The line is written once with all overrides. Then the
                                     ' UDF_ overrides are set again and the line is written a
                                     ' second time, so UDF_ fields are applied both before and
@@ -277,18 +277,18 @@ Partial Public Class Functions
                                                 ' write.
                                                 If String.Compare(Left(doc.LineItems(nLine).OverrideFieldsSales(nAttrib), 4), "UDF_", True) = 0 Then
                                                     If String.Compare(Right(doc.LineItems(nLine).OverrideFieldsSales(nAttrib), 1), "$", True) = 0 Then
-                                                        If (nRet <> 0) Then
+                                                        If (nRet <> pcPVXFailure) Then
                                                             nRet = oAR_Ic_Transaction_Entry_bus.oLines.nSetValue(doc.LineItems(nLine).OverrideFieldsSales(nAttrib), doc.LineItems(nLine).OverrideValuesSales(nAttrib))
                                                         End If
                                                     Else
-                                                        If (nRet <> 0) Then
+                                                        If (nRet <> pcPVXFailure) Then
                                                             nRet = oAR_Ic_Transaction_Entry_bus.oLines.nSetValue(doc.LineItems(nLine).OverrideFieldsSales(nAttrib), CSng(doc.LineItems(nLine).OverrideValuesSales(nAttrib)))
                                                         End If
                                                     End If
                                                 End If
                                             End If
                                         Next
-                                        If (nRet <> 0) Then
+                                        If (nRet <> pcPVXFailure) Then
                                             nRet = oAR_Ic_Transaction_Entry_bus.oLines.nWrite
                                         End If
                                     End If
@@ -298,15 +298,15 @@ Partial Public Class Functions
                         Case Document.hitLineType.Comment
                             If bTransferComments Then
                                 nRet = oAR_Ic_Transaction_Entry_bus.oLines.nAddLine()
-                                If (nRet <> 0) Then
+                                If (nRet <> pcPVXFailure) Then
                                     ' Comment lines always use item code "/C" and take their
                                     ' text from ShortNameSales, not LongNameSales.
                                     nRet = oAR_Ic_Transaction_Entry_bus.oLines.nSetValue("ItemCode$", "/C")
                                 End If
-                                If (nRet <> 0) Then
+                                If (nRet <> pcPVXFailure) Then
                                     nRet = oAR_Ic_Transaction_Entry_bus.oLines.nSetValue("CommentText$", Left(doc.LineItems(nLine).ShortNameSales, 2048))
                                 End If
-                                If (nRet <> 0) Then
+                                If (nRet <> pcPVXFailure) Then
                                     nRet = oAR_Ic_Transaction_Entry_bus.oLines.nWrite
                                 End If
                             End If
@@ -315,68 +315,68 @@ Partial Public Class Functions
                             ' Charge lines are never filtered. They carry a sales account and
                             ' a single extension amount instead of quantity, cost and price.
                             nRet = oAR_Ic_Transaction_Entry_bus.oLines.nAddLine()
-                            If (nRet <> 0) Then
+                            If (nRet <> pcPVXFailure) Then
                                 nRet = oAR_Ic_Transaction_Entry_bus.oLines.nSetValue("ItemCode$", doc.LineItems(nLine).Code)
                             End If
-                            If (nRet <> 0) Then
+                            If (nRet <> pcPVXFailure) Then
                                 nRet = oAR_Ic_Transaction_Entry_bus.oLines.nSetValue("SalesAcctKey$", doc.LineItems(nLine).SalesNominalCode)
                             End If
-                            If (nRet <> 0) Then
+                            If (nRet <> pcPVXFailure) Then
                                 nRet = oAR_Ic_Transaction_Entry_bus.oLines.nSetValue("ItemCodeDesc$", Left(doc.LineItems(nLine).ShortNameSales, 30))
                             End If
-                            If (nRet <> 0) Then
+                            If (nRet <> pcPVXFailure) Then
                                 nRet = oAR_Ic_Transaction_Entry_bus.oLines.nSetValue("CommentText$", Left(doc.LineItems(nLine).LongNameSales, 2048))
                             End If
                             If Not bUseSageProductTaxClass Then
-                                If (nRet <> 0) Then
+                                If (nRet <> pcPVXFailure) Then
                                     nRet = oAR_Ic_Transaction_Entry_bus.oLines.nSetValue("TaxClass$", doc.LineItems(nLine).TaxCode)
                                 End If
                             End If
                             If (bChangeSign) Then
-                                If (nRet <> 0) Then
+                                If (nRet <> pcPVXFailure) Then
                                     ' The sign is reversed here as for product lines, so a
                                     ' TotalPrice of 25.00 is sent as -25.00.
                                     nRet = oAR_Ic_Transaction_Entry_bus.oLines.nSetValue("ExtensionAmt", (-doc.LineItems(nLine).TotalPrice))
                                 End If
                             Else
-                                If (nRet <> 0) Then
+                                If (nRet <> pcPVXFailure) Then
                                     nRet = oAR_Ic_Transaction_Entry_bus.oLines.nSetValue("ExtensionAmt", doc.LineItems(nLine).TotalPrice)
                                 End If
                             End If
-                            If (nRet <> 0) Then
+                            If (nRet <> pcPVXFailure) Then
                                 nRet = oAR_Ic_Transaction_Entry_bus.oLines.nWrite
                             End If
                         ' Discount lines are built exactly like charge lines,
                         ' including the account, tax class and extension amount.
                         Case Document.hitLineType.PercentDiscount
                             nRet = oAR_Ic_Transaction_Entry_bus.oLines.nAddLine()
-                            If (nRet <> 0) Then
+                            If (nRet <> pcPVXFailure) Then
                                 nRet = oAR_Ic_Transaction_Entry_bus.oLines.nSetValue("ItemCode$", doc.LineItems(nLine).Code)
                             End If
-                            If (nRet <> 0) Then
+                            If (nRet <> pcPVXFailure) Then
                                 nRet = oAR_Ic_Transaction_Entry_bus.oLines.nSetValue("SalesAcctKey$", doc.LineItems(nLine).SalesNominalCode)
                             End If
-                            If (nRet <> 0) Then
+                            If (nRet <> pcPVXFailure) Then
                                 nRet = oAR_Ic_Transaction_Entry_bus.oLines.nSetValue("ItemCodeDesc$", Left(doc.LineItems(nLine).ShortNameSales, 30))
                             End If
-                            If (nRet <> 0) Then
+                            If (nRet <> pcPVXFailure) Then
                                 nRet = oAR_Ic_Transaction_Entry_bus.oLines.nSetValue("CommentText$", Left(doc.LineItems(nLine).LongNameSales, 2048))
                             End If
                             If Not bUseSageProductTaxClass Then
-                                If (nRet <> 0) Then
+                                If (nRet <> pcPVXFailure) Then
                                     nRet = oAR_Ic_Transaction_Entry_bus.oLines.nSetValue("TaxClass$", doc.LineItems(nLine).TaxCode)
                                 End If
                             End If
                             If (bChangeSign) Then
-                                If (nRet <> 0) Then
+                                If (nRet <> pcPVXFailure) Then
                                     nRet = oAR_Ic_Transaction_Entry_bus.oLines.nSetValue("ExtensionAmt", (-doc.LineItems(nLine).TotalPrice))
                                 End If
                             Else
-                                If (nRet <> 0) Then
+                                If (nRet <> pcPVXFailure) Then
                                     nRet = oAR_Ic_Transaction_Entry_bus.oLines.nSetValue("ExtensionAmt", doc.LineItems(nLine).TotalPrice)
                                 End If
                             End If
-                            If (nRet <> 0) Then
+                            If (nRet <> pcPVXFailure) Then
                                 nRet = oAR_Ic_Transaction_Entry_bus.oLines.nWrite
                             End If
                         ' Line types not listed above are skipped without changing nRet.
@@ -386,21 +386,21 @@ Partial Public Class Functions
                     ' A failed line stops the loop and leaves nRet zero. The ship method,
                     ' freight, remaining overrides and header write are then skipped, and the
                     ' check at the end throws.
-                    If nRet = 0 Then
+                    If nRet = pcPVXFailure Then
                         Exit For
                     End If
                 Next
             End If
 
             ' ship via code
-            If (nRet <> 0) And (Not String.IsNullOrEmpty(doc.ShipViaCode)) Then
+            If (nRet <> pcPVXFailure) And (Not String.IsNullOrEmpty(doc.ShipViaCode)) Then
                 ' The ship method is left unset when ShipViaCode is empty.
                 nRet = oAR_Ic_Transaction_Entry_bus.nSetValue("ShipMethod$", doc.ShipViaCode)
             End If
 
 
             ' Transport
-            If nRet <> 0 Then
+            If nRet <> pcPVXFailure Then
                 ' Freight is set after the lines and is not affected by bChangeSign.
                 nRet = oAR_Ic_Transaction_Entry_bus.nSetValue("FreightAmt", doc.CarriageSales)
             End If
@@ -413,20 +413,20 @@ Partial Public Class Functions
                 For nLine = doc.OverrideFieldsSales.GetLowerBound(0) To doc.OverrideFieldsSales.GetUpperBound(0)
                     If Not doc.OverridePresSales(nLine) Then
                         If (Not String.IsNullOrEmpty(doc.OverrideFieldsSales(nLine))) Then
-                            If (nRet <> 0) Then
+                            If (nRet <> pcPVXFailure) Then
                                 nRet = oAR_Ic_Transaction_Entry_bus.nSetValue(doc.OverrideFieldsSales(nLine), Left(doc.OverrideValuesSales(nLine), 30))
                             End If
                         End If
                     End If
                 Next
             End If
-            If (nRet <> 0) Then
+            If (nRet <> pcPVXFailure) Then
                 ' This single write commits the header together with the lines already written
                 ' through oLines.
                 nRet = oAR_Ic_Transaction_Entry_bus.nWrite
             End If
 
-            If nRet <> 0 Then
+            If nRet <> pcPVXFailure Then
                 ARInvoiceCreate = True
             Else
                 ' ouch ! 

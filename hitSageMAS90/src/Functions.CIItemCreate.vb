@@ -43,28 +43,28 @@ Partial Public Class Functions
             If iRet Then iRet = oCIITem.nSetValue("UseInBM$", IIf(bUseInBM, "Y", "N"))
             ' Optional codes are set only when supplied, so an empty argument leaves the object's
             ' own default in place.
-            If iRet <> 0 And Not String.IsNullOrEmpty(sProductLine) Then iRet = oCIITem.nSetValue("ProductLine$", Left(sProductLine, LenCIProductLineCode))
-            If iRet <> 0 And Not String.IsNullOrEmpty(sProductType) Then iRet = oCIITem.nSetValue("ProductType$", Left(sProductType, LenCIProductTypeCode))
+            If iRet <> pcPVXFailure And Not String.IsNullOrEmpty(sProductLine) Then iRet = oCIITem.nSetValue("ProductLine$", Left(sProductLine, LenCIProductLineCode))
+            If iRet <> pcPVXFailure And Not String.IsNullOrEmpty(sProductType) Then iRet = oCIITem.nSetValue("ProductType$", Left(sProductType, LenCIProductTypeCode))
             ' A valuation of zero or less is not set. A positive value is sent as text, e.g. 2
             ' becomes "2".
-            If iRet <> 0 And iValuation > 0 Then iRet = oCIITem.nSetValue("Valuation$", iValuation.ToString())
-            If iRet <> 0 And Not String.IsNullOrEmpty(sSalesUOMCode) Then iRet = oCIITem.nSetValue("SalesUnitOfMeasure$", sSalesUOMCode)
-            If iRet <> 0 And Not String.IsNullOrEmpty(sPurchaseUOMCode) Then iRet = oCIITem.nSetValue("PurchaseUnitOfMeasure$", sPurchaseUOMCode)
-            If iRet <> 0 And Not String.IsNullOrEmpty(sStandardUOMCode) Then iRet = oCIITem.nSetValue("StandardUnitOfMeasure$", sStandardUOMCode)
+            If iRet <> pcPVXFailure And iValuation > 0 Then iRet = oCIITem.nSetValue("Valuation$", iValuation.ToString())
+            If iRet <> pcPVXFailure And Not String.IsNullOrEmpty(sSalesUOMCode) Then iRet = oCIITem.nSetValue("SalesUnitOfMeasure$", sSalesUOMCode)
+            If iRet <> pcPVXFailure And Not String.IsNullOrEmpty(sPurchaseUOMCode) Then iRet = oCIITem.nSetValue("PurchaseUnitOfMeasure$", sPurchaseUOMCode)
+            If iRet <> pcPVXFailure And Not String.IsNullOrEmpty(sStandardUOMCode) Then iRet = oCIITem.nSetValue("StandardUnitOfMeasure$", sStandardUOMCode)
             If iRet Then iRet = oCIITem.nSetValue("DropShip$", "N")
-            If iRet <> 0 And Not String.IsNullOrEmpty(sPriceCode) Then iRet = oCIITem.nSetValue("PriceCode$", sPriceCode)
+            If iRet <> pcPVXFailure And Not String.IsNullOrEmpty(sPriceCode) Then iRet = oCIITem.nSetValue("PriceCode$", sPriceCode)
             If iRet Then iRet = oCIITem.nSetValue("AllowTradeDiscount$", IIf(bAllowTradeDiscount, "Y", "N"))
             If iRet Then iRet = oCIITem.nSetValue("AllowReturns$", IIf(bAllowReturns, "Y", "N"))
             If iRet Then iRet = oCIITem.nSetValue("AllowBackOrders$", IIf(bAllowBackOrders, "Y", "N"))
             If iRet Then iRet = oCIITem.nSetValue("AllocateLandedCost$", IIf(bAllocateLandedCost, "Y", "N"))
-            If iRet <> 0 And Not String.IsNullOrEmpty(sWarrantyCode) Then iRet = oCIITem.nSetValue("WarrantyCode$", sWarrantyCode)
-            If iRet <> 0 And Not String.IsNullOrEmpty(sSalesTaxClass) Then iRet = oCIITem.nSetValue("TaxClass$", sSalesTaxClass)
-            If iRet <> 0 And Not String.IsNullOrEmpty(sPurchaseTaxClass) Then iRet = oCIITem.nSetValue("PurchasesTaxClass$", sPurchaseTaxClass)
-            If iRet <> 0 And Not String.IsNullOrEmpty(sDefaultWarehouse) Then iRet = oCIITem.nSetValue("DefaultWarehouseCode$", sDefaultWarehouse)
+            If iRet <> pcPVXFailure And Not String.IsNullOrEmpty(sWarrantyCode) Then iRet = oCIITem.nSetValue("WarrantyCode$", sWarrantyCode)
+            If iRet <> pcPVXFailure And Not String.IsNullOrEmpty(sSalesTaxClass) Then iRet = oCIITem.nSetValue("TaxClass$", sSalesTaxClass)
+            If iRet <> pcPVXFailure And Not String.IsNullOrEmpty(sPurchaseTaxClass) Then iRet = oCIITem.nSetValue("PurchasesTaxClass$", sPurchaseTaxClass)
+            If iRet <> pcPVXFailure And Not String.IsNullOrEmpty(sDefaultWarehouse) Then iRet = oCIITem.nSetValue("DefaultWarehouseCode$", sDefaultWarehouse)
             If iRet Then iRet = oCIITem.nSetValue("SaleMethod$", "N")
-            If iRet <> 0 And Not String.IsNullOrEmpty(sRestockingMethodCode) Then iRet = oCIITem.nSetValue("RestockingMethod$", sRestockingMethodCode)
+            If iRet <> pcPVXFailure And Not String.IsNullOrEmpty(sRestockingMethodCode) Then iRet = oCIITem.nSetValue("RestockingMethod$", sRestockingMethodCode)
             If iRet Then iRet = oCIITem.nSetValue("InventoryCycle$", sInventoryCycle)
-            If iRet <> 0 And Not String.IsNullOrEmpty(sProcurementType) Then iRet = oCIITem.nSetValue("ProcurementType$", sProcurementType)
+            If iRet <> pcPVXFailure And Not String.IsNullOrEmpty(sProcurementType) Then iRet = oCIITem.nSetValue("ProcurementType$", sProcurementType)
             If iRet Then iRet = oCIITem.nSetValue("PlannedByMRP$", "N")
             If iRet Then iRet = oCIITem.nSetValue("SetupCharge$", "N")
             ' These fields take numbers rather than "$" text fields. Omitted arguments write 0.
@@ -77,7 +77,7 @@ Partial Public Class Functions
 
             ' A zero from any step, including the write, ends here so the catch block can add the
             ' object's last error number and message.
-            If iRet = 0 Then
+            If iRet = pcPVXFailure Then
                 Throw New ApplicationException("An error occurred creating the C/I Item in Sage MAS.")
             End If
 

@@ -79,7 +79,7 @@ Partial Public Class Functions
                         ' without spaces. Each step runs only if the one before found nothing, and
                         ' a nonzero nFind result means found.
                         iRet = objItem.nFind(doc.LineItems(i).Code)
-                        bFound = iRet <> 0
+                        bFound = iRet <> pcPVXFailure
                         sItemCode = ""
                         ' An alias hit becomes the code for the later upper-case and no-space
                         ' attempts.
@@ -90,25 +90,25 @@ Partial Public Class Functions
                         If bFound = False Then
                             sItemCode = sItemCode.ToUpper
                             iRet = objItem.nFind(sItemCode)
-                            bFound = iRet <> 0
+                            bFound = iRet <> pcPVXFailure
                         End If
 
                         If bFound = False And bRemoveSpaces Then
                             sItemCode = Replace(sItemCode, " ", "")
                             iRet = objItem.nFind(sItemCode)
-                            bFound = iRet <> 0
+                            bFound = iRet <> pcPVXFailure
                         End If
 
                         iRet = objItem.nGetValue(sUseIn, sValue)
-                        If iRet <> 0 Then bUsable = sValue = "Y"
+                        If iRet <> pcPVXFailure Then bUsable = sValue = "Y"
 
                         If bUsable = False Then
                             iRet = objItem.nGetValue(sUseIn, sValue)
                         End If
-                        If iRet <> 0 Then bUsable = sValue = "Y"
+                        If iRet <> pcPVXFailure Then bUsable = sValue = "Y"
 
                         iRet = objItem.nGetValue("UseInPO$", sValue)
-                        If iRet <> 0 Then
+                        If iRet <> pcPVXFailure Then
                             bPurchasable = sValue = "Y"
                         End If
 
@@ -134,14 +134,14 @@ Partial Public Class Functions
                             ' False.
                             If bDefCodeFound = False Then
                                 iRet = objItem.nFind(sDefCodeTax)
-                                bUsable = iRet <> 0
+                                bUsable = iRet <> pcPVXFailure
                                 If bUsable Then
                                     iRet = objItem.nFind(sDefCodeNonTax)
                                 Else
                                     Throw New System.ApplicationException("Default Product Code '" & sDefCodeTax & "' could not be found in Sage MAS.")
 
                                 End If
-                                bUsable = iRet <> 0
+                                bUsable = iRet <> pcPVXFailure
                                 If bUsable Then
                                     bDefCodeFound = True
                                 Else
@@ -164,19 +164,19 @@ Partial Public Class Functions
                             ' The field is read a second time when the first read returns an empty
                             ' value. The line is set only when a value comes back.
                             iRet = objItem.nGetValue(sAltUnitCost, sValue)
-                            If iRet <> 0 Then
+                            If iRet <> pcPVXFailure Then
                                 If sValue = "" Then objItem.nGetValue(sAltUnitCost, sValue)
                                 If sValue <> "" Then doc.LineItems(i).AlternateUnitCost = sValue
                             End If
                             iRet = objItem.nGetValue(sAltUnitPrice, sValue)
-                            If iRet <> 0 Then
+                            If iRet <> pcPVXFailure Then
                                 If sValue = "" Then objItem.nGetValue(sAltUnitPrice, sValue)
                                 If sValue <> "" Then doc.LineItems(i).AlternateUnitPrice = sValue
                             End If
                             iRet = objItem.nGetValue("TaxClass$", sValue)
-                            If iRet <> 0 Then doc.LineItems(i).AlternateSalesTaxCode = sValue
+                            If iRet <> pcPVXFailure Then doc.LineItems(i).AlternateSalesTaxCode = sValue
                             iRet = objItem.nGetValue("PurchasesTaxClass$", sValue)
-                            If iRet <> 0 Then doc.LineItems(i).AlternatePurchaseTaxCode = sValue
+                            If iRet <> pcPVXFailure Then doc.LineItems(i).AlternatePurchaseTaxCode = sValue
                         End If
 
                     End If
@@ -188,25 +188,25 @@ Partial Public Class Functions
                     objItem = m_script.NewObject("ci_itemcode_svc", m_ss)
                     bCreated = True
                     iRet = objItem.nFind(doc.LineItems(i).Code)
-                    bFound = iRet <> 0
+                    bFound = iRet <> pcPVXFailure
 
                     If bFound = False Then
                         doc.LineItems(i).Code = doc.LineItems(i).Code.ToUpper
                         iRet = objItem.nFind(doc.LineItems(i).Code)
-                        bFound = iRet <> 0
+                        bFound = iRet <> pcPVXFailure
                     End If
 
                     iRet = objItem.nGetValue(sUseIn, sValue)
-                    If iRet <> 0 Then bUsable = sValue = "Y"
+                    If iRet <> pcPVXFailure Then bUsable = sValue = "Y"
 
                     If bUsable = False Then
                         iRet = objItem.nGetValue(sUseIn, sValue)
                     End If
-                    If iRet <> 0 Then bUsable = sValue = "Y"
+                    If iRet <> pcPVXFailure Then bUsable = sValue = "Y"
 
                     iRet = objItem.nGetValue("UseInPO$", sValue)
 
-                    If iRet <> 0 Then
+                    If iRet <> pcPVXFailure Then
                         bPurchasable = sValue = "Y"
                     End If
 

@@ -96,7 +96,7 @@ Partial Public Class Functions
 
             ' A new number is requested only when sDocNo is empty or "-1". The value in sDocNo
             ' after that call is the key given to nSetKey.
-            If Not (lRtnStatus = 0) And _
+            If Not (lRtnStatus = pcPVXFailure) And _
               ((String.IsNullOrEmpty(sDocNo)) Or (String.Compare(sDocNo, "-1", True) = 0)) Then
                 lRtnStatus = objPurchaseOrder.nGetNextPurchaseOrderNo(sDocNo)
             End If
@@ -218,7 +218,7 @@ Partial Public Class Functions
 
             ' TermsCode$ is set only when the document has one; otherwise the field keeps what
             ' the object already holds.
-            If Not (lRtnStatus = 0) And Not (String.IsNullOrEmpty(doc.TermsCodePurchase)) Then
+            If Not (lRtnStatus = pcPVXFailure) And Not (String.IsNullOrEmpty(doc.TermsCodePurchase)) Then
                 lRtnStatus = objPurchaseOrder.nSetValue("TermsCode$", doc.TermsCodePurchase)
             End If
 
@@ -235,7 +235,7 @@ Partial Public Class Functions
 
             ' The optional leading comment line is added before any item line, so it is first
             ' on the order.
-            If Not (lRtnStatus = 0) And bFirstLineComment Then
+            If Not (lRtnStatus = pcPVXFailure) And bFirstLineComment Then
                 objPurchaseOrder.oLines().nAddLine()
 
                 If lRtnStatus Then
@@ -404,14 +404,14 @@ Partial Public Class Functions
                     End Select
                     ' The first failed call ends the loop, leaving later lines untransferred;
                     ' the zero status then reaches the throw below.
-                    If lRtnStatus = 0 Then
+                    If lRtnStatus = pcPVXFailure Then
                         Exit For
                     End If
                 Next
             End If
 
             ' ShipVia$ is likewise set only when a code is present.
-            If Not (lRtnStatus = 0) And Not (String.IsNullOrEmpty(doc.ShipViaCode)) Then
+            If Not (lRtnStatus = pcPVXFailure) And Not (String.IsNullOrEmpty(doc.ShipViaCode)) Then
                 lRtnStatus = objPurchaseOrder.nSetValue("ShipVia$", doc.ShipViaCode)
             End If
 
@@ -442,7 +442,7 @@ Partial Public Class Functions
 
             ' Any zero status ends up here. The exception is handled by this method's own
             ' Catch, so the caller gets False unless ErrorHandler throws.
-            If lRtnStatus = 0 Then
+            If lRtnStatus = pcPVXFailure Then
                 Throw New System.ApplicationException("An error occurred creating the P/O Purchase Order document in " & "Sage MAS.")
             Else
                 bvSuccess = True

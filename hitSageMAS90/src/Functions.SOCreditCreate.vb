@@ -49,7 +49,7 @@ Partial Public Class Functions
             End If
             ' A number is generated only when the caller gave none. Because sDocNo is ByRef, the
             ' caller gets the generated number back.
-            If (iAPI <> 0) And (String.IsNullOrEmpty(sDocNo)) Then iAPI = objARCreditMemoBus.nGetNextInvoiceNo(sDocNo)
+            If (iAPI <> pcPVXFailure) And (String.IsNullOrEmpty(sDocNo)) Then iAPI = objARCreditMemoBus.nGetNextInvoiceNo(sDocNo)
             ' This is assigned even if an earlier call failed, so it can hold an empty or unused
             ' number.
             doc.SageSalesDocNo = sDocNo
@@ -102,7 +102,7 @@ Partial Public Class Functions
             If iAPI Then iAPI = objARCreditMemoBus.nSetValue("FOB$", Left(doc.FOB, 15))
             ' Terms are sent only when the customer's terms are not to be used and the document
             ' has a terms code.
-            If Not bUseSageCustomerTermsCode Then If (iAPI <> 0) And (Not String.IsNullOrEmpty(doc.TermsCodeSales)) Then iAPI = objARCreditMemoBus.nSetValue("TermsCode$", doc.TermsCodeSales)
+            If Not bUseSageCustomerTermsCode Then If (iAPI <> pcPVXFailure) And (Not String.IsNullOrEmpty(doc.TermsCodeSales)) Then iAPI = objARCreditMemoBus.nSetValue("TermsCode$", doc.TermsCodeSales)
             If iAPI Then iAPI = objARCreditMemoBus.nSetValue("Comment$", Left(doc.SalesNotes01, 30))
 
             ' The 17-character cap applies after the extension is appended. For example, fax
@@ -111,16 +111,16 @@ Partial Public Class Functions
             If iAPI Then iAPI = objARCreditMemoBus.nSetValue("FaxNo$", Left(doc.ContactAddress.Fax & IIf(String.IsNullOrEmpty(doc.ContactAddress.FaxExt), "", " x" & doc.ContactAddress.FaxExt), 17))
             If iAPI Then iAPI = objARCreditMemoBus.nSetValue("ConfirmTo$", Left(doc.ContactAddress.FullName, 30))
             If iAPI Then iAPI = objARCreditMemoBus.nSetValue("EmailAddress$", Left(doc.ContactAddress.Email, 50))
-            If (iAPI <> 0) And (Not String.IsNullOrEmpty(doc.SoldByDivision)) Then iAPI = objARCreditMemoBus.nSetValue("SalespersonDivisionNo$", doc.SoldByDivision)
-            If (iAPI <> 0) And (Not String.IsNullOrEmpty(doc.SoldByCode)) Then iAPI = objARCreditMemoBus.nSetValue("SalespersonNo$", doc.SoldByCode)
+            If (iAPI <> pcPVXFailure) And (Not String.IsNullOrEmpty(doc.SoldByDivision)) Then iAPI = objARCreditMemoBus.nSetValue("SalespersonDivisionNo$", doc.SoldByDivision)
+            If (iAPI <> pcPVXFailure) And (Not String.IsNullOrEmpty(doc.SoldByCode)) Then iAPI = objARCreditMemoBus.nSetValue("SalespersonNo$", doc.SoldByCode)
 
             'The tax schedule is always transferred, even when blank, so that a non-taxable document does not go out as taxable
             If iAPI Then iAPI = objARCreditMemoBus.nSetValue("TaxSchedule$", sTaxScheduleCode)
-            If (iAPI <> 0) And (Not String.IsNullOrEmpty(doc.DueDate)) Then iAPI = objARCreditMemoBus.nSetValue("InvoiceDueDate$", m_ss.sGetFormattedDate(CStr(doc.DueDate)))
+            If (iAPI <> pcPVXFailure) And (Not String.IsNullOrEmpty(doc.DueDate)) Then iAPI = objARCreditMemoBus.nSetValue("InvoiceDueDate$", m_ss.sGetFormattedDate(CStr(doc.DueDate)))
 
             ' Added before the item loop so it becomes the first line. The result of nAddLine is
             ' not checked.
-            If (iAPI <> 0) And (bFirstLineComment) Then
+            If (iAPI <> pcPVXFailure) And (bFirstLineComment) Then
                 objARCreditMemoBus.oLines.nAddLine()
                 If iAPI Then iAPI = objARCreditMemoBus.oLines.nSetValue("ItemCode$", sFirstLineCommentCode)
                 If iAPI Then iAPI = objARCreditMemoBus.oLines.nSetValue("CommentText$", Left(sFirstLineCommentText, 2048))
@@ -266,7 +266,7 @@ Partial Public Class Functions
                     End Select
                     ' A failure leaves iAPI at 0. The later header steps are then skipped and the
                     ' exception below is raised.
-                    If iAPI = 0 Then Exit For
+                    If iAPI = pcPVXFailure Then Exit For
                 Next i
             End If
 
@@ -293,11 +293,11 @@ Partial Public Class Functions
             End If
 
             'Add in any total discount...
-            If (iAPI <> 0) And (doc.NetPrice <> 0) Then iAPI = objARCreditMemoBus.nSetValue("DiscountRate", fTotalDiscount / (doc.NetPrice + fTotalDiscount) * 100)
+            If (iAPI <> pcPVXFailure) And (doc.NetPrice <> 0) Then iAPI = objARCreditMemoBus.nSetValue("DiscountRate", fTotalDiscount / (doc.NetPrice + fTotalDiscount) * 100)
             ' Written even when both summary flags are off, in which case it is 0.
             If iAPI Then iAPI = objARCreditMemoBus.nSetValue("DiscountAmt", fTotalDiscount)
 
-            If (iAPI <> 0) And (Not String.IsNullOrEmpty(doc.ShipViaCode)) Then iAPI = objARCreditMemoBus.nSetValue("ShipVia$", doc.ShipViaCode)
+            If (iAPI <> pcPVXFailure) And (Not String.IsNullOrEmpty(doc.ShipViaCode)) Then iAPI = objARCreditMemoBus.nSetValue("ShipVia$", doc.ShipViaCode)
             If iAPI Then iAPI = objARCreditMemoBus.nSetValue("FreightAmt", doc.CarriageSales)
 
             'Write any Override fields...
@@ -323,7 +323,7 @@ Partial Public Class Functions
 
             ' Turns any zero result into an exception, so the caller gets False and Sage's last
             ' error message.
-            If iAPI = 0 Then Throw New ApplicationException("An error occurred creating the S/O Credit document in Sage MAS.")
+            If iAPI = pcPVXFailure Then Throw New ApplicationException("An error occurred creating the S/O Credit document in Sage MAS.")
 
             bSuccess = True
 

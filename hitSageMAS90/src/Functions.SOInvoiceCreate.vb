@@ -87,7 +87,7 @@ Partial Public Class Functions
 
 			' A blank sDocNo is filled by nGetNextInvoiceNo. Because sDocNo is ByRef, the
 			' caller also receives the new number.
-			If lRetCode <> 0 And String.IsNullOrEmpty(sDocNo) Then
+			If lRetCode <> pcPVXFailure And String.IsNullOrEmpty(sDocNo) Then
 				'Get the next available document number
 				lRetCode = oBus.nGetNextInvoiceNo(sDocNo)
 			End If
@@ -151,7 +151,7 @@ Partial Public Class Functions
 
 			' The terms code is written only when Sage terms are not requested and the
 			' document has a code. Otherwise the business object's value stays.
-			If Not bUseSageCustomerTermsCode AndAlso (lRetCode <> 0 And Not String.IsNullOrEmpty(doc.TermsCodeSales)) Then lRetCode = oBus.nSetValue("TermsCode$", doc.TermsCodeSales)
+			If Not bUseSageCustomerTermsCode AndAlso (lRetCode <> pcPVXFailure And Not String.IsNullOrEmpty(doc.TermsCodeSales)) Then lRetCode = oBus.nSetValue("TermsCode$", doc.TermsCodeSales)
 
 			If lRetCode Then lRetCode = oBus.nSetValue("Comment$", Left(doc.SalesNotes01, 30))
 
@@ -163,16 +163,16 @@ Partial Public Class Functions
 
 			If lRetCode Then lRetCode = oBus.nSetValue("EmailAddress$", Left(doc.ContactAddress.Email, 50))
 
-			If lRetCode <> 0 And Not String.IsNullOrEmpty(doc.SoldByDivision) Then lRetCode = oBus.nSetValue("SalespersonDivisionNo$", doc.SoldByDivision)
+			If lRetCode <> pcPVXFailure And Not String.IsNullOrEmpty(doc.SoldByDivision) Then lRetCode = oBus.nSetValue("SalespersonDivisionNo$", doc.SoldByDivision)
 
-			If lRetCode <> 0 And Not String.IsNullOrEmpty(doc.SoldByCode) Then lRetCode = oBus.nSetValue("SalespersonNo$", doc.SoldByCode)
+			If lRetCode <> pcPVXFailure And Not String.IsNullOrEmpty(doc.SoldByCode) Then lRetCode = oBus.nSetValue("SalespersonNo$", doc.SoldByCode)
 
 			If lRetCode Then lRetCode = oBus.nSetValue("TaxSchedule$", sTaxScheduleCode)
 
-			If lRetCode <> 0 And Not String.IsNullOrEmpty(CStr(doc.DueDate)) Then lRetCode = oBus.nSetValue("InvoiceDueDate$", m_ss.sGetFormattedDate(CStr(doc.DueDate)))
+			If lRetCode <> pcPVXFailure And Not String.IsNullOrEmpty(CStr(doc.DueDate)) Then lRetCode = oBus.nSetValue("InvoiceDueDate$", m_ss.sGetFormattedDate(CStr(doc.DueDate)))
 
 			' Written before any document line, so it becomes the first line of the invoice.
-			If lRetCode <> 0 And bFirstLineComment Then
+			If lRetCode <> pcPVXFailure And bFirstLineComment Then
 				oBus.oLines.nAddLine()
 				If lRetCode Then lRetCode = oBus.oLines.nSetValue("ItemCode$", sFirstLineCommentCode)
 				If lRetCode Then lRetCode = oBus.oLines.nSetValue("CommentText$", Left(sFirstLineCommentText, 2048))
@@ -331,7 +331,7 @@ Partial Public Class Functions
 					End Select
 
 					' A failed line stops the loop, so no later lines are attempted.
-					If lRetCode = 0 Then Exit For
+					If lRetCode = pcPVXFailure Then Exit For
 				Next
 			End If
 
@@ -348,11 +348,11 @@ Partial Public Class Functions
 
 			' Example: NetPrice 85 with totalDiscount 15 gives 15 / (85 + 15) * 100 = 15. The
 			' rate is skipped when NetPrice is 0.
-			If lRetCode <> 0 And doc.NetPrice <> 0 Then lRetCode = oBus.nSetValue("DiscountRate", totalDiscount / (doc.NetPrice + totalDiscount) * 100)
+			If lRetCode <> pcPVXFailure And doc.NetPrice <> 0 Then lRetCode = oBus.nSetValue("DiscountRate", totalDiscount / (doc.NetPrice + totalDiscount) * 100)
 
 			If lRetCode Then lRetCode = oBus.nSetValue("DiscountAmt", totalDiscount)
 
-			If lRetCode <> 0 And Not String.IsNullOrEmpty(doc.ShipViaCode) Then lRetCode = oBus.nSetValue("ShipVia$", doc.ShipViaCode)
+			If lRetCode <> pcPVXFailure And Not String.IsNullOrEmpty(doc.ShipViaCode) Then lRetCode = oBus.nSetValue("ShipVia$", doc.ShipViaCode)
 
 			If lRetCode Then lRetCode = oBus.nSetValue("FreightAmt", doc.CarriageSales)
 
@@ -382,7 +382,7 @@ Partial Public Class Functions
 
 			' Any zero return becomes an exception, so the catch reports it and the function
 			' returns False.
-			If lRetCode = 0 Then Throw New ApplicationException("An error occurred creating the S/O Invoice document in Sage MAS.")
+			If lRetCode = pcPVXFailure Then Throw New ApplicationException("An error occurred creating the S/O Invoice document in Sage MAS.")
 
 			bReturnCode = True
 

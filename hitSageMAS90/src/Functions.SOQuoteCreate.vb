@@ -286,7 +286,7 @@ Partial Public Class Functions
 
                     End Select
                     ' A failed line stops the loop, so no later lines are attempted.
-                    If nError = 0 Then Exit For
+                    If nError = pcPVXFailure Then Exit For
 
                 Next
             End If
@@ -344,7 +344,7 @@ Partial Public Class Functions
             If nError Then nError = oSalesOrder.nWrite()
 
             'This SageMAS90 Function has failed so throw an error
-            If nError = 0 Then Throw New ApplicationException("An error occurred creating the S/O Quote document in Sage MAS.")
+            If nError = pcPVXFailure Then Throw New ApplicationException("An error occurred creating the S/O Quote document in Sage MAS.")
             bRet = True
         Catch ex As Exception
             Dim sErr As String = "Fatal Error creating S/O Quote in Sage MAS."

@@ -47,10 +47,10 @@ Partial Public Class Functions
             Dim sTaxClass As String
 
             'Set module and date
-            If iRet <> 0 Then iRet = m_ss.nSetDate("S/O", m_moduleDate)
-            If iRet <> 0 Then iRet = m_ss.nSetModule("S/O")
+            If iRet <> pcPVXFailure Then iRet = m_ss.nSetDate("S/O", m_moduleDate)
+            If iRet <> pcPVXFailure Then iRet = m_ss.nSetModule("S/O")
 
-            If iRet <> 0 Then
+            If iRet <> pcPVXFailure Then
                 'Load S/O Sales Order screen
                 iTask = m_ss.nLookupTask("SO_SalesOrder_ui")
                 ' The task is selected before the business object is created.
@@ -62,7 +62,7 @@ Partial Public Class Functions
             End If
 
             'Get next order number - can be overridden
-            If iRet <> 0 And String.IsNullOrEmpty(sDocNo) Then
+            If iRet <> pcPVXFailure And String.IsNullOrEmpty(sDocNo) Then
                 ' sDocNo is ByRef. The generated number goes back to the caller and is also the
                 ' key for both writes.
                 iRet = oSalesOrder.nGetNextSalesOrderNo(sDocNo)
@@ -71,13 +71,13 @@ Partial Public Class Functions
             doc.SageSalesDocNo = sDocNo
 
             'Set order number - includes leading zeros
-            If iRet <> 0 Then iRet = oSalesOrder.nSetKey(sDocNo)
+            If iRet <> pcPVXFailure Then iRet = oSalesOrder.nSetKey(sDocNo)
 
             'Order type
-            If iRet <> 0 Then iRet = oSalesOrder.nSetValue("OrderType$", "S")
+            If iRet <> pcPVXFailure Then iRet = oSalesOrder.nSetValue("OrderType$", "S")
             'The S/O requires the Sage Division and Customer codes to create the order. If there is no customer record, don't try and create one here. The customer will need to be manually created.
-            If iRet <> 0 Then iRet = oSalesOrder.nSetValue("ARDivisionNo$", doc.ContactAddress.CompanyDivision)
-            If iRet <> 0 Then iRet = oSalesOrder.nSetValue("CustomerNo$", doc.ContactAddress.CompanyAccount)
+            If iRet <> pcPVXFailure Then iRet = oSalesOrder.nSetValue("ARDivisionNo$", doc.ContactAddress.CompanyDivision)
+            If iRet <> pcPVXFailure Then iRet = oSalesOrder.nSetValue("CustomerNo$", doc.ContactAddress.CompanyAccount)
 
             'Custom field overrides, not part of the post document SQL transaction
             If (doc.NumOverridesSales > 0) Then
@@ -88,7 +88,7 @@ Partial Public Class Functions
                 For i = doc.OverrideFieldsSales.GetLowerBound(0) To doc.OverrideFieldsSales.GetUpperBound(0)
                     If doc.OverridePresSales(i) = True Then
                         If Not String.IsNullOrEmpty(doc.OverrideFieldsSales(i)) Then
-                            If iRet <> 0 Then iRet = oSalesOrder.nSetValue(doc.OverrideFieldsSales(i), Left(doc.OverrideValuesSales(i), 30))
+                            If iRet <> pcPVXFailure Then iRet = oSalesOrder.nSetValue(doc.OverrideFieldsSales(i), Left(doc.OverrideValuesSales(i), 30))
                         End If
                     End If
                 Next
@@ -96,67 +96,67 @@ Partial Public Class Functions
 
             ' Left returns "" for a Nothing field, so missing document values send empty strings
             ' instead of failing. The lengths here match the field sizes used in this method.
-            If iRet <> 0 Then iRet = oSalesOrder.nSetValue("CustomerPONo$", Left(doc.CustomerPO, 15))
+            If iRet <> pcPVXFailure Then iRet = oSalesOrder.nSetValue("CustomerPONo$", Left(doc.CustomerPO, 15))
 
-            If iRet <> 0 Then iRet = oSalesOrder.nSetValue("OrderDate$", m_ss.sGetFormattedDate(doc.DocumentDate))
+            If iRet <> pcPVXFailure Then iRet = oSalesOrder.nSetValue("OrderDate$", m_ss.sGetFormattedDate(doc.DocumentDate))
 
             ' The ship expire date is set only when a due date exists.
-            If iRet <> 0 And Not String.IsNullOrEmpty(doc.DueDate) Then iRet = oSalesOrder.nSetValue("ShipExpireDate$", m_ss.sGetFormattedDate(doc.DueDate))
+            If iRet <> pcPVXFailure And Not String.IsNullOrEmpty(doc.DueDate) Then iRet = oSalesOrder.nSetValue("ShipExpireDate$", m_ss.sGetFormattedDate(doc.DueDate))
 
             'Billing address
             If Not doc.ContactAddress.AddressFromSage Then
-                If iRet <> 0 Then iRet = oSalesOrder.nSetValue("BillToName$", Left(doc.ContactAddress.CompanyName, 30))
-                If iRet <> 0 Then iRet = oSalesOrder.nSetValue("BillToAddress1$", Left(doc.ContactAddress.Address1, 30))
-                If iRet <> 0 Then iRet = oSalesOrder.nSetValue("BillToAddress2$", Left(doc.ContactAddress.Address2, 30))
-                If iRet <> 0 Then iRet = oSalesOrder.nSetValue("BillToAddress3$", Left(doc.ContactAddress.Address3, 30))
-                If iRet <> 0 Then iRet = oSalesOrder.nSetValue("BillToCity$", Left(doc.ContactAddress.Address4, 20))
-                If iRet <> 0 Then iRet = oSalesOrder.nSetValue("BillToState$", doc.ContactAddress.Address5)
-                If iRet <> 0 Then iRet = oSalesOrder.nSetValue("BillToZipCode$", doc.ContactAddress.Postcode)
-                If iRet <> 0 Then iRet = oSalesOrder.nSetValue("BillToCountryCode$", doc.ContactAddress.CountryCode)
+                If iRet <> pcPVXFailure Then iRet = oSalesOrder.nSetValue("BillToName$", Left(doc.ContactAddress.CompanyName, 30))
+                If iRet <> pcPVXFailure Then iRet = oSalesOrder.nSetValue("BillToAddress1$", Left(doc.ContactAddress.Address1, 30))
+                If iRet <> pcPVXFailure Then iRet = oSalesOrder.nSetValue("BillToAddress2$", Left(doc.ContactAddress.Address2, 30))
+                If iRet <> pcPVXFailure Then iRet = oSalesOrder.nSetValue("BillToAddress3$", Left(doc.ContactAddress.Address3, 30))
+                If iRet <> pcPVXFailure Then iRet = oSalesOrder.nSetValue("BillToCity$", Left(doc.ContactAddress.Address4, 20))
+                If iRet <> pcPVXFailure Then iRet = oSalesOrder.nSetValue("BillToState$", doc.ContactAddress.Address5)
+                If iRet <> pcPVXFailure Then iRet = oSalesOrder.nSetValue("BillToZipCode$", doc.ContactAddress.Postcode)
+                If iRet <> pcPVXFailure Then iRet = oSalesOrder.nSetValue("BillToCountryCode$", doc.ContactAddress.CountryCode)
             End If
 
             'Shipping address
             If Not doc.ContactDelAddress.AddressFromSage Then
-                If iRet <> 0 Then iRet = oSalesOrder.nSetValue("ShipToName$", Left(doc.ContactDelAddress.CompanyName, 30))
-                If iRet <> 0 Then iRet = oSalesOrder.nSetValue("ShipToAddress1$", Left(doc.ContactDelAddress.Address1, 30))
-                If iRet <> 0 Then iRet = oSalesOrder.nSetValue("ShipToAddress2$", Left(doc.ContactDelAddress.Address2, 30))
-                If iRet <> 0 Then iRet = oSalesOrder.nSetValue("ShipToAddress3$", Left(doc.ContactDelAddress.Address3, 30))
-                If iRet <> 0 Then iRet = oSalesOrder.nSetValue("ShipToCity$", Left(doc.ContactDelAddress.Address4, 20))
-                If iRet <> 0 Then iRet = oSalesOrder.nSetValue("ShipToState$", doc.ContactDelAddress.Address5)
-                If iRet <> 0 Then iRet = oSalesOrder.nSetValue("ShipToZipCode$", doc.ContactDelAddress.Postcode)
-                If iRet <> 0 Then iRet = oSalesOrder.nSetValue("ShipToCountryCode$", doc.ContactDelAddress.CountryCode)
+                If iRet <> pcPVXFailure Then iRet = oSalesOrder.nSetValue("ShipToName$", Left(doc.ContactDelAddress.CompanyName, 30))
+                If iRet <> pcPVXFailure Then iRet = oSalesOrder.nSetValue("ShipToAddress1$", Left(doc.ContactDelAddress.Address1, 30))
+                If iRet <> pcPVXFailure Then iRet = oSalesOrder.nSetValue("ShipToAddress2$", Left(doc.ContactDelAddress.Address2, 30))
+                If iRet <> pcPVXFailure Then iRet = oSalesOrder.nSetValue("ShipToAddress3$", Left(doc.ContactDelAddress.Address3, 30))
+                If iRet <> pcPVXFailure Then iRet = oSalesOrder.nSetValue("ShipToCity$", Left(doc.ContactDelAddress.Address4, 20))
+                If iRet <> pcPVXFailure Then iRet = oSalesOrder.nSetValue("ShipToState$", doc.ContactDelAddress.Address5)
+                If iRet <> pcPVXFailure Then iRet = oSalesOrder.nSetValue("ShipToZipCode$", doc.ContactDelAddress.Postcode)
+                If iRet <> pcPVXFailure Then iRet = oSalesOrder.nSetValue("ShipToCountryCode$", doc.ContactDelAddress.CountryCode)
             End If
 
 
-            If iRet <> 0 Then iRet = oSalesOrder.nSetValue("FOB$", Left(doc.FOB, 15))
+            If iRet <> pcPVXFailure Then iRet = oSalesOrder.nSetValue("FOB$", Left(doc.FOB, 15))
             If Not bUseSageCustomerTermsCode Then
                 ' The terms code is sent only when one is given and Sage customer terms are not
                 ' requested.
-                If iRet <> 0 And Not String.IsNullOrEmpty(doc.TermsCodeSales) Then iRet = oSalesOrder.nSetValue("TermsCode$", doc.TermsCodeSales)
+                If iRet <> pcPVXFailure And Not String.IsNullOrEmpty(doc.TermsCodeSales) Then iRet = oSalesOrder.nSetValue("TermsCode$", doc.TermsCodeSales)
             End If
-            If iRet <> 0 Then iRet = oSalesOrder.nSetValue("Comment$", Left(doc.SalesNotes01, 30))
+            If iRet <> pcPVXFailure Then iRet = oSalesOrder.nSetValue("Comment$", Left(doc.SalesNotes01, 30))
             ' The extension is added only when present, for example "0123456789" with "45" gives
             ' "0123456789 x45". The result is then cut to 17 characters.
-            If iRet <> 0 Then iRet = oSalesOrder.nSetValue("FaxNo$", Left(doc.ContactAddress.Fax & IIf(String.IsNullOrEmpty(doc.ContactAddress.FaxExt), "", " x" & doc.ContactAddress.FaxExt), 17))
-            If iRet <> 0 Then iRet = oSalesOrder.nSetValue("ConfirmTo$", Left(doc.ContactAddress.FullName, 30))
-            If iRet <> 0 Then iRet = oSalesOrder.nSetValue("EmailAddress$", Left(doc.ContactAddress.Email, 50))
+            If iRet <> pcPVXFailure Then iRet = oSalesOrder.nSetValue("FaxNo$", Left(doc.ContactAddress.Fax & IIf(String.IsNullOrEmpty(doc.ContactAddress.FaxExt), "", " x" & doc.ContactAddress.FaxExt), 17))
+            If iRet <> pcPVXFailure Then iRet = oSalesOrder.nSetValue("ConfirmTo$", Left(doc.ContactAddress.FullName, 30))
+            If iRet <> pcPVXFailure Then iRet = oSalesOrder.nSetValue("EmailAddress$", Left(doc.ContactAddress.Email, 50))
             ' The salesperson fields are left unset when the document has no value.
-            If iRet <> 0 And Not String.IsNullOrEmpty(doc.SoldByDivision) Then iRet = oSalesOrder.nSetValue("SalespersonDivisionNo$", doc.SoldByDivision)
-            If iRet <> 0 And Not String.IsNullOrEmpty(doc.SoldByCode) Then iRet = oSalesOrder.nSetValue("SalespersonNo$", doc.SoldByCode)
+            If iRet <> pcPVXFailure And Not String.IsNullOrEmpty(doc.SoldByDivision) Then iRet = oSalesOrder.nSetValue("SalespersonDivisionNo$", doc.SoldByDivision)
+            If iRet <> pcPVXFailure And Not String.IsNullOrEmpty(doc.SoldByCode) Then iRet = oSalesOrder.nSetValue("SalespersonNo$", doc.SoldByCode)
 
-            If iRet <> 0 Then iRet = oSalesOrder.nSetValue("TaxSchedule$", sTaxCode)
+            If iRet <> pcPVXFailure Then iRet = oSalesOrder.nSetValue("TaxSchedule$", sTaxCode)
 
             'Add comment line at start if needed
-            If iRet <> 0 And bFirstLineComment Then
+            If iRet <> pcPVXFailure And bFirstLineComment Then
                 ' The optional first comment line is added before the loop so it becomes the first
                 ' line of the order.
                 oSalesOrder.oLines.nAddLine()
-                If iRet <> 0 Then iRet = oSalesOrder.oLines.nSetValue("ItemCode$", sFirstLineCommentCode)
-                If iRet <> 0 Then iRet = oSalesOrder.oLines.nSetValue("CommentText$", Left(sFirstLineCommentText, 2048))
-                If iRet <> 0 Then iRet = oSalesOrder.oLines.nWrite()
+                If iRet <> pcPVXFailure Then iRet = oSalesOrder.oLines.nSetValue("ItemCode$", sFirstLineCommentCode)
+                If iRet <> pcPVXFailure Then iRet = oSalesOrder.oLines.nSetValue("CommentText$", Left(sFirstLineCommentText, 2048))
+                If iRet <> pcPVXFailure Then iRet = oSalesOrder.oLines.nWrite()
             End If
             'Lines
-            If iRet <> 0 Then
+            If iRet <> pcPVXFailure Then
                 For i = 0 To doc.NumLineItems - 1
                     Select Case doc.LineItems(i).LineType
                         Case hitLineType.ProductService
@@ -179,23 +179,23 @@ Partial Public Class Functions
                             If bInclude Then
 
                                 oSalesOrder.oLines.nAddLine()
-                                If iRet <> 0 Then iRet = oSalesOrder.oLines.nSetValue("ItemCode$", doc.LineItems(i).Code)
-                                If iRet <> 0 Then iRet = oSalesOrder.oLines.nSetValue("QuantityOrdered", doc.LineItems(i).Quantity)
-                                If iRet <> 0 Then iRet = oSalesOrder.oLines.nSetValue("ItemCodeDesc$", Left(doc.LineItems(i).ShortNameSales, 30))
-                                If iRet <> 0 Then iRet = oSalesOrder.oLines.nSetValue("CommentText$", Left(doc.LineItems(i).LongNameSales, 2048))
+                                If iRet <> pcPVXFailure Then iRet = oSalesOrder.oLines.nSetValue("ItemCode$", doc.LineItems(i).Code)
+                                If iRet <> pcPVXFailure Then iRet = oSalesOrder.oLines.nSetValue("QuantityOrdered", doc.LineItems(i).Quantity)
+                                If iRet <> pcPVXFailure Then iRet = oSalesOrder.oLines.nSetValue("ItemCodeDesc$", Left(doc.LineItems(i).ShortNameSales, 30))
+                                If iRet <> pcPVXFailure Then iRet = oSalesOrder.oLines.nSetValue("CommentText$", Left(doc.LineItems(i).LongNameSales, 2048))
                                 If Not bUseSageProductTaxClass Then
                                     ' The alternate tax code is chosen by bUseAlternateCost, not
                                     ' by bUseAlternatePrice.
                                     sTaxClass = CStr(IIf(bUseAlternateCost, doc.LineItems(i).AlternateSalesTaxCode, doc.LineItems(i).TaxCode))
-                                    If iRet <> 0 Then iRet = oSalesOrder.oLines.nSetValue("TaxClass$", sTaxClass)
+                                    If iRet <> pcPVXFailure Then iRet = oSalesOrder.oLines.nSetValue("TaxClass$", sTaxClass)
                                 End If
 
                                 ' These flags are set before UnitCost and UnitPrice so the
                                 ' supplied values are used for the line.
-                                If iRet <> 0 Then iRet = oSalesOrder.oLines.nSetValue("PriceOverridden$", "Y")
-                                If iRet <> 0 Then iRet = oSalesOrder.oLines.nSetValue("CostOverridden$", "Y")
-                                If iRet <> 0 Then iRet = oSalesOrder.oLines.nSetValue("Discount$", "Y")
-                                If iRet <> 0 Then
+                                If iRet <> pcPVXFailure Then iRet = oSalesOrder.oLines.nSetValue("PriceOverridden$", "Y")
+                                If iRet <> pcPVXFailure Then iRet = oSalesOrder.oLines.nSetValue("CostOverridden$", "Y")
+                                If iRet <> pcPVXFailure Then iRet = oSalesOrder.oLines.nSetValue("Discount$", "Y")
+                                If iRet <> pcPVXFailure Then
                                     fUnitCost = IIf(bUseAlternateCost, doc.LineItems(i).AlternateUnitCost, doc.LineItems(i).UnitCost)
                                     fUnitPrice = IIf(bUseAlternatePrice, doc.LineItems(i).AlternateUnitPrice, doc.LineItems(i).UnitPrice)
                                     ' For credit notes both cost and price are negated, for
@@ -205,7 +205,7 @@ Partial Public Class Functions
                                         fUnitPrice = -fUnitPrice
                                     End If
                                     iRet = oSalesOrder.oLines.nSetValue("UnitCost", fUnitCost)
-                                    If iRet <> 0 Then iRet = oSalesOrder.oLines.nSetValue("UnitPrice", fUnitPrice)
+                                    If iRet <> pcPVXFailure Then iRet = oSalesOrder.oLines.nSetValue("UnitPrice", fUnitPrice)
                                 End If
                                 ' Line overrides come after all fixed fields, so an override that
                                 ' names UnitPrice, TaxClass or another field replaces the value
@@ -216,14 +216,14 @@ Partial Public Class Functions
                                     For j = doc.LineItems(i).OverrideFieldsSales.GetLowerBound(0) To doc.LineItems(i).OverrideFieldsSales.GetUpperBound(0)
                                         If Not String.IsNullOrEmpty(doc.LineItems(i).OverrideFieldsSales(j)) Then
                                             If String.Compare(Right(doc.LineItems(i).OverrideFieldsSales(j), 1), "$", True) = 0 Then
-                                                If iRet <> 0 Then iRet = oSalesOrder.oLines.nSetValue(doc.LineItems(i).OverrideFieldsSales(j), doc.LineItems(i).OverrideValuesSales(j))
+                                                If iRet <> pcPVXFailure Then iRet = oSalesOrder.oLines.nSetValue(doc.LineItems(i).OverrideFieldsSales(j), doc.LineItems(i).OverrideValuesSales(j))
                                             Else
-                                                If iRet <> 0 Then iRet = oSalesOrder.oLines.nSetValue(doc.LineItems(i).OverrideFieldsSales(j), CSng(doc.LineItems(i).OverrideValuesSales(j)))
+                                                If iRet <> pcPVXFailure Then iRet = oSalesOrder.oLines.nSetValue(doc.LineItems(i).OverrideFieldsSales(j), CSng(doc.LineItems(i).OverrideValuesSales(j)))
                                             End If
                                         End If
                                     Next
                                 End If
-                                If iRet <> 0 Then iRet = oSalesOrder.oLines.nWrite
+                                If iRet <> pcPVXFailure Then iRet = oSalesOrder.oLines.nWrite
 
                                 ' After the first write, only fields starting with "UDF_" are set
                                 ' a second time, and the line is written again. The second write
@@ -233,14 +233,14 @@ Partial Public Class Functions
                                         If Not String.IsNullOrEmpty(doc.LineItems(i).OverrideFieldsSales(j)) Then
                                             If String.Compare(Left(doc.LineItems(i).OverrideFieldsSales(j), 4), "UDF_", True) = 0 Then
                                                 If String.Compare(Right(doc.LineItems(i).OverrideFieldsSales(j), 1), "$", True) = 0 Then
-                                                    If iRet <> 0 Then iRet = oSalesOrder.oLines.nSetValue(doc.LineItems(i).OverrideFieldsSales(j), doc.LineItems(i).OverrideValuesSales(j))
+                                                    If iRet <> pcPVXFailure Then iRet = oSalesOrder.oLines.nSetValue(doc.LineItems(i).OverrideFieldsSales(j), doc.LineItems(i).OverrideValuesSales(j))
                                                 Else
-                                                    If iRet <> 0 Then iRet = oSalesOrder.oLines.nSetValue(doc.LineItems(i).OverrideFieldsSales(j), CSng(doc.LineItems(i).OverrideValuesSales(j)))
+                                                    If iRet <> pcPVXFailure Then iRet = oSalesOrder.oLines.nSetValue(doc.LineItems(i).OverrideFieldsSales(j), CSng(doc.LineItems(i).OverrideValuesSales(j)))
                                                 End If
                                             End If
                                         End If
                                     Next
-                                    If iRet <> 0 Then iRet = oSalesOrder.oLines.nWrite
+                                    If iRet <> pcPVXFailure Then iRet = oSalesOrder.oLines.nWrite
                                 End If
 
                             End If
@@ -250,9 +250,9 @@ Partial Public Class Functions
                                 oSalesOrder.oLines.nAddLine()
                                 ' Item code "/C" marks a comment line. Only ShortNameSales is sent
                                 ' as the text.
-                                If iRet <> 0 Then iRet = oSalesOrder.oLines.nSetValue("ItemCode$", "/C")
-                                If iRet <> 0 Then iRet = oSalesOrder.oLines.nSetValue("CommentText$", Left(doc.LineItems(i).ShortNameSales, 2048)) 'will truncate long comments line by line
-                                If iRet <> 0 Then iRet = oSalesOrder.oLines.nWrite()
+                                If iRet <> pcPVXFailure Then iRet = oSalesOrder.oLines.nSetValue("ItemCode$", "/C")
+                                If iRet <> pcPVXFailure Then iRet = oSalesOrder.oLines.nSetValue("CommentText$", Left(doc.LineItems(i).ShortNameSales, 2048)) 'will truncate long comments line by line
+                                If iRet <> pcPVXFailure Then iRet = oSalesOrder.oLines.nWrite()
                             End If
 
                         Case hitLineType.PercentCharge
@@ -260,47 +260,47 @@ Partial Public Class Functions
                             If Not doc.LineItems(i).Taxable Or Not bUseSummaryCharge Then
                                 'Charge
                                 oSalesOrder.oLines.nAddLine()
-                                If iRet <> 0 Then iRet = oSalesOrder.oLines.nSetValue("ItemCode$", doc.LineItems(i).Code)
-                                If iRet <> 0 Then iRet = oSalesOrder.oLines.nSetValue("SalesAcctKey$", doc.LineItems(i).SalesNominalCode)
-                                If iRet <> 0 Then iRet = oSalesOrder.oLines.nSetValue("ItemCodeDesc$", Left(doc.LineItems(i).ShortNameSales, 30))
-                                If iRet <> 0 Then iRet = oSalesOrder.oLines.nSetValue("CommentText$", Left(doc.LineItems(i).LongNameSales, 2048))
+                                If iRet <> pcPVXFailure Then iRet = oSalesOrder.oLines.nSetValue("ItemCode$", doc.LineItems(i).Code)
+                                If iRet <> pcPVXFailure Then iRet = oSalesOrder.oLines.nSetValue("SalesAcctKey$", doc.LineItems(i).SalesNominalCode)
+                                If iRet <> pcPVXFailure Then iRet = oSalesOrder.oLines.nSetValue("ItemCodeDesc$", Left(doc.LineItems(i).ShortNameSales, 30))
+                                If iRet <> pcPVXFailure Then iRet = oSalesOrder.oLines.nSetValue("CommentText$", Left(doc.LineItems(i).LongNameSales, 2048))
                                 If Not bUseSageProductTaxClass Then
-                                    If iRet <> 0 Then iRet = oSalesOrder.oLines.nSetValue("TaxClass$", doc.LineItems(i).TaxCode)
+                                    If iRet <> pcPVXFailure Then iRet = oSalesOrder.oLines.nSetValue("TaxClass$", doc.LineItems(i).TaxCode)
                                 End If
                                 If bChangeSign Then
                                     ' Charges and discounts send ExtensionAmt directly, with no
                                     ' quantity or unit price. The amount is negated for credit
                                     ' notes.
-                                    If iRet <> 0 Then iRet = oSalesOrder.oLines.nSetValue("ExtensionAmt", -CDbl(doc.LineItems(i).TotalPrice))
+                                    If iRet <> pcPVXFailure Then iRet = oSalesOrder.oLines.nSetValue("ExtensionAmt", -CDbl(doc.LineItems(i).TotalPrice))
                                 Else
-                                    If iRet <> 0 Then iRet = oSalesOrder.oLines.nSetValue("ExtensionAmt", CDbl(doc.LineItems(i).TotalPrice))
+                                    If iRet <> pcPVXFailure Then iRet = oSalesOrder.oLines.nSetValue("ExtensionAmt", CDbl(doc.LineItems(i).TotalPrice))
                                 End If
-                                If iRet <> 0 Then iRet = oSalesOrder.oLines.nWrite()
+                                If iRet <> pcPVXFailure Then iRet = oSalesOrder.oLines.nWrite()
                             End If
 
                         Case hitLineType.PercentDiscount
                             'Discount
                             If Not doc.LineItems(i).Taxable Or Not bUseSummaryDiscount Then
                                 oSalesOrder.oLines.nAddLine()
-                                If iRet <> 0 Then iRet = oSalesOrder.oLines.nSetValue("ItemCode$", doc.LineItems(i).Code)
-                                If iRet <> 0 Then iRet = oSalesOrder.oLines.nSetValue("SalesAcctKey$", doc.LineItems(i).SalesNominalCode)
-                                If iRet <> 0 Then iRet = oSalesOrder.oLines.nSetValue("ItemCodeDesc$", Left(doc.LineItems(i).ShortNameSales, 30))
-                                If iRet <> 0 Then iRet = oSalesOrder.oLines.nSetValue("CommentText$", Left(doc.LineItems(i).LongNameSales, 2048))
+                                If iRet <> pcPVXFailure Then iRet = oSalesOrder.oLines.nSetValue("ItemCode$", doc.LineItems(i).Code)
+                                If iRet <> pcPVXFailure Then iRet = oSalesOrder.oLines.nSetValue("SalesAcctKey$", doc.LineItems(i).SalesNominalCode)
+                                If iRet <> pcPVXFailure Then iRet = oSalesOrder.oLines.nSetValue("ItemCodeDesc$", Left(doc.LineItems(i).ShortNameSales, 30))
+                                If iRet <> pcPVXFailure Then iRet = oSalesOrder.oLines.nSetValue("CommentText$", Left(doc.LineItems(i).LongNameSales, 2048))
                                 If Not bUseSageProductTaxClass Then
-                                    If iRet <> 0 Then iRet = oSalesOrder.oLines.nSetValue("TaxClass$", doc.LineItems(i).TaxCode)
+                                    If iRet <> pcPVXFailure Then iRet = oSalesOrder.oLines.nSetValue("TaxClass$", doc.LineItems(i).TaxCode)
                                 End If
                                 If bChangeSign Then
-                                    If iRet <> 0 Then iRet = oSalesOrder.oLines.nSetValue("ExtensionAmt", -CDbl(doc.LineItems(i).TotalPrice))
+                                    If iRet <> pcPVXFailure Then iRet = oSalesOrder.oLines.nSetValue("ExtensionAmt", -CDbl(doc.LineItems(i).TotalPrice))
                                 Else
-                                    If iRet <> 0 Then iRet = oSalesOrder.oLines.nSetValue("ExtensionAmt", CDbl(doc.LineItems(i).TotalPrice))
+                                    If iRet <> pcPVXFailure Then iRet = oSalesOrder.oLines.nSetValue("ExtensionAmt", CDbl(doc.LineItems(i).TotalPrice))
                                 End If
-                                If iRet <> 0 Then iRet = oSalesOrder.oLines.nWrite()
+                                If iRet <> pcPVXFailure Then iRet = oSalesOrder.oLines.nWrite()
                             End If
 
                     End Select
 
                     ' The first failed call ends the line loop, so no further lines are added.
-                    If iRet = 0 Then Exit For
+                    If iRet = pcPVXFailure Then Exit For
                 Next
 
             End If
@@ -319,11 +319,11 @@ Partial Public Class Functions
             ' The header discount rate is taken from the summary amount against the pre-discount
             ' total. For example, NetPrice 90 and fTotalDiscount 10 give 10 / (90 + 10) * 100 = 10
             ' percent. This step is skipped when NetPrice is 0, but DiscountAmt is still set.
-            If iRet <> 0 And doc.NetPrice <> 0 Then iRet = oSalesOrder.nSetValue("DiscountRate", fTotalDiscount / (doc.NetPrice + fTotalDiscount) * 100)
-            If iRet <> 0 Then iRet = oSalesOrder.nSetValue("DiscountAmt", fTotalDiscount)
+            If iRet <> pcPVXFailure And doc.NetPrice <> 0 Then iRet = oSalesOrder.nSetValue("DiscountRate", fTotalDiscount / (doc.NetPrice + fTotalDiscount) * 100)
+            If iRet <> pcPVXFailure Then iRet = oSalesOrder.nSetValue("DiscountAmt", fTotalDiscount)
 
-            If iRet <> 0 And Not String.IsNullOrEmpty(doc.ShipViaCode) Then iRet = oSalesOrder.nSetValue("ShipVia$", doc.ShipViaCode)
-            If iRet <> 0 Then iRet = oSalesOrder.nSetValue("FreightAmt", doc.CarriageSales)
+            If iRet <> pcPVXFailure And Not String.IsNullOrEmpty(doc.ShipViaCode) Then iRet = oSalesOrder.nSetValue("ShipVia$", doc.ShipViaCode)
+            If iRet <> pcPVXFailure Then iRet = oSalesOrder.nSetValue("FreightAmt", doc.CarriageSales)
 
             ' These overrides are applied last, just before the write, so they replace anything
             ' set earlier in this method.
@@ -331,7 +331,7 @@ Partial Public Class Functions
                 For i = doc.OverrideFieldsSales.GetLowerBound(0) To doc.OverrideFieldsSales.GetUpperBound(0)
                     If doc.OverridePresSales(i) = False Then
                         If Not String.IsNullOrEmpty(doc.OverrideFieldsSales(i)) Then
-                            If iRet <> 0 Then iRet = oSalesOrder.nSetValue(doc.OverrideFieldsSales(i), Left(doc.OverrideValuesSales(i), 30))
+                            If iRet <> pcPVXFailure Then iRet = oSalesOrder.nSetValue(doc.OverrideFieldsSales(i), Left(doc.OverrideValuesSales(i), 30))
                         End If
                     End If
                 Next
@@ -340,18 +340,18 @@ Partial Public Class Functions
             ' The order is written, reloaded by the same sDocNo, and given FreightAmt and
             ' DiscountAmt again before a second write. The second nSetKey needs sDocNo to still
             ' hold the number used by the first write.
-            If iRet <> 0 Then iRet = oSalesOrder.nWrite
+            If iRet <> pcPVXFailure Then iRet = oSalesOrder.nWrite
 
-            If iRet <> 0 Then iRet = oSalesOrder.nSetKey(sDocNo)
+            If iRet <> pcPVXFailure Then iRet = oSalesOrder.nSetKey(sDocNo)
             'Re-issue other tables
-            If iRet <> 0 Then iRet = oSalesOrder.nSetValue("FreightAmt", doc.CarriageSales)
-            If iRet <> 0 Then iRet = oSalesOrder.nSetValue("DiscountAmt", fTotalDiscount)
+            If iRet <> pcPVXFailure Then iRet = oSalesOrder.nSetValue("FreightAmt", doc.CarriageSales)
+            If iRet <> pcPVXFailure Then iRet = oSalesOrder.nSetValue("DiscountAmt", fTotalDiscount)
 
-            If iRet <> 0 Then iRet = oSalesOrder.nWrite
+            If iRet <> pcPVXFailure Then iRet = oSalesOrder.nWrite
 
             ' A failure anywhere is turned into an exception so Catch reports it with Sage's own
             ' error details. The method then returns False rather than throwing.
-            If iRet = 0 Then Throw New ApplicationException("An error occurred creating the S/O Sales Order document in Sage MAS.")
+            If iRet = pcPVXFailure Then Throw New ApplicationException("An error occurred creating the S/O Sales Order document in Sage MAS.")
 
             bRet = True
 

@@ -19,9 +19,9 @@ Partial Public Class Functions
             Dim nRetVal As Integer = -1
             ' nRetVal starts at -1 so the date is always set; each later step runs only if the
             ' previous call returned nonzero.
-            If nRetVal <> 0 Then nRetVal = m_ss.nSetDate("A/R", m_moduleDate)
-            If nRetVal <> 0 Then nRetVal = m_ss.nSetModule("A/R")
-            If nRetVal <> 0 Then
+            If nRetVal <> pcPVXFailure Then nRetVal = m_ss.nSetDate("A/R", m_moduleDate)
+            If nRetVal <> pcPVXFailure Then nRetVal = m_ss.nSetModule("A/R")
+            If nRetVal <> pcPVXFailure Then
                 Dim nTaskID As Integer = m_ss.nLookupTask("AR_Customer_ui")
                 m_ss.nSetProgram(nTaskID)
                 oBusObj = m_script.NewObject("AR_Customer_bus", m_ss)
@@ -41,7 +41,7 @@ Partial Public Class Functions
             ' The screen is shown before the write result is checked, so it opens even when
             ' the write returned 0.
             oTaskObj.nProcess(sCode)
-            If nRetVal = 0 Then
+            If nRetVal = pcPVXFailure Then
                 Throw New ApplicationException("An error occurred displaying the A/R Customer Maintenance screen in Sage MAS.")
             End If
             ARCustomerShowMaintenance = True
@@ -71,9 +71,9 @@ Partial Public Class Functions
             Dim nRetVal As Integer = -1
             ' Same chain as the A/R routine: each step runs only if the previous call returned
             ' nonzero.
-            If nRetVal <> 0 Then nRetVal = m_ss.nSetDate("A/P", m_moduleDate)
-            If nRetVal <> 0 Then nRetVal = m_ss.nSetModule("A/P")
-            If nRetVal <> 0 Then
+            If nRetVal <> pcPVXFailure Then nRetVal = m_ss.nSetDate("A/P", m_moduleDate)
+            If nRetVal <> pcPVXFailure Then nRetVal = m_ss.nSetModule("A/P")
+            If nRetVal <> pcPVXFailure Then
                 Dim nTaskID As Integer = m_ss.nLookupTask("AP_Vendor_ui")
                 m_ss.nSetProgram(nTaskID)
                 oBusObj = m_script.NewObject("AP_Vendor_bus", m_ss)
@@ -86,7 +86,7 @@ Partial Public Class Functions
             nRetVal = oBusObj.nWrite()
             oTaskObj = m_script.NewObject("AP_Vendor_ui", m_ss)
             oTaskObj.nProcess(sAccNo)
-            If nRetVal = 0 Then
+            If nRetVal = pcPVXFailure Then
                 Throw New ApplicationException("An error occurred displaying the A/P Vendor Maintenance screen in Sage MAS.")
             End If
             APVendorShowMaintenance = True
@@ -113,9 +113,9 @@ Partial Public Class Functions
         Try
             Dim nRetVal As Integer = -1
             ' Same chain as the A/R routine, run against the C/I module.
-            If nRetVal <> 0 Then nRetVal = m_ss.nSetDate("C/I", m_moduleDate)
-            If nRetVal <> 0 Then nRetVal = m_ss.nSetModule("C/I")
-            If nRetVal <> 0 Then
+            If nRetVal <> pcPVXFailure Then nRetVal = m_ss.nSetDate("C/I", m_moduleDate)
+            If nRetVal <> pcPVXFailure Then nRetVal = m_ss.nSetModule("C/I")
+            If nRetVal <> pcPVXFailure Then
                 Dim nTaskID As Integer = m_ss.nLookupTask("CI_ItemCode_ui")
                 m_ss.nSetProgram(nTaskID)
                 oBusObj = m_script.NewObject("CI_ItemCode_bus", m_ss)
@@ -128,7 +128,7 @@ Partial Public Class Functions
             nRetVal = oBusObj.nWrite()
             oTaskObj = m_script.NewObject("CI_ItemCode_ui", m_ss)
             oTaskObj.nProcess(sItemNumber)
-            If nRetVal = 0 Then
+            If nRetVal = pcPVXFailure Then
                 Throw New ApplicationException("An error occurred displaying the C/I Miscellaneous Item Maintenance screen in Sage MAS.")
             End If
             CIMiscItemShowMaintenance = True

@@ -39,7 +39,7 @@ Partial Public Class Functions
 
             nSts = oService.nGetResultSets("StateCode$", "StateName$", sResultKey, sResultDesc, sFilter, "", "")
 
-            If nSts <> 0 Then
+            If nSts <> pcPVXFailure Then
                 ' Drops the first two characters and the last one, so a 12-character result keeps
                 ' characters 3 to 11. A result under 3 characters gives a negative length, which
                 ' raises an exception reported in Catch.
@@ -103,7 +103,7 @@ Partial Public Class Functions
 
             nSts = oService.nGetResultSets("SalespersonDivisionNo$", "SalesPersonNo$", sResultKey, sResultDesc, sFilter, "", "")
 
-            If nSts <> 0 Then
+            If nSts <> pcPVXFailure Then
                 sResultKey = Mid(sResultKey, 3, Len(sResultKey) - 3)
                 sResultDesc = Mid(sResultDesc, 3, Len(sResultDesc) - 3)
 
@@ -150,7 +150,7 @@ Partial Public Class Functions
             ' filter.
             nSts = oService.nGetResultSets("SalespersonDivisionNo$", "SalesPersonNo$", sResultKey, sResultDesc, "SalespersonDivisionNo$ = """ & Replace(sDivision, """", """""") & """ AND SalesPersonName$ = """ & Replace(sName, """", """""") & """", "", "")
 
-            If nSts <> 0 Then
+            If nSts <> pcPVXFailure Then
                 sResultKey = Mid(sResultKey, 3, Len(sResultKey) - 3)
                 sResultDesc = Mid(sResultDesc, 3, Len(sResultDesc) - 3)
 
@@ -205,7 +205,7 @@ Partial Public Class Functions
 
             nSts = oService.nGetResultSets("Account$", "AccountDesc$", sResultKey, sResultDesc, sFilter, "", "")
 
-            If nSts <> 0 Then
+            If nSts <> pcPVXFailure Then
                 sResultKey = Mid(sResultKey, 3, Len(sResultKey) - 3)
                 sResultDesc = Mid(sResultDesc, 3, Len(sResultDesc) - 3)
 
@@ -250,7 +250,7 @@ Partial Public Class Functions
 
             nSts = oService.nGetResultSets("AccountKey$", "Account$", sResultKey, sResultDesc, "Account$ = """ & Replace(sAccount, """", """""") & """", "", "")
 
-            If nSts <> 0 Then
+            If nSts <> pcPVXFailure Then
                 sResultKey = Mid(sResultKey, 3, Len(sResultKey) - 3)
                 sResultDesc = Mid(sResultDesc, 3, Len(sResultDesc) - 3)
 

@@ -73,7 +73,7 @@ Partial Public Class Functions
 
             ' When no records match, sKeys and sNames are left as the caller passed them and the
             ' result is False. Callers must check the return value before reading the arrays.
-            If i <> 0 Then
+            If i <> pcPVXFailure Then
                 ' Drops the first two characters and the last one of the returned string before
                 ' splitting. For example, a 10-character result keeps characters 3 to 9. A result
                 ' shorter than 3 characters gives Mid$ a negative length, which throws and is
@@ -163,7 +163,7 @@ Partial Public Class Functions
                                         , "" _
                                         , "")
 
-            If i <> 0 Then
+            If i <> pcPVXFailure Then
                 sKey = Mid$(sKey, 3, Len(sKey) - 3)
                 sName = Mid$(sName, 3, Len(sName) - 3)
 
@@ -243,7 +243,7 @@ Partial Public Class Functions
                                         , "" _
                                         , "")
 
-            If i <> 0 Then
+            If i <> pcPVXFailure Then
                 sKey = Mid$(sKey, 3, Len(sKey) - 3)
                 sName = Mid$(sName, 3, Len(sName) - 3)
 
@@ -320,7 +320,7 @@ Partial Public Class Functions
                                         , "" _
                                         , "")
 
-            If i <> 0 Then
+            If i <> pcPVXFailure Then
                 sKey = Mid$(sKey, 3, Len(sKey) - 3)
                 sName = Mid$(sName, 3, Len(sName) - 3)
 
@@ -400,7 +400,7 @@ Partial Public Class Functions
                                         , "" _
                                         , "")
 
-            If i <> 0 Then
+            If i <> pcPVXFailure Then
                 sKey = Mid$(sKey, 3, Len(sKey) - 3)
                 sName = Mid$(sName, 3, Len(sName) - 3)
 

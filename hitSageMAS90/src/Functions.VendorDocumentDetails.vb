@@ -26,25 +26,25 @@ Partial Public Class Functions
             bAPVendorObtained = True
 
             'find the requested vendor number
-            If nRetVal <> 0 Then nRetVal = oVendorSvc.nFind(con.CompanyID)
+            If nRetVal <> pcPVXFailure Then nRetVal = oVendorSvc.nFind(con.CompanyID)
             'Vendor details
-            If nRetVal <> 0 Then nRetVal = oVendorSvc.nGetValue("APDivisionNo$", con.CompanyDivision)
-            If nRetVal <> 0 Then nRetVal = oVendorSvc.nGetValue("VendorName$", con.CompanyName)
-            If nRetVal <> 0 Then nRetVal = oVendorSvc.nGetValue("AddressLine1$", con.Address1)
-            If nRetVal <> 0 Then nRetVal = oVendorSvc.nGetValue("AddressLine2$", con.Address2)
-            If nRetVal <> 0 Then nRetVal = oVendorSvc.nGetValue("AddressLine3$", con.Address3)
-            If nRetVal <> 0 Then nRetVal = oVendorSvc.nGetValue("City$", con.Address4)
-            If nRetVal <> 0 Then nRetVal = oVendorSvc.nGetValue("State$", con.Address5)
-            If nRetVal <> 0 Then nRetVal = oVendorSvc.nGetValue("ZipCode$", con.Postcode)
-            If nRetVal <> 0 Then nRetVal = oVendorSvc.nGetValue("CountryCode$", con.CountryCode)
-            If nRetVal <> 0 Then nRetVal = oVendorSvc.nGetValue("PrimaryContact$", con.FullName)
-            If nRetVal <> 0 Then nRetVal = oVendorSvc.nGetValue("TelephoneNo$", con.Phone)
-            If nRetVal <> 0 Then nRetVal = oVendorSvc.nGetValue("TelephoneExt$", con.PhoneExt)
-            If nRetVal <> 0 Then nRetVal = oVendorSvc.nGetValue("FaxNo$", con.Fax)
-            If nRetVal <> 0 Then nRetVal = oVendorSvc.nGetValue("EmailAddress$", con.Email)
-            If nRetVal <> 0 Then nRetVal = oVendorSvc.nGetValue("TaxSchedule$", con.TaxCode)
+            If nRetVal <> pcPVXFailure Then nRetVal = oVendorSvc.nGetValue("APDivisionNo$", con.CompanyDivision)
+            If nRetVal <> pcPVXFailure Then nRetVal = oVendorSvc.nGetValue("VendorName$", con.CompanyName)
+            If nRetVal <> pcPVXFailure Then nRetVal = oVendorSvc.nGetValue("AddressLine1$", con.Address1)
+            If nRetVal <> pcPVXFailure Then nRetVal = oVendorSvc.nGetValue("AddressLine2$", con.Address2)
+            If nRetVal <> pcPVXFailure Then nRetVal = oVendorSvc.nGetValue("AddressLine3$", con.Address3)
+            If nRetVal <> pcPVXFailure Then nRetVal = oVendorSvc.nGetValue("City$", con.Address4)
+            If nRetVal <> pcPVXFailure Then nRetVal = oVendorSvc.nGetValue("State$", con.Address5)
+            If nRetVal <> pcPVXFailure Then nRetVal = oVendorSvc.nGetValue("ZipCode$", con.Postcode)
+            If nRetVal <> pcPVXFailure Then nRetVal = oVendorSvc.nGetValue("CountryCode$", con.CountryCode)
+            If nRetVal <> pcPVXFailure Then nRetVal = oVendorSvc.nGetValue("PrimaryContact$", con.FullName)
+            If nRetVal <> pcPVXFailure Then nRetVal = oVendorSvc.nGetValue("TelephoneNo$", con.Phone)
+            If nRetVal <> pcPVXFailure Then nRetVal = oVendorSvc.nGetValue("TelephoneExt$", con.PhoneExt)
+            If nRetVal <> pcPVXFailure Then nRetVal = oVendorSvc.nGetValue("FaxNo$", con.Fax)
+            If nRetVal <> pcPVXFailure Then nRetVal = oVendorSvc.nGetValue("EmailAddress$", con.Email)
+            If nRetVal <> pcPVXFailure Then nRetVal = oVendorSvc.nGetValue("TaxSchedule$", con.TaxCode)
             ' True only when the find and every field read returned non-zero.
-            If nRetVal <> 0 Then bAPVendorGetDetails = True
+            If nRetVal <> pcPVXFailure Then bAPVendorGetDetails = True
         Catch ex As Exception
             Dim sMsg As String = "Fatal Error getting A/P Vendor Details information from Sage MAS."
             If bAPVendorObtained Then sMsg &= vbNewLine & vbNewLine & oVendorSvc.sLastErrorNum & " - " & oVendorSvc.sLastErrorMsg
@@ -84,13 +84,13 @@ Partial Public Class Functions
             bSYCountryObtained = True
 
             'set the "find by" index
-            If nRetVal <> 0 Then nRetVal = oCountrySvc.nSetIndex("KCountryName")
+            If nRetVal <> pcPVXFailure Then nRetVal = oCountrySvc.nSetIndex("KCountryName")
 
             'find the country
-            If nRetVal <> 0 Then nRetVal = oCountrySvc.nFind(sName)
+            If nRetVal <> pcPVXFailure Then nRetVal = oCountrySvc.nFind(sName)
             ' sCode stays "" when the index, find or read returns zero, or on an exception, so
             ' callers get "" rather than an error.
-            If nRetVal <> 0 Then nRetVal = oCountrySvc.nGetValue("CountryCode$", sCode)
+            If nRetVal <> pcPVXFailure Then nRetVal = oCountrySvc.nGetValue("CountryCode$", sCode)
         Catch ex As Exception
             Dim sMsg As String = "Fatal Error getting S/Y Country Code information from Sage MAS."
             If bSYCountryObtained Then sMsg &= vbNewLine & vbNewLine & oCountrySvc.sLastErrorNum & " - " & oCountrySvc.sLastErrorMsg
@@ -210,7 +210,7 @@ Partial Public Class Functions
             'find the items
             nRetVal = oCIItemSvc.nGetResultSets("ItemCode$", "ItemCodeDesc$", sKey, sName, sFilter, "", "")
             ' On a zero return sKeys and sNames keep whatever the caller passed in.
-            If nRetVal <> 0 Then
+            If nRetVal <> pcPVXFailure Then
                 ' Drops the first two characters and the last one. A 10-character result keeps
                 ' characters 3 to 9. A result shorter than three characters gives Mid a negative
                 ' length, which throws and is reported through the Catch.
